@@ -1,0 +1,333 @@
+Option Explicit On
+
+Partial Public Class frmVerkkotiliote
+    Inherits System.Windows.Forms.Form
+
+    Public Sub tulk_hand_yr_pdf_verkkotiliote_maal()
+        'pdf-tiedoston lukeminen
+        Dim alkuera() As String = txtLahdeAineisto.Text.Split(ControlChars.Lf)
+        Dim i As Integer = 0
+        Dim osa As String
+
+        Dim laskuri As Integer = 1
+        Dim p As Integer
+
+        Dim KLaskuri As Integer
+        Dim sLaji, sKarhulaji, sKlaji, seliste As String
+        Dim apu As String
+        Dim tilino, tilinkre, tosite, selisteSeur As String
+
+        Dim kirjausPvm As String = ""
+
+        Dim hylatty As String
+        Dim arvopPaiva As String
+
+        While i < UBound(alkuera) - 1
+            ' Ten spaces of padding keep the fixed-offset Substring calls below in range at the
+            ' end of a line.
+            osa = alkuera(i) & "          "
+            Do While i < UBound(alkuera) And tapahtumanPaivays(osa) = ""
+                i += 1
+                If alkuera(i).StartsWith("KIRJAUSPÄIVÄ") Then
+                    kirjausPvm = alkuera(i).Substring(13, 8)
+                End If
+                osa = alkuera(i) & "          "
+            Loop
+            If Not i < UBound(alkuera) Then
+                Exit While
+            End If
+            arvopPaiva = tapahtumanPaivays(osa)
+            ' The first four characters are taken as day then month, and the year always comes
+            ' from txtVuosi: "0305" becomes "03.05." followed by the year box text.
+            arvopPaiva = arvopPaiva.Substring(0, 2) & "." & arvopPaiva.Substring(2, 2) & "." & txtVuosi.Text
+            'korvataan arvopäivä kirjauspäivällä
+            If kirjausPvm <> "" Then
+                arvopPaiva = kirjausPvm.Substring(0, 2) & "." & kirjausPvm.Substring(3, 2) & "." & txtVuosi.Text
+                ' Cleared so that a booking date replaces the value date of the next transaction
+                ' only.
+                kirjausPvm = ""
+            End If
+            tilino = "????"
+            tilinkre = "????"
+            Dim kohtaOsuu As Integer = -1
+            If osa.Contains(".") Then
+                kohtaOsuu = fe_cposr(osa, ".")
+                kohtaOsuu -= 1
+                apu = osa.Substring(kohtaOsuu + 1, 1)
+                If apu <> "0" And Val(apu) = 0 Then
+                    ' Val gives 0 for "0" and for non-digits alike, hence the separate "0" test. A
+                    ' non-digit here means this dot is not the amount's decimal point, so the
+                    ' search is repeated on the text before it.
+                    kohtaOsuu = fe_cposr(osa.Substring(0, kohtaOsuu), ".")
+                End If
+            End If
+            If kohtaOsuu > 0 Then
+                ' A "+" after the amount puts the bank account on the debit side; anything else
+                ' puts it on the credit side. If no dot was found, kohtaOsuu stays -1 and both
+                ' sides stay "????".
+                If osa.Substring(kohtaOsuu + 4, 1) = "+" Then
+                    tilino = txtTili.Text
+                    tilinkre = "????"
+                Else
+                    tilinkre = txtTili.Text
+                    tilino = "????"
+                End If
+            End If
+            seliste = osa.Substring(0, kohtaOsuu + 3).Trim
+            hylatty = ""
+            'määrän voi päätellä, koska se on viimeinen, jossa erottimena on piste
+            'varmaan kannattaa edetä takaperin
+            For p = seliste.Length - 1 To 0 Step -1
+                sLaji = seliste.Substring(p, 1)
+                If (Val(sLaji) <> 0 Or sLaji = "0") Or sLaji = "-" Or sLaji = " " Then
+                    hylatty = sLaji & hylatty
+                ElseIf sLaji = "." Then
+                    hylatty = "," & hylatty
+                ElseIf sLaji = "+" Then
+                    hylatty = hylatty
+                Else
+                    Exit For
+                End If
+            Next
+            hylatty = hylatty.Trim
+            If hylatty.Substring(0, 2) = ", " Then
+                hylatty = hylatty.Substring(2)
+            End If
+            hylatty = hylatty.Trim
+            'jotta hyödynnetään instr
+            hylatty = " " & hylatty
+            Dim m As Integer
+            Dim cht, chl As String
+
+            ' Everything up to and including the row number is dropped, so for row 3 " 3 12,50"
+            ' becomes "12,50".
+            cht = " " & laskuri.ToString & " "
+            m = InStr(hylatty, cht)
+            If m > 0 Then
+                m += Len(cht)
+                hylatty = hylatty.Substring(m - 1)
+
+            End If
+
+            chl = " " & Trim(laskuri + 1) & " "
+
+            If hylatty.StartsWith(chl) Then
+                hylatty = hylatty.Substring(chl.Length())
+            End If
+
+            hylatty = SisainenTrim(hylatty)
+
+            Dim vertaajatooLyh As String = hylatty & "          "
+            ' The dot-to-comma step above turns a dd.mm.-shaped prefix into "dd,mm,", and its
+            ' first eight characters are dropped. The padding keeps Substring in range for short
+            ' text.
+            If vertaajatooLyh.Substring(2, 1) = "," And vertaajatooLyh.Substring(5, 1) = "," Then
+                hylatty = hylatty.Substring(8)
+            End If
+
+            sKlaji = tapahtumanPaivays(osa)
+            KLaskuri = InStr(osa, " " & sKlaji & " ")
+            tosite = ""
+            If KLaskuri > 0 Then
+                ' InStr is 1-based, hence the -1 below; the 6 skips the space-delimited date
+                ' token.
+                KLaskuri += 6
+                tosite = osa.Substring(KLaskuri - 1)
+                Dim tosiapu() As String = tosite.Split("/"c)
+                tosite = tosiapu(0).Trim
+                ' Without a "/", trailing amount characters are stripped from the voucher text,
+                ' and p > 0 always keeps the first character.
+                If UBound(tosiapu) = 0 Then
+                    p = tosite.Length - 1
+                    sKarhulaji = tosite.Substring(p, 1)
+                    Do While p > 0 And (sKarhulaji = "+" Or sKarhulaji = "-" Or sKarhulaji = "." Or sKarhulaji = " " Or sKarhulaji = "0" Or Val(sKarhulaji) <> 0)
+                        p -= 1
+                        sKarhulaji = tosite.Substring(p, 1)
+                    Loop
+                    tosite = tosite.Substring(0, p + 1)
+                End If
+            End If
+
+            ' The description is taken from the second line after the transaction line.
+            selisteSeur = alkuera(i + 2)
+            hylatty = SisainenTrim(hylatty)
+            With ResultGrid
+                'viennin tiedot
+                .Rows.Add(txtTosno.Text, arvopPaiva, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, tosite, selisteSeur, tilino, tilinkre, hylatty)
+            End With
+            laskuri += 1
+            i += 1
+        End While
+
+    End Sub
+
+    Public Sub tulk_camt053()
+
+        ' The same temp file is overwritten on every run.
+        Dim polku As String = gJuurenPolku & "~camt053.tmp"
+        System.IO.File.WriteAllText(polku, txtLahdeAineisto.Text) ' Save the document
+
+        ' Load the document from an XML file on disk.
+        Dim doc As System.Xml.Linq.XDocument
+        Dim asetukset As New System.Xml.XmlReaderSettings()
+        ' DTDs are skipped and no resolver is set, so the reader fetches nothing the file refers
+        ' to.
+        asetukset.DtdProcessing = System.Xml.DtdProcessing.Ignore
+        asetukset.XmlResolver = Nothing
+        asetukset.IgnoreWhitespace = True
+        Using lukija As System.Xml.XmlReader = System.Xml.XmlReader.Create(polku, asetukset)
+            doc = System.Xml.Linq.XDocument.Load(lukija)
+        End Using
+
+        Dim dt, tslaji, tili, sarvo As String
+        Dim eurtapahtuma As XElement
+        Dim vi As Integer
+        'tapahtumat ovat elementeissä Ntry
+        Dim numeroVertaaja As String = "urn:iso:std:iso:20022:tech:xsd:camt.053.001.02"
+        Dim tapahtumat As IEnumerable(Of XElement) = doc.Descendants(XName.Get("Ntry", numeroVertaaja)).Select(Function(tapahtuma) tapahtuma)
+        ' Files without the camt.053.001.02 namespace are read with unqualified names instead.
+        If tapahtumat.Count = 0 Then
+            numeroVertaaja = ""
+            tapahtumat = doc.Descendants(XName.Get("Ntry", numeroVertaaja)).Select(Function(tapahtuma) tapahtuma)
+        End If
+        Dim paiva, selite1, tili2 As String
+        For Each tapahtuma As XElement In tapahtumat
+            vi = CInt(Val(tapahtuma.Descendants(XName.Get("NtryDtls", numeroVertaaja)).Descendants(XName.Get("Btch", numeroVertaaja)).Descendants(XName.Get("NbOfTxs", numeroVertaaja)).Value))
+            Dim osat As IEnumerable(Of XElement) = tapahtuma.Descendants(XName.Get("NtryDtls", numeroVertaaja)).Descendants(XName.Get("TxDtls", numeroVertaaja)).Select(Function(osanen) osanen)
+            If osat.Count = 0 Then
+                ' This switch to the empty namespace is never undone, so every later entry is also
+                ' read without a namespace.
+                numeroVertaaja = ""
+                osat = tapahtuma.Descendants(XName.Get("NtryDtls", numeroVertaaja)).Descendants(XName.Get("TxDtls", numeroVertaaja)).Select(Function(osanen) osanen)
+            End If
+
+
+            ' An entry with several details gives one summary row with the whole amount, then one
+            ' row per detail. The summary's "****" side is opposite to the details' "****" side,
+            ' so these offset each other when the detail amounts add up to the entry amount.
+            If osat.Count > 1 Then
+
+                ''aluksi koko pitkä tapahtuma
+                paiva = tapahtuma.Elements(XName.Get("BookgDt", numeroVertaaja)).Elements(XName.Get("Dt", numeroVertaaja)).Value
+                dt = paiva.Substring(8, 2) & "." & paiva.Substring(5, 2) & "." & paiva.Substring(0, 4)
+                selite1 = ""
+
+                If tapahtuma.Elements(XName.Get("CdtDbtInd", numeroVertaaja)).Value = "DBIT" Then
+                    tslaji = tapahtuma.Elements(XName.Get("BkTxCd", numeroVertaaja)).Elements(XName.Get("Prtry", numeroVertaaja)).Elements(XName.Get("Cd", numeroVertaaja)).Value
+                    tili2 = txtTili.Text
+                    tili = "****"
+                Else
+                    tslaji = tapahtuma.Elements(XName.Get("BkTxCd", numeroVertaaja)).Elements(XName.Get("Prtry", numeroVertaaja)).Elements(XName.Get("Cd", numeroVertaaja)).Value
+                    tili = txtTili.Text
+                    tili2 = "****"
+                End If
+                sarvo = tapahtuma.Elements(XName.Get("Amt", numeroVertaaja)).Value
+
+                ResultGrid.Rows.Add(txtTosno.Text, dt, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text _
+                             , tslaji, selite1, tili, tili2, sarvo)
+
+                For Each eurtapahtuma In osat
+                    ' Every detail row takes the booking date of its parent entry.
+                    paiva = tapahtuma.Elements(XName.Get("BookgDt", numeroVertaaja)).Elements(XName.Get("Dt", numeroVertaaja)).Value
+                    dt = paiva.Substring(8, 2) & "." & paiva.Substring(5, 2) & "." & paiva.Substring(0, 4)
+                    selite1 = ""
+
+                    selite1 = eurtapahtuma.Elements(XName.Get("RmtInf", numeroVertaaja)).Elements(XName.Get("Strd", numeroVertaaja)).Elements(XName.Get("CdtrRefInf", numeroVertaaja)).Elements(XName.Get("Ref", numeroVertaaja)).Value
+
+                    If Not (IsNothing(selite1)) Then
+                        If Not (IsDBNull(selite1)) Then
+                            If selite1.Length > 0 Then
+                                selite1 = ilmanEtunollia(selite1)
+                            End If
+                        End If
+                    End If
+
+                    If selite1 = "" Then selite1 = eurtapahtuma.Elements(XName.Get("RmtInf", numeroVertaaja)).Elements(XName.Get("Ustrd", numeroVertaaja)).Value
+                    Dim edellinen As String = ""
+                    ' VB compares Nothing equal to "", so when the lookups found nothing this loop
+                    ' never runs and Replace is never called on Nothing. One Replace pass only
+                    ' halves a run of spaces, so it repeats until nothing changes: four spaces
+                    ' become two, then one.
+                    Do While edellinen <> selite1
+                        edellinen = selite1
+                        selite1 = selite1.Replace("  ", " ")
+                    Loop
+
+                    If tapahtuma.Elements(XName.Get("CdtDbtInd", numeroVertaaja)).Value = "DBIT" Then
+                        tslaji = eurtapahtuma.Elements(XName.Get("RltdPties", numeroVertaaja)).Elements(XName.Get("Cdtr", numeroVertaaja)).Elements(XName.Get("Nm", numeroVertaaja)).Value
+                        tili2 = "****"
+                        tili = "????"
+                    Else
+                        tslaji = eurtapahtuma.Elements(XName.Get("RltdPties", numeroVertaaja)).Elements(XName.Get("Dbtr", numeroVertaaja)).Elements(XName.Get("Nm", numeroVertaaja)).Value
+                        tili = "****"
+                        tili2 = "????"
+                    End If
+
+
+                    sarvo = eurtapahtuma.Elements(XName.Get("AmtDtls", numeroVertaaja)).Elements(XName.Get("TxAmt", numeroVertaaja)).Elements(XName.Get("Amt", numeroVertaaja)).Value
+                    ResultGrid.Rows.Add(txtTosno.Text, dt, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text _
+                                 , tslaji, selite1, tili, tili2, sarvo)
+                Next
+
+            Else
+                ' yksi vienti kustakin arvosarjasta
+                paiva = tapahtuma.Elements(XName.Get("BookgDt", numeroVertaaja)).Elements(XName.Get("Dt", numeroVertaaja)).Value
+                dt = paiva.Substring(8, 2) & "." & paiva.Substring(5, 2) & "." & paiva.Substring(0, 4)
+                selite1 = ""
+
+                selite1 = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("TxDtls", numeroVertaaja)).Elements(XName.Get("RmtInf", numeroVertaaja)).Elements(XName.Get("Strd", numeroVertaaja)).Elements(XName.Get("CdtrRefInf", numeroVertaaja)).Elements(XName.Get("Ref", numeroVertaaja)).Value
+                ' Only references whose start parses as a positive number go through
+                ' ilmanEtunollia; ones starting with letters are kept as they are.
+                If Val(selite1) > 0 Then
+                    selite1 = ilmanEtunollia(selite1)
+                End If
+
+                If selite1 = "" Then
+                    selite1 = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("TxDtls", numeroVertaaja)).Elements(XName.Get("Refs", numeroVertaaja)).Elements(XName.Get("PmtInfId", numeroVertaaja)).Value
+                    If Not (IsNothing(selite1)) Then
+                        If Not (IsDBNull(selite1)) Then
+                            If selite1.Length > 0 Then
+                                selite1 = ilmanEtunollia(selite1)
+                            End If
+                        End If
+                    End If
+                End If
+
+                ' The description falls back in this order: batch PmtInfId, unstructured
+                ' remittance text, then the bank transaction code.
+                If selite1 = "" Then selite1 = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("Btch", numeroVertaaja)).Elements(XName.Get("PmtInfId", numeroVertaaja)).Value
+                If selite1 = "" Then selite1 = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("TxDtls", numeroVertaaja)).Elements(XName.Get("RmtInf", numeroVertaaja)).Elements(XName.Get("Ustrd", numeroVertaaja)).Value
+                If selite1 = "" Then selite1 = tapahtuma.Elements(XName.Get("BkTxCd", numeroVertaaja)).Elements(XName.Get("Prtry", numeroVertaaja)).Elements(XName.Get("Cd", numeroVertaaja)).Value
+
+                Dim edellinen As String = ""
+                Do While edellinen <> selite1
+                    edellinen = selite1
+                    selite1 = selite1.Replace("  ", " ")
+                Loop
+
+                ' A debit names the creditor and puts the bank account on the credit side; a
+                ' credit names the debtor and puts it on the debit side.
+                If tapahtuma.Elements(XName.Get("CdtDbtInd", numeroVertaaja)).Value = "DBIT" Then
+                    tslaji = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("TxDtls", numeroVertaaja)).Elements(XName.Get("RltdPties", numeroVertaaja)).Elements(XName.Get("Cdtr", numeroVertaaja)).Elements(XName.Get("Nm", numeroVertaaja)).Value
+                    tili2 = txtTili.Text
+                    tili = "????"
+                Else
+                    tslaji = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("TxDtls", numeroVertaaja)).Elements(XName.Get("RltdPties", numeroVertaaja)).Elements(XName.Get("Dbtr", numeroVertaaja)).Elements(XName.Get("Nm", numeroVertaaja)).Value
+
+                    tili = txtTili.Text
+                    tili2 = "????"
+                End If
+                ' The amount stays as the XML text with a dot decimal separator, unlike the comma
+                ' the PDF routine produces.
+                sarvo = tapahtuma.Elements(XName.Get("Amt", numeroVertaaja)).Value
+
+                ResultGrid.Rows.Add(txtTosno.Text, dt, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text _
+                             , tslaji, selite1, tili, tili2, sarvo)
+
+            End If
+        Next
+
+    End Sub
+
+
+End Class

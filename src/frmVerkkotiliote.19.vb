@@ -1,0 +1,626 @@
+Partial Public Class frmVerkkotiliote
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Muuttaa Wise-tiliotetiedoston asteritiedoston muotoon
+    ''' </summary>
+    Public Sub tulk_wise()
+        gTulkinnanTyyppi = ""
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        ' A CR LF pair has become two LF characters and is collapsed here to one, so Windows and
+        ' Unix line ends both give one entry per line. Only one pass is made, so a run of blank
+        ' lines can still leave empty entries, which the row tests below pass over.
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        ' Tab-separated cells pasted from a spreadsheet become ";"-separated fields for the Split
+        ' calls below.
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
+        Dim rivi As String
+        Dim indeksi As Object
+        Dim selite, tekstijono, eraIdsnrolumnt, maara, viitetoinen As String
+        Dim viiteaihe As String = ""
+        Dim filtteri As Object
+        Dim otsikkorivilkm As String = 0
+
+        Dim vapaakanava As String
+        Dim ssum As Double
+        ssum = fe_yleisVal(txtAlkuSaldo.Text)
+        Dim saldo, saldo2 As String
+        Dim debctrl As Boolean
+        Dim rivpit As Integer
+
+
+        For ind = 0 To UBound(rivit)
+            debctrl = False
+            rivi = rivit(ind)
+
+            viiteaihe = ""
+            indeksi = fe_etsiSana(rivi, 2, " ")
+            If (indeksi = "Jan" Or indeksi = "January") Then
+                viiteaihe = ".1."
+            ElseIf (indeksi = "Feb" Or indeksi = "February") Then
+                viiteaihe = ".2."
+            ElseIf (indeksi = "Mar" Or indeksi = "March") Then
+                viiteaihe = ".3."
+            ElseIf (indeksi = "Apr" Or indeksi = "April") Then
+                viiteaihe = ".4."
+            ElseIf indeksi = "May" Then
+                viiteaihe = ".5."
+            ElseIf (indeksi = "Jun" Or indeksi = "June") Then
+                viiteaihe = ".6."
+            ElseIf (indeksi = "Jul" Or indeksi = "July") Then
+                viiteaihe = ".7."
+            ElseIf (indeksi = "Aug" Or indeksi = "August") Then
+                viiteaihe = ".8."
+            ElseIf (indeksi = "Sep" Or indeksi = "September") Then
+                viiteaihe = ".9."
+            ElseIf (indeksi = "Oct" Or indeksi = "October") Then
+                viiteaihe = ".10."
+            ElseIf (indeksi = "Nov" Or indeksi = "November") Then
+                viiteaihe = ".11."
+            ElseIf (indeksi = "Dec" Or indeksi = "December") Then
+                viiteaihe = ".12."
+            End If
+
+            If viiteaihe <> "" Then
+                filtteri = fe_etsiSana(rivi, 3, " ")
+                If filtteri = "2024" Or filtteri = "2025" Or filtteri = "2026" Or filtteri = "2027" Or filtteri = "2028" Or filtteri = "2029" Or filtteri = "2030" Or filtteri = "2031" Or filtteri = "2032" Or filtteri = "2033" Or filtteri = "2034" Then
+                    viiteaihe &= fe_etsiSana(rivi, 3, " ")
+                    ' Builds the date as day.month.year from the first three words, so the month
+                    ' word becomes its number between points. Only the years listed count, which
+                    ' keeps other lines that contain a month name from being read as entries.
+                    viiteaihe = fe_etsiSana(rivi, 1, " ") & viiteaihe
+                    debctrl = True
+                End If
+            End If
+
+            If debctrl Then
+                ' The date line that follows the "EUR statement" heading is not an entry.
+                If rivit(ind - 1) = "EUR statement" Then debctrl = False
+            End If
+
+            If debctrl Then
+                otsikkorivilkm += 1
+
+                ' The amount is the first word of the line after the date, with thousands commas
+                ' removed: "1,234.50" becomes "1234.50".
+                saldo = fe_etsiSana(rivit(ind + 1), 1, " ")
+                saldo = fe_KorvaaMerkki(saldo, ",", "").Trim
+                ' Money in puts the bank account on the debit side and leaves the counter account
+                ' as "????". Money out does the reverse and drops the leading minus sign from the
+                ' amount.
+                If fe_yleisVal(saldo) > 0 Then
+                    eraIdsnrolumnt = txtTili.Text
+                    maara = "????"
+                    ' In debug mode the voucher-type and cost-centre columns show the running
+                    ' balance from the start balance and the count of entries read so far.
+                    If chkDebug.Checked Then
+                        ssum += fe_yleisVal(saldo)
+                        saldo2 = Trim(ssum)
+                        vapaakanava = Str(otsikkorivilkm).Trim
+                    End If
+                Else
+                    eraIdsnrolumnt = "????"
+                    maara = txtTili.Text
+                    saldo = saldo.Substring(1)
+                    If chkDebug.Checked Then
+                        ssum -= fe_yleisVal(saldo)
+                        saldo2 = Trim(ssum)
+                        vapaakanava = Str(otsikkorivilkm).Trim
+                    End If
+                End If
+
+                selite = rivit(ind - 1)
+
+                ' Fixed prefixes are cut so only the merchant or reference remains.
+                If selite.StartsWith("Card transaction of EUR issued by ") Then selite = selite.Substring(Len("Card transaction of EUR issued by "))
+                If selite.StartsWith("Received money from Stripe Technology Europe Ltd with reference ") Then selite = selite.Substring(Len("Received money from Stripe Technology Europe Ltd with reference "))
+                If selite.StartsWith("Card transaction of USD issued by ") Then selite = selite.Substring(Len("Card transaction of USD issued by "))
+
+                tekstijono = rivi
+
+                rivpit = InStr(tekstijono, "Transaction", vbBinaryCompare)
+                ' InStr is 1-based, so the cut skips the 11 letters of "Transaction" and the two
+                ' characters after it: "...Transaction: ABC" keeps "ABC".
+                If rivpit > 2 Then tekstijono = tekstijono.Substring(rivpit + 12).Trim
+
+                ' vapaakanava and saldo2 are not reset per line, so once filled they carry over to
+                ' the following entries.
+                If vapaakanava = "" Then vapaakanava = EntryTypeBox.Text
+                If saldo2 = "" Then saldo2 = txtKustP.Text
+                ' Each entry is inserted at the top, so the grid shows entries in reverse order of
+                ' the pasted text.
+                ResultGrid.Rows.Insert(0, New Object() {txtTosno.Text, viiteaihe, vapaakanava, saldo2, viitetoinen, selite, tekstijono, eraIdsnrolumnt, maara, saldo})
+
+            End If
+
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Muuttaa tiliotteen asteritiedoston muotoon 26.7.2023
+    ''' </summary>
+    Public Sub tulk_ecom_osto0726()
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
+        gTulkinnanTyyppi = "osto"
+        Dim rivi As String
+        Dim erotettu() As String
+        Dim tosno As String = txtTosno.Text
+        Dim iid As String
+        Dim selite2 As String
+        Dim tekstijono As String
+        Dim code3 As String
+        Dim pvm As String
+        Dim maara As Double
+        Dim summa As String
+        Dim code2 As String
+        Dim tilinumnt As String
+        Dim tilinimi As String
+        Dim summa2 As String
+
+        For ind = 0 To UBound(rivit)
+            rivi = rivit(ind)
+            erotettu = rivi.Split(";")
+            If UBound(erotettu) < 5 Then
+                Continue For
+            End If
+
+            If Not fe_isdate(erotettu(1)) Or Not fe_isdate(erotettu(1)) Then Continue For
+
+            iid = erotettu(0)
+            selite2 = ""
+            tekstijono = ""
+            code3 = ""
+            pvm = erotettu(3)
+            summa = erotettu(2)
+            maara = fe_yleisVal(erotettu(4))
+            code2 = erotettu(5)
+            ' Only the account number before ":" is kept, e.g. "4000: Ostot" gives "4000".
+            code2 = Trim(fe_etsiSana(code2, 1, ":"))
+
+            ' A negative amount swaps the columns of the account and the payables account. The
+            ' amount is always written positive with two decimals, e.g. -12.5 gives "12.50" before
+            ' Summana.
+            If maara < 0 Then
+                tilinimi = code2
+                tilinumnt = txtOstovelkatili.Text
+            Else
+                tilinimi = txtOstovelkatili.Text
+                tilinumnt = code2
+            End If
+
+            summa2 = (Math.Abs(maara)).ToString("###########0.00")
+            summa2 = Summana(summa2)
+
+            ResultGrid.Rows.Add(New Object() {tosno, iid, selite2, tekstijono, code3, pvm, summa, tilinumnt, tilinimi, summa2})
+
+        Next
+    End Sub
+    ''' <summary>
+    ''' Muuntaa laskutuspvk xlsx 12.25 tiliotteen taldania-tiedostomuotoon
+    ''' </summary>
+    Public Sub tulk_ecom_laskutuspvkxlsx1225()
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
+        gTulkinnanTyyppi = "myynti"
+        Dim rivi As String
+        Dim erotettu() As String
+        Dim tosno As String
+        Dim iid As String
+        Dim selite2 As String
+        Dim tekstijono As String
+        Dim code3 As String
+        Dim pvm As String
+        Dim maara As Double
+        Dim summa As String
+        Dim code2 As String
+        Dim tilinumnt As String
+        Dim tilinimi As String
+        Dim summa2 As String
+
+        For ind = 0 To UBound(rivit)
+            rivi = rivit(ind)
+            erotettu = rivi.Split(";")
+            If UBound(erotettu) < 6 Then
+                Continue For
+            End If
+
+            If Not fe_isdate(erotettu(1)) Or Not fe_isdate(erotettu(1)) Then Continue For
+
+
+            tosno = ""
+            iid = erotettu(1)
+            selite2 = ""
+            tekstijono = ""
+            code3 = erotettu(0)
+            pvm = erotettu(3)
+            summa = ""
+            maara = fe_yleisVal(erotettu(6))
+            code2 = fe_etsiSana(rivit(ind + 1), 4, ";") ' Tilinro talteen seuraavalta riviltä
+            code2 = Trim(fe_etsiSana(code2, 1, ":"))
+
+            ' Sales mirror purchases: a negative amount puts the account in the first column and
+            ' receivables in the second.
+            If maara < 0 Then
+                tilinumnt = code2
+                tilinimi = txtMyyntisaamistili.Text
+            Else
+                tilinumnt = txtMyyntisaamistili.Text
+                tilinimi = code2
+            End If
+
+            summa2 = (Math.Abs(maara)).ToString("###########0.00")
+            summa2 = Summana(summa2)
+
+            ResultGrid.Rows.Add(New Object() {tosno, iid, selite2, tekstijono, code3, pvm, summa, tilinumnt, tilinimi, summa2})
+
+        Next
+
+    End Sub
+    ''' <summary>
+    ''' Muuntaa laskutuspvk tiliotteen taldania-tiedostomuotoon
+    ''' </summary>
+    Public Sub tulk_ecom_laskutuspvk1023()
+        Dim rivi As String
+        gTulkinnanTyyppi = "dk"
+
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
+
+        Dim tosno As String
+        Dim iid As String
+        Dim selite2 As String
+        Dim tekstijono As String
+        Dim code3 As String
+        Dim pvm As String
+        Dim summa As String
+        Dim nd As String
+        Dim tilinumnt As String
+
+        For ind = 0 To UBound(rivit)
+            rivi = rivit(ind)
+            If Len(Trim(rivi)) <= 20 Then Continue For
+            If rivi.Substring(4, 1) <> " " Or Len(Trim(rivi.Substring(0, 4))) <> 4 Then Continue For ' Tositeid pelkkää aaaa
+
+            tosno = rivi.Substring(0, 4)
+            iid = fe_etsiSana(rivi, 2, " ")
+
+            Dim rpit As Integer = InStr(rivi, ":", vbBinaryCompare)
+
+            ' rpit is the 1-based position of the first ":", so the text starts after the colon
+            ' and the character following it.
+            summa = rivi.Substring(rpit + 1).Trim
+            ' A line ending in " e" carries its amounts, which are stripped. Otherwise the text
+            ' continues on the next line and is joined.
+            If summa.EndsWith(" e") Then
+                summa = ecom3summaapois2(summa)
+            Else
+                summa = (summa & " " & rivit(ind + 1)).Trim ' toinen rivi mukaan tähän
+            End If
+
+            nd = ""
+            If rivi.EndsWith(" e") Then nd = fe_etsiSanaOik(rivi, 2, " ")
+
+            ' Moves the outer loop index forward through the lines of this entry until a line
+            ' whose first word ends in ":". The text before that colon is the account and is kept
+            ' in pvm. Lines passed here are not read again by the For loop.
+            Do
+
+                ind += 1
+                If nd = "" Then
+                    If rivi.EndsWith(" e") Then nd = fe_etsiSanaOik(rivi, 2, " ")
+                End If
+                rivi = rivit(ind)
+
+                If fe_etsiSana(rivi, 1, " ").endswith(":") Then
+                    pvm = fe_etsiSana(rivi, 1, ":")
+                    Exit Do
+                End If
+            Loop
+
+            ' A negative amount moves the account to the first account column, leaves "****" in
+            ' the second and makes the amount positive. A positive amount is left as written.
+            If fe_yleisVal(nd) < 0 Then
+                tilinumnt = pvm
+                pvm = "****"
+                nd = (Math.Abs(fe_yleisVal(nd))).ToString("###########0.00")
+            Else
+                tilinumnt = "****"
+            End If
+
+            If tekstijono = "" Then tekstijono = EntryTypeBox.Text
+            If selite2 = "" Then selite2 = txtKustP.Text
+
+
+            ResultGrid.Rows.Add(New Object() {txtTosno.Text, iid, tekstijono, selite2, tosno, summa, code3, tilinumnt, pvm, nd})
+
+        Next
+
+
+    End Sub
+
+    Public Sub tulk_ecom_laskutuspaivakirjantilierittely()
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
+
+        Dim rivi As String
+        Dim tosno As String
+        Dim iid As String
+        Dim selite2 As String
+        Dim tekstijono As String
+        Dim code3 As String
+        Dim pvm As String
+        Dim summa As String
+        Dim nd As String
+        Dim code2 As String
+        Dim rpit As Integer
+
+        For ind = 0 To UBound(rivit)
+            rivi = rivit(ind)
+            If Len(rivi) <= 24 Then Continue For ' Joku riveistä on niin lyhyitä
+
+            ' The period line sets pvm to the text after its last "-". It stays in force for the
+            ' rows that follow until the next "Kausi:" line.
+            If rivi.Substring(0, 6) = "Kausi:" Then
+                rpit = fe_cposr(rivi, "-")
+                If rpit > 0 Then pvm = Trim(rivi.Substring(rpit + 1))
+            End If
+
+            ' The first four characters must read back unchanged as a number: "3000" passes, but
+            ' "0300" does not, because it comes back as "300".
+            If Trim(Str(fe_yleisVal(rivi.Substring(0, 4)))) <> rivi.Substring(0, 4) Then Continue For ' Tositeid pelkkää aaaa
+            tosno = rivi.Substring(0, 4)
+            iid = rivi.Substring(4)
+
+            ' The name is cut after the first "%" or, failing that, the first ")", with that
+            ' character kept.
+            If InStr(iid, "%", vbBinaryCompare) > 0 Then
+                rpit = InStr(iid, "%", vbBinaryCompare)
+            ElseIf InStr(iid, ")", vbBinaryCompare) > 0 Then
+                rpit = InStr(iid, ")", vbBinaryCompare)
+            Else : rpit = Len(iid)
+            End If
+
+            iid = iid.Substring(0, rpit)
+
+            ' The last character is dropped, and the amount is the text after the last "e".
+            summa = rivi.Substring(0, Len(rivi) - 1)
+            rpit = fe_cposr(summa, "e")
+            summa = summa.Substring(rpit + 1)
+            summa = Summana(summa)
+
+            ' A negative amount moves the four-digit code into code2 and puts receivables, or
+            ' "****" if that box is blank, into the other column. The amount is made positive.
+            If fe_yleisVal(summa) < 0 Then
+                code2 = tosno
+                If txtMyyntisaamistili.Text <> "" Then
+                    tosno = txtMyyntisaamistili.Text
+                Else : tosno = "****"
+                End If
+                summa = (Math.Abs(fe_yleisVal(summa))).ToString("###########0.00")
+            Else
+                If txtMyyntisaamistili.Text <> "" Then
+                    code2 = txtMyyntisaamistili.Text
+                Else : code2 = "****"
+                End If
+            End If
+
+            If tekstijono = "" Then tekstijono = EntryTypeBox.Text
+            If nd = "" Then nd = txtKustP.Text
+
+            ResultGrid.Rows.Add(New Object() {txtTosno.Text, pvm, tekstijono, nd, selite2, iid, code3, code2, tosno, summa})
+
+        Next
+
+    End Sub
+
+    Public Sub tulk_ecom_ostopaivakirja()
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
+
+        Dim rivi As String
+        Dim tekstijono As String
+        Dim nd As String
+        Dim tosno As String
+        Dim pvm As String
+        Dim tiliotepvmtodist As String
+        Dim selite2 As String
+        Dim tilinimi As String
+        Dim tilinumnt As String
+        Dim debetsumma As String
+        Dim rpit As Integer
+
+        For ind = 0 To UBound(rivit)
+            rivi = rivit(ind)
+            If Len(Trim(rivi)) <= 20 Then Continue For ' Joku riveistä on niin lyhyitä
+            If rivi.Substring(4, 1) <> " " Or Len(Trim(rivi.Substring(0, 4))) <> 4 Then Continue For ' Tositeid pelkkää aaaa
+
+            tosno = rivi.Substring(0, 4)
+            ' Fixed positions: voucher in characters 0 to 3, then a space, then a date within the
+            ' next ten characters, cut four characters after its last point to keep the year.
+            selite2 = rivi.Substring(5, 10)
+            rpit = fe_cposr(selite2, ".")
+            selite2 = selite2.Substring(0, rpit + 4)
+            pvm = rivi.Substring(rpit + 5 + 4, Len(rivi) - rpit - 5 - 4)
+
+            rpit = fe_cposr(rivi, ")")
+            ' The amount is everything after the last ")". Its last two characters, " e", are
+            ' dropped below and inner spaces removed, so "1 234,50 e" gives "1234,50".
+            tiliotepvmtodist = rivi.Substring(rpit + 1, Len(rivi) - rpit - 1)
+
+            rpit = InStr(pvm, tiliotepvmtodist, vbBinaryCompare)
+            ' The account is the first four non-blank characters after the amount's position in
+            ' the text following the date.
+            tilinimi = pvm.Substring(rpit + Len(tiliotepvmtodist) - 1, 6)
+            tilinimi = Trim(tilinimi)
+            tilinimi = tilinimi.Substring(0, 4)
+            pvm = pvm.Substring(0, rpit - 1)
+
+            debetsumma = tiliotepvmtodist.Substring(0, Len(tiliotepvmtodist) - 2)
+            debetsumma = SisainenTrim(debetsumma)
+
+            tiliotepvmtodist = ""
+
+            If fe_yleisVal(debetsumma) < 0 Then
+                tilinumnt = tilinimi
+                If txtOstovelkatili.Text <> "" Then
+                    tilinimi = txtOstovelkatili.Text
+                Else : tilinimi = "****"
+                End If
+                debetsumma = (Math.Abs(fe_yleisVal(debetsumma))).ToString("###########0.00")
+            Else
+                If txtOstovelkatili.Text <> "" Then
+                    tilinumnt = txtOstovelkatili.Text
+                Else : tilinumnt = "****"
+                End If
+            End If
+
+
+            If tekstijono = "" Then tekstijono = EntryTypeBox.Text
+            If nd = "" Then nd = txtKustP.Text
+
+            ResultGrid.Rows.Add(New Object() {txtTosno.Text, selite2, tekstijono, nd, tosno, pvm, tiliotepvmtodist, tilinimi, tilinumnt, debetsumma})
+
+        Next
+
+    End Sub
+
+    Public Sub tulk_ecom_laskutuspvk()
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
+
+        Dim rivi As String
+
+        Dim iid As String
+        Dim selite2 As String
+        Dim tekstijono As String
+        Dim code3 As String
+        Dim pvm As String
+        Dim summa As String
+        Dim nd As String
+        Dim code2 As String
+        Dim tilinumnt As String
+        Dim tilinimi As String
+        Dim rpit As Integer
+        Dim tilinro As String
+        Dim laskurin As Boolean
+        Dim summasum2 As Double = 0
+
+        For ind = 0 To UBound(rivit)
+            rivi = rivit(ind)
+            laskurin = True
+            tilinro = ""
+
+            iid = fe_etsiSana(rivi, 1, " ")
+            selite2 = fe_etsiSana(rivi, 2, " ")
+            ' A second word longer than eleven characters has the account number joined to the
+            ' date. Both are split at the last point.
+            If Len(selite2) > 11 Then
+                rpit = fe_cposr(selite2, ".")
+                tilinro = selite2.Substring(rpit + 3, Len(selite2) - rpit - 4)
+                If rpit > 0 Then selite2 = selite2.Substring(0, rpit + 4)
+            End If
+
+            ' A line is an entry only if its second word is a date and the line ends in " e".
+            If InStr(selite2, ".", vbBinaryCompare) = 0 Then laskurin = False
+            If Not onkoPaivamaaraMuotoa(selite2) Then laskurin = False
+
+            If Len(rivi) > 10 Then
+                If rivi.Substring(Len(rivi) - 2, 2) <> " e" Then laskurin = False
+            Else
+                laskurin = False
+            End If
+
+            If laskurin Then
+
+                summa = rivi
+                rpit = InStr(summa, " ", vbBinaryCompare)
+                summa = Trim(summa.Substring(rpit))
+                rpit = InStr(summa, " ", vbBinaryCompare)
+                summa = Trim(summa.Substring(rpit))
+                summa = ecom3summaapois(summa)
+
+                ' The account is the first word of the next line, or of the fourth line down when
+                ' that word is not four characters long.
+                pvm = fe_etsiSana(rivit(ind + 1), 1, " ")
+                If Len(pvm) <> 4 Then pvm = fe_etsiSana(rivit(ind + 4), 1, " ")
+
+                ' The amount is the second piece from the right when the line is split at "e". It
+                ' fills the last column and adds to the running total.
+                nd = fe_etsiSanaOik(rivi, 2, "e")
+                nd = Trim(nd)
+                tilinumnt = fe_yleisVal(nd)
+                summasum2 += tilinumnt
+
+                If Trim(txtMyyntisaamistili.Text) <> "" Then
+                    tilinimi = txtMyyntisaamistili.Text
+                Else : tilinimi = "****"
+                End If
+
+
+                If tekstijono = "" Then tekstijono = EntryTypeBox.Text
+                If code2 = "" Then code2 = txtKustP.Text
+
+                ResultGrid.Rows.Add(New Object() {txtTosno.Text, selite2, tekstijono, code2, iid, summa, code3, tilinimi, pvm, tilinumnt})
+
+            End If
+
+        Next
+        ' Digits are grouped by three with spaces: 1234567.5 shows as "1 234 567.50", with the
+        ' decimal mark following the current culture.
+        lblPanotYht.Text = "Verollinen yhteensä     " & summasum2.ToString("### ### ##0.00") & " e"
+
+    End Sub
+
+    Public Function ecom3summaapois(rivi As String)
+        Dim plkm As Integer
+        plkm = 0
+        Dim pit As Integer
+        ' Scans from the right and counts "e" characters. Once three are counted, the first
+        ' character that is not a digit, comma or space ends the scan. For example, "Asiakas Oy
+        ' 10,00 e 2,40 e 12,40 e" gives "Asiakas Oy", with the three amount columns removed. With
+        ' fewer than three "e" characters the loop runs out and an empty string is returned.
+        For pit = Len(rivi) To 1 Step -1
+            If plkm = 3 Then
+                If InStr("1234567890, ", rivi.Substring(pit - 1, 1), vbBinaryCompare) = 0 Then Exit For
+            End If
+            If rivi.Substring(pit - 1, 1) = "e" Then plkm += 1
+        Next
+        Return rivi.Substring(0, pit)
+    End Function
+    Public Function ecom3summaapois2(rivi As String)
+        Dim plkm As Integer
+        plkm = 0
+        Dim pit As Integer
+        ' Same scan as ecom3summaapois, but it accepts a point instead of a comma, for amounts
+        ' written as "12.40 e".
+        For pit = Len(rivi) To 1 Step -1
+            If plkm = 3 Then
+                If InStr("1234567890. ", rivi.Substring(pit - 1, 1), vbBinaryCompare) = 0 Then Exit For
+            End If
+            If rivi.Substring(pit - 1, 1) = "e" Then plkm += 1
+        Next
+        Return rivi.Substring(0, pit)
+    End Function
+
+End Class
