@@ -18,6 +18,12 @@ Module Globalit
     Public gMaxTahtia As Integer
     Public gTulkinnanTyyppi As String
     Public gLoytyiAinakinYksi As Boolean
+    ''' <summary>
+    ''' A campaign lifts demo mode; without one (gKampanja False) demo mode stays as it is.
+    ''' </summary>
+    Sub OtaKampanjaHuomioonGdemoversiossa()
+        If gDemoversio And gKampanja Then gDemoversio = False
+    End Sub
     'Mitä työvaihetta kulloinkin suoritetaan
     Sub KaynnistaTyovaihe()
         ' Only the "verkkotiliote" phase opens a form; any other gTyovaihe value does nothing.

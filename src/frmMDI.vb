@@ -306,23 +306,23 @@ Alku:
     Private Sub LisääRiviEteenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LisääRiviEteenToolStripMenuItem.Click
         ' This needs a current row; with no selected cell, CurrentRow is Nothing and the call
         ' throws. Inserting at the current index pushes that row down.
-        frmVerkkotiliote.grd.Rows.Insert(frmVerkkotiliote.grd.CurrentRow.Index, 1) 'Ensimmäisenä aktivoitu rivi tyhjä rivi tilalle
+        frmVerkkotiliote.ResultGrid.Rows.Insert(frmVerkkotiliote.ResultGrid.CurrentRow.Index, 1) 'Ensimmäisenä aktivoitu rivi tyhjä rivi tilalle
     End Sub
 
     Private Sub LisääRiviTaakseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LisääRiviTaakseToolStripMenuItem.Click
         ' Inserting at Index + 1 puts the empty row right after the current one, which likewise
         ' must exist.
-        frmVerkkotiliote.grd.Rows.Insert(frmVerkkotiliote.grd.CurrentRow.Index + 1, 1) 'Toinen rivi jälkeen  aktiivisen rivin tyhjä rivi tilalle
+        frmVerkkotiliote.ResultGrid.Rows.Insert(frmVerkkotiliote.ResultGrid.CurrentRow.Index + 1, 1) 'Toinen rivi jälkeen  aktiivisen rivin tyhjä rivi tilalle
     End Sub
 
     Private Sub LisääRiviLoppuunToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LisääRiviLoppuunToolStripMenuItem.Click
         ' Appends after the last row, with nine empty values for the first nine columns.
-        frmVerkkotiliote.grd.Rows.Add({"", "", "", "", "", "", "", "", ""}) 'Taulukon lopun jälkeen tyhjä rivi
+        frmVerkkotiliote.ResultGrid.Rows.Add({"", "", "", "", "", "", "", "", ""}) 'Taulukon lopun jälkeen tyhjä rivi
     End Sub
 
     Private Sub PoistaRiviToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PoistaRiviToolStripMenuItem.Click
         ' Removes the row holding the current cell; like the inserts, this requires a current row.
-        frmVerkkotiliote.grd.Rows.Remove(frmVerkkotiliote.grd.CurrentRow)
+        frmVerkkotiliote.ResultGrid.Rows.Remove(frmVerkkotiliote.ResultGrid.CurrentRow)
     End Sub
 
     Private Sub PuraMakroTulkintatulokseenToolStripMenuItem_Click(sender As Object, e As EventArgs)

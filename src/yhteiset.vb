@@ -1331,5 +1331,59 @@ loppu:
 
     End Function
 
+    ''' <summary>
+    ''' The first space-delimited four-digit token of a statement line, such as "0503" in
+    ''' " 0503 0503 PALKKA 100,00". Whether it is ddmm or mmdd is the caller's business. A line
+    ''' without one gives "".
+    ''' </summary>
+    Public Function tapahtumanPaivays(ByVal rivi As String) As String
+        Dim osuma As Match = Regex.Match(rivi, "(?<= )[0-9]{4}(?= )")
+        If osuma.Success Then Return osuma.Value
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' The same for Ålandsbanken lines, whose date token is always ddmm: only a token that is a
+    ''' day 01-31 followed by a month 01-12 counts.
+    ''' </summary>
+    Public Function tapahtumanPaivays_alands(ByVal rivi As String) As String
+        Dim osuma As Match = Regex.Match(rivi, "(?<= )(0[1-9]|[12][0-9]|3[01])(0[1-9]|1[0-2])(?= )")
+        If osuma.Success Then Return osuma.Value
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' The digits of the text alone: "FI12 3456-7" gives "1234567".
+    ''' </summary>
+    Public Function vainNumerot(ByVal teksti As String) As String
+        Return Regex.Replace(teksti, "[^0-9]", "")
+    End Function
+
+    ''' <summary>
+    ''' The text without its leading zeros, as fe_etunollatpois.
+    ''' </summary>
+    Public Function ilmanEtunollia(ByVal teksti As String) As String
+        Return fe_etunollatpois(teksti)
+    End Function
+
+    ''' <summary>
+    ''' True when the text is shaped like a date: d.m.yyyy, dd.mm.yy, d.m. or yyyy-mm-dd.
+    ''' </summary>
+    Public Function onkoPaivamaaraMuotoa(ByVal teksti As String) As Boolean
+        Return Regex.IsMatch(teksti.Trim, "^([0-9]{1,2}\.[0-9]{1,2}\.([0-9]{2}|[0-9]{4})?|[0-9]{4}-[0-9]{2}-[0-9]{2})$")
+    End Function
+
+    ''' <summary>
+    ''' Ohje > Etätuki: starts the remote-support client when it lies in the program's folder,
+    ''' else opens the page where it is downloaded from.
+    ''' </summary>
+    Public Sub sremo_KaynnistaAsenna()
+        Dim asiakas As String = Path.Combine(Application.StartupPath, "sremo.exe")
+        If File.Exists(asiakas) Then
+            Process.Start(asiakas)
+        Else
+            Process.Start("https://tukisivut.example/etatuki/")
+        End If
+    End Sub
 
 End Module

@@ -1,0 +1,31 @@
+Imports TapahtumatNetistaTaldaniaKirjanpitoon.My
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The program's own default instance of frmVerkkotiliote, shown once in demo mode with its
+''' folders pointed at a temporary folder, as frmMDI's Load leaves it after the key prompt.
+''' </summary>
+Module Lomake
+    Private mLomake As frmVerkkotiliote
+
+    Function Avaa() As frmVerkkotiliote
+        If mLomake Is Nothing Then
+            Dim kansio As String = Path.Combine(Path.GetTempPath(), "tnt-testi-" & Process.GetCurrentProcess().Id) & Path.DirectorySeparatorChar
+            Directory.CreateDirectory(kansio)
+            gJuurenPolku = kansio
+            gSoftanPolku = kansio
+            gDemoversio = True
+            mLomake = MyProject.Forms.frmVerkkotiliote
+            mLomake.lblVastatilitiedosto.Text = kansio & "perus.vas"
+            mLomake.Show()
+        End If
+        mLomake.ResultGrid.Rows.Clear()
+        ' cmdTulkitse gives the grid its ten columns before it calls a routine.
+        mLomake.ResultGrid.ColumnCount = 10
+        mLomake.txtTili.Text = "1910"
+        mLomake.txtVuosi.Text = "2026"
+        gTulkinnanTyyppi = ""
+        Return mLomake
+    End Function
+End Module
