@@ -137,7 +137,7 @@ vastaus2:
 
     End Sub
 
-    Private Sub cmdTulkitse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdTulkitse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         ResultGrid.Rows.Clear()
         lblPanotYht.Text = ""

@@ -70,9 +70,6 @@ Partial Public Class frmVerkkotiliote
                 vastatilitTallennettu = True
             End If
         End If
-        ' tosite is a String, but it is assigned Val results and incremented with + 1. Through
-        ' implicit conversion, each step works on the number and stores its text.
-        Dim tosite As String
         If Not vastatilitTallennettu Then
             Dim objSaveFileDialog As New System.Windows.Forms.SaveFileDialog
             Dim strIniPath As String = Globalit.gJuurenPolku
@@ -1528,134 +1525,7 @@ Partial Public Class frmVerkkotiliote
             ' Splitting happens after this step, so split parts take their number from their own
             ' specification.
             If chkTosnoJuokseva.Checked Then 'tositenumero juoksevaksi
-                Dim pankki As String = cboPankki.Text
-                ' Evelia statements are numbered by the general rule below. Other Evelia material
-                ' keeps the numbers it came with, because Case "Evelia" is empty.
-                If pankki = "Evelia" And cboVerkkopankkimuoto.Text = "Tiliote" Then
-                    pankki = "EvTiliote"
-                End If
-
-                Select Case pankki
-                    Case "Amex", "Eurocard", "Mastercard"
-
-                        ' Card bills get one number per row, counting up from row 0. With no rows,
-                        ' reading row 0 throws and the run ends in the outer Catch. The same holds
-                        ' for TITO below.
-                        tosite = Val(ResultGrid.Item(0, 0).Value)
-                        If ResultGrid.Rows.Count > 1 Then
-                            For i = 1 To ResultGrid.Rows.Count - 1
-                                tosite = tosite + 1
-                                ResultGrid.Item(0, i).Value = tosite.ToString
-                            Next
-                        End If
-                    Case "TITO"
-                        ' TITO groups rows by a running balance. A row with "****" as debit
-                        ' subtracts its amount, and one with "****" as credit adds it. The number
-                        ' advances once the balance is back within 0,01 of zero. For example,
-                        ' debit-**** 100,00 followed by credit-**** 60,00 and 40,00 gives balances
-                        ' -100, -40 and 0. All three rows share one number, and the next row
-                        ' starts a new one. A row with "****" on neither side gets a number of its
-                        ' own and resets the balance.
-                        Dim kertymä As Double = 0
-                        tosite = Val(ResultGrid.Item(0, 0).Value)
-                        If ResultGrid.Rows.Count > 0 Then
-                            For i = 0 To ResultGrid.Rows.Count - 1
-                                If ResultGrid.Item(7, i).Value = "****" Then
-                                    kertymä = kertymä - fe_yleisVal(ResultGrid.Item(9, i).Value)
-                                    ResultGrid.Item(0, i).Value = tosite.ToString
-                                    If Math.Abs(kertymä) < 0.01 Then
-                                        tosite = tosite + 1
-                                        kertymä = 0
-                                    End If
-                                ElseIf ResultGrid.Item(8, i).Value = "****" Then
-                                    kertymä = kertymä + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                                    ResultGrid.Item(0, i).Value = tosite.ToString
-                                    If Math.Abs(kertymä) < 0.01 Then
-                                        tosite = tosite + 1
-                                        kertymä = 0
-                                    End If
-                                Else
-                                    ResultGrid.Item(0, i).Value = tosite.ToString
-                                    tosite = tosite + 1
-                                    kertymä = 0
-                                End If
-                            Next
-                        End If
-                    Case "Evelia"
-                    Case "Revolut"
-                        ' The number advances only on rows where txtTili is the debit or the
-                        ' credit. Other rows join the voucher of the row above. Starting from row
-                        ' 0 minus one gives the first such row row 0's number, and any rows before
-                        ' it get one less.
-                        tosite = Val(ResultGrid.Item(0, 0).Value) - 1
-                        For X = 0 To ResultGrid.Rows.Count - 1
-                            If ResultGrid.Item(7, X).Value = txtTili.Text Or ResultGrid.Item(8, X).Value = txtTili.Text Then
-                                tosite = tosite + 1
-                            End If
-                            ResultGrid.Item(0, X).Value = tosite.ToString
-                        Next
-                    Case Else
-                        Dim edPanoTunnistettu As Boolean = False
-                        Dim edOtoTunnistettu As Boolean = False
-                        ' With a single row, the number from the parsing routine is kept as it is.
-                        If ResultGrid.Rows.Count > 1 Then
-                            tosite = Val(ResultGrid.Item(0, 0).Value) - 1
-
-                            ' These Lemonsoft methods number every row consecutively and ignore
-                            ' "****".
-                            If cboKopiointitapa.Text = "Lemonsoft v, Accountstatement.rdl tiliöinteineen" Or cboKopiointitapa.Text = "Lemonsoft v, Accountstatement.rdl" Or cboKopiointitapa.Text = "Lemonsoft v, Accountstatement.rdl, tapa 3" Then
-                                For i = 0 To ResultGrid.Rows.Count - 1
-                                    tosite = tosite + 1
-                                    ResultGrid.Item(0, i).Value = tosite.ToString
-                                Next
-                            Else
-
-                                ' A row with "****" as debit starts a voucher. The rows that
-                                ' follow with "****" as credit keep that number until the next row
-                                ' with "****" as debit, and the same holds with the sides swapped.
-                                ' Two consecutive rows on the same side get separate numbers. A
-                                ' row with "****" on neither side always gets a new number and
-                                ' leaves both flags as they were. Starting from Tosno 1, the
-                                ' sequence debit-****, credit-****, credit-****, debit-**** gives
-                                ' 1, 1, 1, 2.
-                                For i = 0 To ResultGrid.Rows.Count - 1
-
-                                    If ResultGrid.Item(7, i).Value = "****" Then
-                                        If edOtoTunnistettu = True Then
-                                            tosite = tosite
-                                            edPanoTunnistettu = False
-                                        Else
-                                            tosite = tosite + 1
-                                            edPanoTunnistettu = True
-                                        End If
-                                    ElseIf ResultGrid.Item(8, i).Value = "****" Then
-                                        If edPanoTunnistettu = True Then
-                                            tosite = tosite
-                                            edOtoTunnistettu = False
-                                        Else
-                                            tosite = tosite + 1
-                                            edOtoTunnistettu = True
-                                        End If
-                                    Else
-                                        tosite = tosite + 1
-                                    End If
-
-                                    ResultGrid.Item(0, i).Value = tosite.ToString
-                                    ' This runs only when the first entry of cboPankki is
-                                    ' selected. It keeps the number and date of the last row whose
-                                    ' Selite1 starts with "SEB KORT BANK", so a later match
-                                    ' overwrites an earlier one.
-                                    If cboPankki.SelectedIndex = 0 Then
-                                        If UCase(ResultGrid.Item(5, i).Value).startswith("SEB KORT BANK") Then
-                                            gSailoSEBtosno = ResultGrid.Item(0, i).Value
-                                            gSailoSEBpvm = ResultGrid.Item(1, i).Value
-                                        End If
-                                    End If
-                                Next
-                            End If
-
-                        End If
-                End Select
+                NumeroiTositteet()
 
             End If
 
@@ -1793,14 +1663,7 @@ Partial Public Class frmVerkkotiliote
             ' txtKysymysmerkkienTilalle, but only when that option is checked.
             If ResultGrid.Rows.Count > 0 Then
                 If chkKysymysmerkkienTilalle.Checked Then
-                    For i = 0 To ResultGrid.Rows.Count - 1
-                        If ResultGrid.Item(7, i).Value = "????" Then
-                            ResultGrid.Item(7, i).Value = txtKysymysmerkkienTilalle.Text
-                        End If
-                        If ResultGrid.Item(8, i).Value = "????" Then
-                            ResultGrid.Item(8, i).Value = txtKysymysmerkkienTilalle.Text
-                        End If
-                    Next
+                    KorvaaKysymysmerkit()
                 End If
             End If
             ResultGrid.AutoResizeColumns()
@@ -1816,33 +1679,10 @@ Partial Public Class frmVerkkotiliote
                     mTulkintaTulos = "epäsopiva"
                 Else
                     For i = 0 To ResultGrid.Rows.Count - 1
-                        If Not fe_isdate(ResultGrid.Item(1, i).Value) Then
+                    If Not onkoRiviSopiva(i) Then
                             mTulkintaTulos = "epäsopiva"
                             Exit For
-                        Else
-                            If Year(ResultGrid.Item(1, i).Value) < 2000 Then
-                                mTulkintaTulos = "epäsopiva"
-                                Exit For
-                            End If
-                        End If
-
-                        Dim aste As String = SisainenTrim(ResultGrid.Item(9, i).Value)
-                        ' An amount shorter than three characters makes Substring throw. That
-                        ' lands in the outer Catch and marks the result "pulmailmoitus" rather
-                        ' than "epäsopiva".
-                        If (aste.Substring(aste.Length - 3, 1) <> "," And aste.Substring(aste.Length - 3, 1) <> ".") Then
-                            mTulkintaTulos = "epäsopiva"
-                            Exit For
-                        Else
-                            aste = aste.Replace(",", "")
-                            aste = aste.Replace(".", "")
-                            If vainNumerot(aste) <> aste Or fe_yleisVal(aste) = 0 Then
-                                If SisainenTrim(ResultGrid.Item(9, i).Value) <> "0,00" Then
-                                    mTulkintaTulos = "epäsopiva"
-                                    Exit For
-                                End If
-                            End If
-                        End If
+                    End If
                     Next
                 End If
             End If
@@ -1856,100 +1696,7 @@ Partial Public Class frmVerkkotiliote
                 Next
             End If
 
-            ' otoKertymaPainovoima and OtoLkm sum the rows where the tracked account is the debit,
-            ' and they are shown as "Panot" (or "Debet"). panoKertymaPainovoima and PanoLkm sum
-            ' the credit side and are shown as "Otot" (or "Kredit"). The tracked account is
-            ' txtOstovelkatili for "osto", txtMyyntisaamistili for "myynti", any account other
-            ' than "****" for "dk", and txtTili otherwise. Split rows are included, because
-            ' splitting has already run.
-            Dim otoKertymaPainovoima As Double = 0
-            Dim panoKertymaPainovoima As Double = 0
-            Dim OtoLkm As Long = 0
-            Dim PanoLkm As Long = 0
-            For i = 0 To ResultGrid.Rows.Count - 1
-                ' gTulkinnanTyyppi was cleared at the start of the click. Unless the called
-                ' routine set it, the totals use the txtTili case.
-                Select Case gTulkinnanTyyppi
-                    Case "osto"
-                        If ResultGrid.Item(7, i).Value = txtOstovelkatili.Text Then
-                            otoKertymaPainovoima = otoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                            OtoLkm = OtoLkm + 1
-                        End If
-                        If ResultGrid.Item(8, i).Value = txtOstovelkatili.Text Then
-                            panoKertymaPainovoima = panoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                            PanoLkm = PanoLkm + 1
-                        End If
-                    Case "myynti"
-                        If ResultGrid.Item(7, i).Value = txtMyyntisaamistili.Text Then
-                            otoKertymaPainovoima = otoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                            OtoLkm = OtoLkm + 1
-                        End If
-                        If ResultGrid.Item(8, i).Value = txtMyyntisaamistili.Text Then
-                            panoKertymaPainovoima = panoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                            PanoLkm = PanoLkm + 1
-                        End If
-                    Case "dk"
-                        If ResultGrid.Item(7, i).Value <> "****" Then
-                            otoKertymaPainovoima = otoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                            OtoLkm = OtoLkm + 1
-                        End If
-                        If ResultGrid.Item(8, i).Value <> "****" Then
-                            panoKertymaPainovoima = panoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                            PanoLkm = PanoLkm + 1
-                        End If
-                    Case Else ' tili-pankki
-                        If ResultGrid.Item(7, i).Value = txtTili.Text Then
-                            otoKertymaPainovoima = otoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                            OtoLkm = OtoLkm + 1
-                        End If
-                        If ResultGrid.Item(8, i).Value = txtTili.Text Then
-                            panoKertymaPainovoima = panoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                            PanoLkm = PanoLkm + 1
-                        End If
-                End Select
-            Next
-            lblRivejaKpl.Text = "Rivejä: " & ResultGrid.Rows.Count & " kpl"
-            ' When both sums are zero, which includes the case of no rows, the labels keep the
-            ' blanks set earlier and the placeholder text is shown instead.
-            If otoKertymaPainovoima <> 0 Or panoKertymaPainovoima <> 0 Then
-                If gTulkinnanTyyppi = "dk" Then
-                    lblPanotYht.Text = "Debet " & OtoLkm & " kpl, yhteensä     " & otoKertymaPainovoima.ToString("### ### ##0.00")
-                    lblOtotYht.Text = "Kredit " & PanoLkm & " kpl, yhteensä     " & panoKertymaPainovoima.ToString("### ### ##0.00")
-                Else
-                    lblPanotYht.Text = "Panot " & OtoLkm & " kpl, yhteensä     " & otoKertymaPainovoima.ToString("### ### ##0.00")
-                    lblOtotYht.Text = "Otot " & PanoLkm & " kpl, yhteensä     " & panoKertymaPainovoima.ToString("### ### ##0.00")
-                    If gTulkinnanTyyppi = "myynti" Then
-                        ' For "myynti", the net booked to the receivable account is debit minus
-                        ' credit. For example, 500,00 debited and 120,00 credited shows 380,00.
-                        lblRivejaKpl.Text = "Tilille " & txtMyyntisaamistili.Text & " kirjattu " & (otoKertymaPainovoima - panoKertymaPainovoima).ToString("### ### ##0.00") & "             " & lblRivejaKpl.Text
-                    Else
-                        ' This line is shown only when txtAlkuSaldo is filled in. The closing
-                        ' balance is opening balance plus debits minus credits, so 1 000,00 +
-                        ' 300,00 − 200,00 gives 1 100,00.
-                        If txtAlkuSaldo.Text.Trim() <> "" Then lblRivejaKpl.Text = "Alkusaldo " & fe_yleisVal(txtAlkuSaldo.Text).ToString("### ### ##0.00") & ", Loppusaldo " & (fe_yleisVal(txtAlkuSaldo.Text) + otoKertymaPainovoima - panoKertymaPainovoima).ToString("### ### ##0.00") & "             " & lblRivejaKpl.Text
-                    End If
-                End If
-            Else 'Tulkinta ei ole käynnistynyt
-                If lblPanotYht.Text = "" And lblOtotYht.Text = "" Then
-                    lblPanotYht.Text = "(aseta gTulkinnantyyppi)"
-                End If
-            End If
-            If gTulkinnanTyyppi = "dk" Then
-                If otoKertymaPainovoima = panoKertymaPainovoima Then
-                Else
-                    ' With a debit total of 150,00 and a credit total of 100,00, the label shows a
-                    ' difference of 50,00, a half of 25,00 and a double of 100,00. A single amount
-                    ' booked on the wrong side makes the difference twice that amount, so the half
-                    ' equals it.
-                    lblRivejaKpl.Text = "DK-Ero " & Format(otoKertymaPainovoima - panoKertymaPainovoima, "### ### ##0.00") & ", josta puolet:  " & Format((otoKertymaPainovoima - panoKertymaPainovoima) / 2, "### ### ##0.00") & "  ja tuplat: " & Format((otoKertymaPainovoima - panoKertymaPainovoima) * 2, "### ### ##0.00") & "   " & lblRivejaKpl.Text
-                End If
-            End If
-
-            ' lblOtotYht and lblRivejaKpl are placed so that their right edges line up with
-            ' lblPanotYht's right edge, whatever their text widths are.
-            lblPanotYht.Left = cmdKTL.Left + cmdKTL.Width + 40
-            lblOtotYht.Left = lblPanotYht.Left + lblPanotYht.Width - lblOtotYht.Width
-            lblRivejaKpl.Left = lblPanotYht.Left + lblPanotYht.Width - lblRivejaKpl.Width
+            LaskeYhteissummat()
             ' In demo mode, copying from the grid to the clipboard is disabled.
             OtaKampanjaHuomioonGdemoversiossa()
             If gDemoversio Then
