@@ -7,17 +7,7 @@ Partial Public Class frmVerkkotiliote
     ''' debit, credit, balance. Rows without a date (opening balance, totals) are passed over.
     ''' </summary>
     Public Sub tulk_Briox_Excel_Paakirja()
-        gTulkinnanTyyppi = "dk"
-        Dim kentat() As String
-        Dim tili As String = ""
-        For Each rivi As String In pk_Rivit()
-            kentat = rivi.Split(";"c)
-            If fe_vainNumeroita(kentat(0).Trim) Then
-                tili = kentat(0).Trim
-            ElseIf UBound(kentat) >= 4 And tili <> "" AndAlso pk_Pvm(kentat(1)) <> "" Then
-                pk_Kirjaa(pk_Pvm(kentat(1)), kentat(0), kentat(2), "", tili, "****", fe_yleisVal(kentat(3)) - fe_yleisVal(kentat(4)))
-            End If
-        Next
+        pk_TileittainenPaakirja(1, 0, 2, 3)
     End Sub
 
     ''' <summary>

@@ -34,15 +34,25 @@ Partial Public Class frmVerkkotiliote
     ''' "Päivämäärä;Tosite;Selite;Debet;Kredit".
     ''' </summary>
     Public Sub tulk_csv_paakirja_3()
+        pk_TileittainenPaakirja(0, 1, 2, 3)
+    End Sub
+
+    ''' <summary>
+    ''' A ledger printed account by account: a row whose first cell starts with the account
+    ''' number ("1910" or "1910 Pankkitili") opens each account, and its entries follow with the
+    ''' date, voucher, text and debit in the columns given (0 = A) and credit next to debit. Rows
+    ''' without a date (opening balances, totals) are passed over.
+    ''' </summary>
+    Private Sub pk_TileittainenPaakirja(ByVal pvmSarake As Integer, ByVal tositeSarake As Integer, ByVal seliteSarake As Integer, ByVal debetSarake As Integer)
         gTulkinnanTyyppi = "dk"
         Dim kentat() As String
         Dim tili As String = ""
         For Each rivi As String In pk_Rivit()
             kentat = rivi.Split(";"c)
-            If fe_vainNumeroita(kentat(0).Trim) Then
-                tili = kentat(0).Trim
-            ElseIf UBound(kentat) >= 4 And tili <> "" And pk_Pvm(kentat(0)) <> "" Then
-                pk_Kirjaa(pk_Pvm(kentat(0)), kentat(1), kentat(2), "", tili, "****", fe_yleisVal(kentat(3)) - fe_yleisVal(kentat(4)))
+            If fe_vainNumeroita(fe_etsiSana(kentat(0).Trim, 1, " ")) Then
+                tili = fe_etsiSana(kentat(0).Trim, 1, " ")
+            ElseIf UBound(kentat) > debetSarake AndAlso tili <> "" AndAlso pk_Pvm(kentat(pvmSarake)) <> "" Then
+                pk_Kirjaa(pk_Pvm(kentat(pvmSarake)), kentat(tositeSarake), kentat(seliteSarake), "", tili, "****", fe_yleisVal(kentat(debetSarake)) - fe_yleisVal(kentat(debetSarake + 1)))
             End If
         Next
     End Sub

@@ -6,17 +6,7 @@ Partial Public Class frmVerkkotiliote
     ''' entries follow with an empty first cell: date, voucher, text, debit, credit, balance.
     ''' </summary>
     Public Sub tulk_Tikon_Excel_Paakirja()
-        gTulkinnanTyyppi = "dk"
-        Dim kentat() As String
-        Dim tili As String = ""
-        For Each rivi As String In pk_Rivit()
-            kentat = rivi.Split(";"c)
-            If fe_vainNumeroita(fe_etsiSana(kentat(0).Trim, 1, " ")) Then
-                tili = fe_etsiSana(kentat(0).Trim, 1, " ")
-            ElseIf UBound(kentat) >= 5 And tili <> "" And pk_Pvm(kentat(1)) <> "" Then
-                pk_Kirjaa(pk_Pvm(kentat(1)), kentat(2), kentat(3), "", tili, "****", fe_yleisVal(kentat(4)) - fe_yleisVal(kentat(5)))
-            End If
-        Next
+        pk_TileittainenPaakirja(1, 2, 3, 4)
     End Sub
 
     ''' <summary>
