@@ -93,8 +93,11 @@ vastaus2:
         If kaikkitiedostot.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Try
                 ' Clear first so rows from the previous file are not merged with the new one.
+                ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
+                grdVastatilit.AllowUserToAddRows = False
                 dsVastatilit.Clear()
                 dsVastatilit.ReadXml(kaikkitiedostot.FileName)
+                grdVastatilit.AllowUserToAddRows = True
                 lblVastatilitiedosto.Text = kaikkitiedostot.FileName
                 mTartteeTallentaaVastatilit = False
                 Dim r As Integer
@@ -356,7 +359,10 @@ vastaus2:
         ' only shown in a message.
         If System.IO.File.Exists(filename) Then
             Try
+                ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
+                grdVastatilit.AllowUserToAddRows = False
                 dsVastatilit.ReadXml(filename)
+                grdVastatilit.AllowUserToAddRows = True
             Catch ex As Exception
                 MessageBox.Show(Err.Description)
             End Try

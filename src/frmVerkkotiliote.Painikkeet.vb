@@ -321,8 +321,11 @@ Partial Public Class frmVerkkotiliote
         If tiedosto = "" Then Exit Sub
         TarjoaVastatilienTallennus()
         Try
+            ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
+            grdVastatilit.AllowUserToAddRows = False
             dsVastatilit.Clear()
             dsVastatilit.ReadXml(tiedosto)
+            grdVastatilit.AllowUserToAddRows = True
             lblVastatilitiedosto.Text = tiedosto
             mTartteeTallentaaVastatilit = False
         Catch ex As Exception
@@ -337,6 +340,8 @@ Partial Public Class frmVerkkotiliote
 
     Private Sub cmdLiitaVas_Click(sender As Object, e As EventArgs) Handles cmdLiitaVas.Click
         ' Rows "text<TAB>account" are appended to the rules.
+        ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
+        grdVastatilit.AllowUserToAddRows = False
         For Each rivi As String In Clipboard.GetText.Replace(vbCr, "").Split(vbLf)
             If rivi.Trim <> "" Then
                 Dim osat() As String = rivi.Split(vbTab)
@@ -344,6 +349,7 @@ Partial Public Class frmVerkkotiliote
                 mTartteeTallentaaVastatilit = True
             End If
         Next
+        grdVastatilit.AllowUserToAddRows = True
     End Sub
 
     Private Sub btnMuodostaMakro_Click(sender As Object, e As EventArgs) Handles btnMuodostaMakro.Click
@@ -361,7 +367,10 @@ Partial Public Class frmVerkkotiliote
         Next
         Dim makro As String = String.Join("#", osat)
         If grdVastatilit.CurrentRow Is Nothing OrElse grdVastatilit.CurrentRow.IsNewRow Then
+            ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
+            grdVastatilit.AllowUserToAddRows = False
             dtVastatilit.Rows.Add("", makro)
+            grdVastatilit.AllowUserToAddRows = True
         Else
             grdVastatilit.CurrentRow.Cells(1).Value = makro
         End If
@@ -619,7 +628,7 @@ Partial Public Class frmVerkkotiliote
     ''' yymmdd, archive id, reference, payer, amount in cents) and the sum record "9". Demo mode
     ''' takes two payments at most.
     ''' </summary>
-    Private Function KTLrivit() As List(Of String)
+    Friend Function KTLrivit() As List(Of String)
         Dim rivit As New List(Of String)
         Dim summa As Long = 0
         rivit.Add(PadRightOrTruncate("0" & Format(Now(), "yyMMddHHmm") & "00" & Space(9) & "1", 90))
