@@ -222,7 +222,7 @@ Partial Public Class frmVerkkotiliote
                 If Len(rivi) > 15 Then
                     If rivi.Substring(4, 1) = " " And rivi.Substring(9, 1) = " " Then
                         s1 = "" 'Merkki vanhasta purkumetodista
-                        pvm = rivi.Substring(0, 2) & "." & rivi.Substring(3, 2) & "." & txtVuosi.Text
+                        pvm = rivi.Substring(0, 2) & "." & rivi.Substring(2, 2) & "." & txtVuosi.Text
                         laji = ""
                         kp = ""
                         tp = ""
