@@ -81,6 +81,8 @@ Partial Public Class frmVerkkotiliote
                         cboKopiointitapa.Items.Add("verkkotiliote pdf maalaamalla, tyyppi 4")
                         cboKopiointitapa.Items.Add("tulosta taulukkoon csv")
                         cboKopiointitapa.Items.Add("verkkotiliote pdf maalaamalla, tyyppi K3")
+                        cboKopiointitapa.Items.Add("verkkotiliote pdf maalaamalla, tyyppi K4")
+                        cboKopiointitapa.Items.Add("verkkotiliote pdf maalaamalla, tyyppi 4b")
                     Case "Henkilöasiakkaan verkkopankki"
                         cboKopiointitapa.Items.Add("verkkotiliote pdf maalaamalla")
                         cboKopiointitapa.Items.Add("verkkotiliote pdf maalaamalla, Firefox 52.0")

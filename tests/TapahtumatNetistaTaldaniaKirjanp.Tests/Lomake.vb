@@ -17,9 +17,10 @@ Module Lomake
             gSoftanPolku = kansio
             gDemoversio = True
             mLomake = MyProject.Forms.frmVerkkotiliote
-            mLomake.lblVastatilitiedosto.Text = kansio & "perus.vas"
             mLomake.Show()
         End If
+        ' A named rules file: cmdTulkitse saves the rules there without a dialog.
+        mLomake.lblVastatilitiedosto.Text = gJuurenPolku & "perus.vas"
         mLomake.ResultGrid.Rows.Clear()
         ' cmdTulkitse gives the grid its ten columns before it calls a routine.
         mLomake.ResultGrid.ColumnCount = 10

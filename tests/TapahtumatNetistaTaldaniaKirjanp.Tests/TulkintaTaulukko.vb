@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The table of parsing cases in tapaukset\*.txt. A case is a header line
-''' "### source | format | copy method | routine(argument)", the pasted sample, a line "---",
-''' then the rows it must give as "Pvm|Selite1|Debet|Kredit|Summa".
+''' "### source | format | copy method | routine(argument)" (the routine that .7.vb calls for the
+''' three combo texts), the pasted sample, a line "---", then the rows that cmdTulkitse must give
+''' as "Pvm|Selite1|Debet|Kredit|Summa".
 ''' </summary>
 Public Class TulkintaTaulukko
 
@@ -27,16 +28,12 @@ Public Class TulkintaTaulukko
 
         Dim f = Lomake.Avaa()
         f.txtLahdeAineisto.Text = nayte.Replace(vbLf, vbCrLf)
-        Dim rutiini As String = kentat(3)
-        Dim nimi As String = rutiini.Substring(0, rutiini.IndexOf("("))
-        Dim argumentti As String = rutiini.Substring(nimi.Length + 1, rutiini.Length - nimi.Length - 2)
-        If argumentti = "" Then
-            CallByName(f, nimi, CallType.Method)
-        ElseIf argumentti.StartsWith("""") Then
-            CallByName(f, nimi, CallType.Method, argumentti.Trim(""""c))
-        Else
-            CallByName(f, nimi, CallType.Method, CInt(argumentti))
-        End If
+        ' The three combo texts, as the user picks them; each list is filled from the choice before.
+        f.cboPankki.SelectedItem = kentat(0)
+        f.cboVerkkopankkimuoto.SelectedItem = kentat(1)
+        f.cboKopiointitapa.SelectedItem = kentat(2)
+        Assert.Equal(String.Join(" | ", kentat.Take(3)), f.cboPankki.Text & " | " & f.cboVerkkopankkimuoto.Text & " | " & f.cboKopiointitapa.Text)
+        f.cmdTulkitse.PerformClick()
 
         Dim saadut As New List(Of String)
         For Each r As DataGridViewRow In f.ResultGrid.Rows
