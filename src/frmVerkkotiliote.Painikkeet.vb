@@ -686,4 +686,46 @@ Partial Public Class frmVerkkotiliote
         cmdSyotaKayttoonottovain.Visible = False
     End Sub
 
+    '*** Sopivan tulkintaohjeen etsintä
+
+    Private Sub cmdEtsiTulkintaohje_Click(sender As Object, e As EventArgs) Handles cmdEtsiTulkintaohje.Click
+        EtsiSopivaTulkintaohje(0, 0, 0)
+    End Sub
+
+    Private Sub cmdEtsiSeuraavaSopivaTulkintaohje_Click(sender As Object, e As EventArgs) Handles cmdEtsiSeuraavaSopivaTulkintaohje.Click
+        EtsiSopivaTulkintaohje(cboPankki.SelectedIndex, cboVerkkopankkimuoto.SelectedIndex, cboKopiointitapa.SelectedIndex + 1)
+    End Sub
+
+    ''' <summary>
+    ''' Tries every source, format and copy method in the order of the lists, from the given
+    ''' choice on, running cmdTulkitse in search mode, and stops at the first whose result is
+    ''' "sopiva", leaving that choice selected with its result in the grid.
+    ''' </summary>
+    Private Sub EtsiSopivaTulkintaohje(ByVal pankki As Integer, ByVal muoto As Integer, ByVal tapa As Integer)
+        mEtsitaanSopivaaTulkintaohjetta = True
+        ' Whether the text is TITO is found out once a search.
+        mTulkitaankoTITO = "ei vielä kysytty"
+        lblStatus.Text = ""
+        Try
+            For p = Math.Max(pankki, 0) To cboPankki.Items.Count - 1
+                cboPankki.SelectedIndex = p
+                For m = If(p = pankki, Math.Max(muoto, 0), 0) To cboVerkkopankkimuoto.Items.Count - 1
+                    cboVerkkopankkimuoto.SelectedIndex = m
+                    For k = If(p = pankki And m = muoto, Math.Max(tapa, 0), 0) To cboKopiointitapa.Items.Count - 1
+                        cboKopiointitapa.SelectedIndex = k
+                        mTulkintaTulos = ""
+                        cmdTulkitse.PerformClick()
+                        If mTulkintaTulos = "sopiva" Then Exit Sub
+                        If chkTaukoTulkinnassa.Checked And ResultGrid.Rows.Count > 0 Then
+                            If MsgBox("Tulkintaohje " & cboPankki.Text & " / " & cboVerkkopankkimuoto.Text & " / " & cboKopiointitapa.Text & " ei sopinut. Jatketaanko etsintää?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
+                        End If
+                    Next
+                Next
+            Next
+            lblStatus.Text = "Sopivaa tulkintaohjetta ei löytynyt"
+        Finally
+            mEtsitaanSopivaaTulkintaohjetta = False
+        End Try
+    End Sub
+
 End Class
