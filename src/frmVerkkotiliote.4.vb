@@ -96,7 +96,8 @@ vastaus2:
                 ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
                 grdVastatilit.AllowUserToAddRows = False
                 dsVastatilit.Clear()
-                dsVastatilit.ReadXml(kaikkitiedostot.FileName)
+                ' ReadXml(String) takes the name as a URI, which Mono refuses for the program's folder ":\winyr\" on Linux.
+                dsVastatilit.ReadXml(New System.IO.StringReader(System.IO.File.ReadAllText(kaikkitiedostot.FileName)))
                 grdVastatilit.AllowUserToAddRows = True
                 lblVastatilitiedosto.Text = kaikkitiedostot.FileName
                 mTartteeTallentaaVastatilit = False
@@ -361,7 +362,8 @@ vastaus2:
             Try
                 ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
                 grdVastatilit.AllowUserToAddRows = False
-                dsVastatilit.ReadXml(filename)
+                ' ReadXml(String) takes the name as a URI, which Mono refuses for the program's folder ":\winyr\" on Linux.
+                dsVastatilit.ReadXml(New System.IO.StringReader(System.IO.File.ReadAllText(filename)))
                 grdVastatilit.AllowUserToAddRows = True
             Catch ex As Exception
                 MessageBox.Show(Err.Description)
@@ -381,7 +383,8 @@ vastaus2:
 
         If System.IO.File.Exists(filename) Then
             Try
-                dsViimeisimmatVastatilitiedostot.ReadXml(filename)
+                ' ReadXml(String) takes the name as a URI, which Mono refuses for the program's folder ":\winyr\" on Linux.
+                dsViimeisimmatVastatilitiedostot.ReadXml(New System.IO.StringReader(System.IO.File.ReadAllText(filename)))
                 grdViimeisimmatVastatilitiedostot.AutoResizeColumns()
 
             Catch ex As Exception

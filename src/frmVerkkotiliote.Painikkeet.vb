@@ -324,7 +324,8 @@ Partial Public Class frmVerkkotiliote
             ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
             grdVastatilit.AllowUserToAddRows = False
             dsVastatilit.Clear()
-            dsVastatilit.ReadXml(tiedosto)
+            ' ReadXml(String) takes the name as a URI, which Mono refuses for the program's folder ":\winyr\" on Linux.
+            dsVastatilit.ReadXml(New System.IO.StringReader(System.IO.File.ReadAllText(tiedosto)))
             grdVastatilit.AllowUserToAddRows = True
             lblVastatilitiedosto.Text = tiedosto
             mTartteeTallentaaVastatilit = False
