@@ -26,6 +26,7 @@ Module Lomake
         mLomake.ResultGrid.ColumnCount = 10
         mLomake.txtTili.Text = "1910"
         mLomake.txtVuosi.Text = "2026"
+        mLomake.txtAlkuSaldo.Text = ""
         gTulkinnanTyyppi = ""
         Return mLomake
     End Function

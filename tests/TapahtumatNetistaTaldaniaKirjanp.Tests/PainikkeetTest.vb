@@ -125,7 +125,6 @@ Public Class PainikkeetTest
         Assert.Matches("^Panot 2 kpl, yhteensä +112,50$", f.lblPanotYht.Text)
         Assert.Matches("^Otot 1 kpl, yhteensä +40,00$", f.lblOtotYht.Text)
         Assert.Matches("^Alkusaldo +1 000,00, Loppusaldo +1 072,50 +Rivejä: 4 kpl$", f.lblRivejaKpl.Text)
-        f.txtAlkuSaldo.Text = ""
     End Sub
 
     <Fact>
