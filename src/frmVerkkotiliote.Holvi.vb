@@ -74,8 +74,16 @@ Partial Public Class frmVerkkotiliote
     ''' etumerkilliseen rahamäärään ("+150,00 €", "-42,50 €"); seuraava rivi on viite tai viesti.
     ''' </summary>
     Public Sub tulk_holvi_pdf_2()
+        holvi_tapahtumarivit("^(\d{1,2}\.\d{1,2}\.\d{4}) (.*?) ([+-]\d{1,3}(?: \d{3})*,\d{2}) ?€?$")
+    End Sub
+
+    ''' <summary>
+    ''' Tapahtuma kustakin kaavaan sopivasta rivistä (ryhmät: päiväys, selite, rahamäärä); sitä
+    ''' seuraava kaavaan sopimaton rivi on viite tai viesti (Selite2).
+    ''' </summary>
+    Private Sub holvi_tapahtumarivit(ByVal kaava As String)
         Dim rr() As String = txtLahdeAineisto.Text.Replace(vbCr, "").Replace("−", "-").Split(Chr(10))
-        Dim rx As New System.Text.RegularExpressions.Regex("^(\d{1,2}\.\d{1,2}\.\d{4}) (.*?) ([+-]\d{1,3}(?: \d{3})*,\d{2}) ?€?$")
+        Dim rx As New System.Text.RegularExpressions.Regex(kaava)
         For i = 0 To UBound(rr)
             Dim m = rx.Match(rr(i).Trim)
             If m.Success Then
@@ -105,19 +113,8 @@ Partial Public Class frmVerkkotiliote
     ''' ("02.03.2026 Asiakas Oy +150,00 1 150,00"); seuraava rivi on viite tai viesti.
     ''' </summary>
     Public Sub tulk_holvi_pdf_3()
-        Dim rr() As String = txtLahdeAineisto.Text.Replace(vbCr, "").Replace("−", "-").Split(Chr(10))
         ' Saldo on etumerkitön, joten ensimmäinen etumerkillinen summa on tapahtuman rahamäärä
-        Dim rx As New System.Text.RegularExpressions.Regex("^(\d{1,2}\.\d{1,2}\.\d{4}) (.*?) ([+-]\d{1,3}(?: \d{3})*,\d{2}) €? ?-?\d{1,3}(?: \d{3})*,\d{2} ?€?$")
-        For i = 0 To UBound(rr)
-            Dim m = rx.Match(rr(i).Trim)
-            If m.Success Then
-                Dim selite2 As String = ""
-                If i < UBound(rr) Then
-                    If Not rx.IsMatch(rr(i + 1).Trim) Then selite2 = holvi_ilmanEtuliitetta(rr(i + 1))
-                End If
-                holvi_lisaaRivi(m.Groups(1).Value, m.Groups(2).Value, selite2, m.Groups(3).Value)
-            End If
-        Next
+        holvi_tapahtumarivit("^(\d{1,2}\.\d{1,2}\.\d{4}) (.*?) ([+-]\d{1,3}(?: \d{3})*,\d{2}) €? ?-?\d{1,3}(?: \d{3})*,\d{2} ?€?$")
     End Sub
 
     ''' <summary>
@@ -187,18 +184,7 @@ Partial Public Class frmVerkkotiliote
     ''' viite tai viesti.
     ''' </summary>
     Public Sub tulk_holvi_202409()
-        Dim rr() As String = txtLahdeAineisto.Text.Replace(vbCr, "").Replace("−", "-").Split(Chr(10))
-        Dim rx As New System.Text.RegularExpressions.Regex("^(\d{1,2}\.\d{1,2}\.\d{4}) \d{1,2}\.\d{1,2}\.\d{4} (.*?) ([+-]?\d{1,3}(?: \d{3})*,\d{2}) ?€$")
-        For i = 0 To UBound(rr)
-            Dim m = rx.Match(rr(i).Trim)
-            If m.Success Then
-                Dim selite2 As String = ""
-                If i < UBound(rr) Then
-                    If Not rx.IsMatch(rr(i + 1).Trim) Then selite2 = holvi_ilmanEtuliitetta(rr(i + 1))
-                End If
-                holvi_lisaaRivi(m.Groups(1).Value, m.Groups(2).Value, selite2, m.Groups(3).Value)
-            End If
-        Next
+        holvi_tapahtumarivit("^(\d{1,2}\.\d{1,2}\.\d{4}) \d{1,2}\.\d{1,2}\.\d{4} (.*?) ([+-]?\d{1,3}(?: \d{3})*,\d{2}) ?€$")
     End Sub
 
     ''' <summary>
