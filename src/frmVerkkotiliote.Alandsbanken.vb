@@ -22,14 +22,7 @@ Partial Public Class frmVerkkotiliote
             Dim selite2 As String = kentat(3).Trim
             If selite2 <> "" And vainNumerot(selite2) = SisainenTrim(selite2) Then selite2 = ilmanEtunollia(SisainenTrim(selite2))
 
-            Dim debet As String = txtTili.Text
-            Dim kredit As String = "????"
-            If summa.StartsWith("-") Then
-                debet = "????"
-                kredit = txtTili.Text
-                summa = summa.Substring(1)
-            End If
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, kentat(2).Trim, selite2, debet, kredit, Summana(summa.Replace("+", "")))
+            lisaaTapahtumarivi(pvm, kentat(2), selite2, summa)
         Next
     End Sub
 

@@ -30,22 +30,4 @@ Partial Public Class frmVerkkotiliote
         Loop
     End Sub
 
-    ''' <summary>
-    ''' One row of a card bill or an account from a signed amount, for the card and payment
-    ''' sources. With tilinEtumerkki False the amount has the bill's sign: a positive one is a
-    ''' purchase, an expense booked against the card's account (txtTili as credit), a negative one
-    ''' a payment to the card or a refund. With True it has the account's sign: positive is a
-    ''' deposit (txtTili as debit), negative a withdrawal or purchase.
-    ''' </summary>
-    Private Sub rivi_etumerkista(ByVal pvm As String, ByVal selite As String, ByVal selite2 As String, ByVal summa As String, ByVal tilinEtumerkki As Boolean)
-        Dim maara As Double = fe_yleisVal(SisainenTrim(summa))
-        ' Laskun etumerkillä ostos on kulu (korttitili kredit), suoritus kortille tai hyvitys toisinpäin
-        If tilinEtumerkki Then maara = -maara
-        If maara < 0 Then
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, selite2, txtTili.Text, "????", Summana(Math.Abs(maara).ToString("0.00")))
-        Else
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, selite2, "????", txtTili.Text, Summana(Math.Abs(maara).ToString("0.00")))
-        End If
-    End Sub
-
 End Class

@@ -35,22 +35,6 @@ Partial Public Class frmVerkkotiliote
     End Function
 
     ''' <summary>
-    ''' Adds one row. The sign of summa ("-12,50", "12,50-", "12,50+") decides the side; the
-    ''' amount goes without sign and thousands separators.
-    ''' </summary>
-    Private Sub danske_lisaaRivi(ByVal pvm As String, ByVal selite1 As String, ByVal selite2 As String, ByVal summa As String)
-        Dim debet As String = txtTili.Text
-        Dim kredit As String = "????"
-        summa = summa.Replace(ChrW(8722), "-")
-        If summa.Contains("-") Then
-            debet = "????"
-            kredit = txtTili.Text
-        End If
-        summa = Summana(fe_KorvaaMerkki(fe_KorvaaMerkki(summa, "-", ""), "+", ""))
-        ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1.Trim, selite2.Trim, debet, kredit, summa)
-    End Sub
-
-    ''' <summary>
     ''' A transaction of a pdf statement whose line i gave pvm, teksti (the transaction type) and
     ''' summa. Up to three lines after it, until the next transaction line, are read: the first
     ''' plain one is the payer or payee and goes to Selite1; "Viite ..."/"Reference ..." or a
@@ -79,7 +63,7 @@ Partial Public Class frmVerkkotiliote
             selite2 = teksti
         End If
         If pidaViite And viite <> "" Then selite2 = viite
-        danske_lisaaRivi(pvm, selite1, selite2, summa)
+        lisaaTapahtumarivi(pvm, selite1, selite2, summa)
     End Sub
 
     ''' <summary>
@@ -122,7 +106,7 @@ Partial Public Class frmVerkkotiliote
             Dim solut() As String = rivi.Split(ControlChars.Tab)
             If UBound(solut) >= 2 Then
                 If onkoPaivamaaraMuotoa(solut(0)) And danske_onSumma(solut(2)) Then
-                    danske_lisaaRivi(danske_pvm(solut(0)), solut(1), "", solut(2))
+                    lisaaTapahtumarivi(danske_pvm(solut(0)), solut(1), "", solut(2))
                 End If
             End If
         Next
@@ -136,7 +120,7 @@ Partial Public Class frmVerkkotiliote
         Dim rivit() As String = danske_rivit().Where(Function(r) r.Trim <> "").ToArray
         For i As Integer = 0 To UBound(rivit) - 2
             If onkoPaivamaaraMuotoa(rivit(i)) And danske_onSumma(rivit(i + 2)) Then
-                danske_lisaaRivi(danske_pvm(rivit(i)), rivit(i + 1), "", rivit(i + 2))
+                lisaaTapahtumarivi(danske_pvm(rivit(i)), rivit(i + 1), "", rivit(i + 2))
                 i += 2
             End If
         Next
@@ -152,7 +136,7 @@ Partial Public Class frmVerkkotiliote
         For Each rivi As String In danske_rivit()
             Dim m As System.Text.RegularExpressions.Match = rx.Match(rivi.Trim)
             If m.Success Then
-                danske_lisaaRivi(m.Groups(1).Value, m.Groups(2).Value, "", m.Groups(3).Value)
+                lisaaTapahtumarivi(m.Groups(1).Value, m.Groups(2).Value, "", m.Groups(3).Value)
             End If
         Next
     End Sub
@@ -173,7 +157,7 @@ Partial Public Class frmVerkkotiliote
                 If onkoPaivamaaraMuotoa(solut(k)) And danske_onSumma(solut(k + 4)) Then
                     Dim viite As String = solut(k + 3).Trim
                     If fe_onkoviite(viite) Then viite = ilmanEtunollia(SisainenTrim(viite))
-                    danske_lisaaRivi(danske_pvm(solut(k)), solut(k + 2), viite, solut(k + 4))
+                    lisaaTapahtumarivi(danske_pvm(solut(k)), solut(k + 2), viite, solut(k + 4))
                 End If
             End If
         Next
@@ -187,7 +171,7 @@ Partial Public Class frmVerkkotiliote
         For Each kentat As String() In danske_csvRivit(";")
             If UBound(kentat) >= 2 Then
                 If onkoPaivamaaraMuotoa(kentat(0)) And danske_onSumma(kentat(2)) Then
-                    danske_lisaaRivi(danske_pvm(kentat(0)), kentat(1), "", kentat(2))
+                    lisaaTapahtumarivi(danske_pvm(kentat(0)), kentat(1), "", kentat(2))
                 End If
             End If
         Next
@@ -206,7 +190,7 @@ Partial Public Class frmVerkkotiliote
                     If selite1.Trim = "" Then selite1 = kentat(5)
                     Dim selite2 As String = ilmanEtunollia(SisainenTrim(kentat(6)))
                     If selite2 = "" Then selite2 = kentat(7)
-                    danske_lisaaRivi(danske_pvm(kentat(0)), selite1, selite2, kentat(2))
+                    lisaaTapahtumarivi(danske_pvm(kentat(0)), selite1, selite2, kentat(2))
                 End If
             End If
         Next
@@ -223,10 +207,10 @@ Partial Public Class frmVerkkotiliote
                 If onkoPaivamaaraMuotoa(kentat(0)) Then
                     Dim viite As String = ilmanEtunollia(SisainenTrim(kentat(3)))
                     If danske_onSumma(kentat(4)) Then
-                        danske_lisaaRivi(danske_pvm(kentat(0)), kentat(2), viite, kentat(4))
+                        lisaaTapahtumarivi(danske_pvm(kentat(0)), kentat(2), viite, kentat(4))
                     ElseIf danske_onSumma(kentat(5)) Then
                         ' Ottosarakkeen summa on otto, kirjoitettiinpa se miinuksella tai ilman
-                        danske_lisaaRivi(danske_pvm(kentat(0)), kentat(2), viite, "-" & kentat(5))
+                        lisaaTapahtumarivi(danske_pvm(kentat(0)), kentat(2), viite, "-" & kentat(5))
                     End If
                 End If
             End If

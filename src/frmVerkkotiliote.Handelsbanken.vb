@@ -197,18 +197,13 @@ Partial Public Class frmVerkkotiliote
     End Function
 
     ''' <summary>
-    ''' Adds the row when pvm is a date and summa an amount: a deposit has txtTili as debit, a
-    ''' withdrawal (minus) as credit.
+    ''' Adds the row (lisaaTapahtumarivi) only when pvm is a date and summa an amount that
+    ''' hand_summa reads.
     ''' </summary>
     Private Sub hand_lisaaRivi(ByVal pvm As String, ByVal selite1 As String, ByVal selite2 As String, ByVal summa As String)
         Dim otto As Boolean
         summa = hand_summa(summa, otto)
-        If pvm = "" Or summa = "" Then Exit Sub
-        If otto Then
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, "????", txtTili.Text, summa)
-        Else
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, txtTili.Text, "????", summa)
-        End If
+        If pvm <> "" And summa <> "" Then lisaaTapahtumarivi(pvm, selite1, selite2, If(otto, "-", "") & summa)
     End Sub
 
 End Class

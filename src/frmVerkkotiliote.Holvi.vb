@@ -2,19 +2,6 @@ Partial Public Class frmVerkkotiliote
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Adds one Holvi row. The sign of the amount ("+150,00", "-42,50", "−42,50 €", "+€1,150.00")
-    ''' picks the side, and the amount is written without sign, currency or thousands separators.
-    ''' </summary>
-    Private Sub holvi_lisaaRivi(ByVal pvm As String, ByVal selite1 As String, ByVal selite2 As String, ByVal summa As String)
-        summa = SisainenTrim2(summa.Replace("−", "-").Replace("€", "").Replace("EUR", ""))
-        If summa.StartsWith("-") Then
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1.Trim, selite2.Trim, "????", txtTili.Text, Summana(summa.Substring(1)))
-        Else
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1.Trim, selite2.Trim, txtTili.Text, "????", Summana(summa.TrimStart("+"c)))
-        End If
-    End Sub
-
-    ''' <summary>
     ''' Holvin tiliote Excelistä kopioituna: sarkaineroteltu otsikkorivi (Payment date, Amount,
     ''' Counterparty, Description, Reference, Message tai suomeksi Päivämäärä, Summa, Vastapuoli,
     ''' Kuvaus, Viite, Viesti) ja sen alla yksi rivi tapahtumaa kohti.
@@ -65,7 +52,7 @@ Partial Public Class frmVerkkotiliote
             If selite1 = "" And cKuvaus >= 0 And cKuvaus <= UBound(s_) Then selite1 = s_(cKuvaus).Trim
             If cViite >= 0 And cViite <= UBound(s_) Then selite2 = s_(cViite).Trim
             If selite2 = "" And cViesti >= 0 And cViesti <= UBound(s_) Then selite2 = s_(cViesti).Trim
-            holvi_lisaaRivi(pvm, selite1, selite2, summa)
+            lisaaTapahtumarivi(pvm, selite1, selite2, summa)
         Next
     End Sub
 
@@ -91,7 +78,7 @@ Partial Public Class frmVerkkotiliote
                 If i < UBound(rr) Then
                     If Not rx.IsMatch(rr(i + 1).Trim) Then selite2 = holvi_ilmanEtuliitetta(rr(i + 1))
                 End If
-                holvi_lisaaRivi(m.Groups(1).Value, m.Groups(2).Value, selite2, m.Groups(3).Value)
+                lisaaTapahtumarivi(m.Groups(1).Value, m.Groups(2).Value, selite2, m.Groups(3).Value)
             End If
         Next
     End Sub
@@ -134,7 +121,7 @@ Partial Public Class frmVerkkotiliote
                 If i < UBound(rr) Then
                     If Not rx.IsMatch(rr(i + 1).Trim) Then selite2 = holvi_ilmanEtuliitetta(rr(i + 1))
                 End If
-                holvi_lisaaRivi(pvm, m.Groups(2).Value, selite2, m.Groups(3).Value)
+                lisaaTapahtumarivi(pvm, m.Groups(2).Value, selite2, m.Groups(3).Value)
             End If
         Next
     End Sub
@@ -170,7 +157,7 @@ Partial Public Class frmVerkkotiliote
                 If i < UBound(rr) Then nimi = rr(i + 1).Trim
                 i = i + 1
             ElseIf pvm <> "" And rxSumma.IsMatch(rivi) Then
-                holvi_lisaaRivi(pvm, nimi, selite2, rivi)
+                lisaaTapahtumarivi(pvm, nimi, selite2, rivi.Replace("€", ""))
                 pvm = ""
             ElseIf pvm <> "" And rivi <> "" Then
                 selite2 = (selite2 & " " & holvi_ilmanEtuliitetta(rivi)).Trim

@@ -13,20 +13,8 @@ Partial Public Class frmVerkkotiliote
             If Not m.Success Then Continue For
             Dim pvm As String = m.Groups(1).Value
             If pvm.EndsWith(".") Then pvm = pvm & txtVuosi.Text
-            Dim summa As String = SisainenTrim(m.Groups(3).Value)
-            muu_lisaaRivi(pvm, m.Groups(2).Value, "", summa.TrimStart("+"c))
+            lisaaTapahtumarivi(pvm, m.Groups(2).Value, "", m.Groups(3).Value)
         Next
-    End Sub
-
-    ''' <summary>
-    ''' Adds a statement row: a leading minus in summa makes it a withdrawal.
-    ''' </summary>
-    Private Sub muu_lisaaRivi(ByVal pvm As String, ByVal selite1 As String, ByVal selite2 As String, ByVal summa As String)
-        If summa.StartsWith("-") Then
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1.Trim, selite2, "????", txtTili.Text, summa.Substring(1))
-        Else
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1.Trim, selite2, txtTili.Text, "????", summa)
-        End If
     End Sub
 
     ''' <summary>
@@ -66,7 +54,7 @@ Partial Public Class frmVerkkotiliote
             End If
             Dim summa As String = SisainenTrim(m.Groups(4).Value)
             If m.Groups(5).Value <> "" Then summa = "-" & summa
-            muu_lisaaRivi(m.Groups(1).Value, selite1, selite2, summa)
+            lisaaTapahtumarivi(m.Groups(1).Value, selite1, selite2, summa)
         Next
     End Sub
 
@@ -87,7 +75,7 @@ Partial Public Class frmVerkkotiliote
                 Dim sentit As Long = CLng(rivi.Substring(77, 10))
                 Dim summa As String = (sentit \ 100) & "," & (sentit Mod 100).ToString("00")
                 If rivi.Substring(87, 1) = "1" Then summa = "-" & summa
-                muu_lisaaRivi(pvm, nimi, viite, summa)
+                lisaaTapahtumarivi(pvm, nimi, viite, summa)
             End If
         Next
     End Sub

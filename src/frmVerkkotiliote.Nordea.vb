@@ -291,7 +291,7 @@ Partial Public Class frmVerkkotiliote
                 If viesti = "" Then viesti = teksti
             End If
             If viite <> "" Then viesti = viite
-            nordea_lisaaRivi(pvm, selite1, viesti, summa)
+            lisaaTapahtumarivi(pvm, selite1, viesti, summa)
         Next
     End Sub
 
@@ -338,7 +338,7 @@ Partial Public Class frmVerkkotiliote
                 selite2 = ""
             End If
             If kentta(viiteS) <> "" Then selite2 = ilmanEtunollia(SisainenTrim(kentta(viiteS)))
-            nordea_lisaaRivi(pvm, selite1, selite2, summa)
+            lisaaTapahtumarivi(pvm, selite1, selite2, summa)
         Next
     End Sub
 
@@ -402,7 +402,7 @@ Partial Public Class frmVerkkotiliote
             End If
             If selite2 = "" Then selite2 = t
         Next
-        nordea_lisaaRivi(pvm, selite1, selite2, summa)
+        lisaaTapahtumarivi(pvm, selite1, selite2, summa)
     End Sub
 
     ''' <summary>
@@ -500,17 +500,5 @@ Partial Public Class frmVerkkotiliote
         Next
         Return tulos.Trim
     End Function
-
-    ''' <summary>
-    ''' Adds one row: a negative amount is a withdrawal ("????" debit, bank account credit), any
-    ''' other a deposit; the amount goes in without its sign.
-    ''' </summary>
-    Private Sub nordea_lisaaRivi(ByVal pvm As String, ByVal selite1 As String, ByVal selite2 As String, ByVal summa As String)
-        If summa.StartsWith("-") Then
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, "????", txtTili.Text, summa.Substring(1))
-        Else
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, txtTili.Text, "????", summa)
-        End If
-    End Sub
 
 End Class

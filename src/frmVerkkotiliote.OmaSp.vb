@@ -51,14 +51,7 @@ Partial Public Class frmVerkkotiliote
                 pvm = Val(ddkk.Substring(0, 2)) & "." & Val(ddkk.Substring(2, 2)) & "." & txtVuosi.Text
             End If
 
-            Dim debet As String = txtTili.Text
-            Dim kredit As String = "????"
-            If summa.EndsWith("-") Then
-                debet = "????"
-                kredit = txtTili.Text
-            End If
-            summa = Summana(summa.Substring(0, summa.Length - 1))
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, debet, kredit, summa)
+            lisaaTapahtumarivi(pvm, selite1, selite2, summa)
         Next
     End Sub
 
@@ -99,13 +92,7 @@ Partial Public Class frmVerkkotiliote
             Loop
             If viite = "" Then viite = viesti
 
-            Dim debet As String = txtTili.Text
-            Dim kredit As String = "????"
-            If osuma.Groups(1).Value = "-" Then
-                debet = "????"
-                kredit = txtTili.Text
-            End If
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, viite, debet, kredit, SisainenTrim(osuma.Groups(2).Value))
+            lisaaTapahtumarivi(pvm, selite1, viite, osuma.Groups(1).Value & osuma.Groups(2).Value)
         Loop
     End Sub
 

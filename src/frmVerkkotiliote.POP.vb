@@ -47,14 +47,7 @@ Partial Public Class frmVerkkotiliote
             Loop
             If summa = "" Then Exit Do
 
-            Dim debet As String = txtTili.Text
-            Dim kredit As String = "????"
-            If summa.EndsWith("-") Then
-                debet = "????"
-                kredit = txtTili.Text
-            End If
-            summa = Summana(summa.Substring(0, summa.Length - 1))
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, debet, kredit, summa)
+            lisaaTapahtumarivi(pvm, selite1, selite2, summa)
         Loop
     End Sub
 
@@ -76,13 +69,7 @@ Partial Public Class frmVerkkotiliote
             If onkoPaivamaaraMuotoa(rivit(i)) And (summa.StartsWith("+") Or summa.StartsWith("-")) And summa Like "*#,##" Then
                 Dim pvm As String = rivit(i).Trim
                 pvm = Val(fe_etsiSana(pvm, 1, ".")) & "." & Val(fe_etsiSana(pvm, 2, ".")) & "." & fe_etsiSana(pvm, 3, ".")
-                Dim debet As String = txtTili.Text
-                Dim kredit As String = "????"
-                If summa.StartsWith("-") Then
-                    debet = "????"
-                    kredit = txtTili.Text
-                End If
-                ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, rivit(i + tapa - 2).Trim, "", debet, kredit, Summana(summa.Substring(1)))
+                lisaaTapahtumarivi(pvm, rivit(i + tapa - 2), "", summa)
                 edellinen = ResultGrid.Rows.Count - 1
                 selite2 = ""
                 i += tapa
@@ -127,14 +114,7 @@ Partial Public Class frmVerkkotiliote
                     If vainNumerot(selite2) = SisainenTrim(selite2) Then selite2 = ilmanEtunollia(SisainenTrim(selite2))
                 End If
             End If
-            Dim debet As String = txtTili.Text
-            Dim kredit As String = "????"
-            If summa.StartsWith("-") Then
-                debet = "????"
-                kredit = txtTili.Text
-                summa = summa.Substring(1)
-            End If
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, kentat(1).Trim, selite2, debet, kredit, Summana(summa.Replace("+", "")))
+            lisaaTapahtumarivi(pvm, kentat(1), selite2, summa)
         Next
     End Sub
 

@@ -12,21 +12,6 @@ Partial Public Class frmVerkkotiliote
     End Function
 
     ''' <summary>
-    ''' Adds one row: a minus (leading or trailing) makes it a withdrawal. Signs, spaces and
-    ''' thousands dots are dropped from the amount.
-    ''' </summary>
-    Private Sub spankki_lisaaRivi(ByVal pvm As String, ByVal selite1 As String, ByVal selite2 As String, ByVal summa As String)
-        Dim debet As String = txtTili.Text
-        Dim kredit As String = "????"
-        If summa.Contains("-") Then
-            debet = "????"
-            kredit = txtTili.Text
-        End If
-        summa = fe_KorvaaMerkki(fe_KorvaaMerkki(SisainenTrim(summa), "-", ""), "+", "")
-        ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, debet, kredit, Summana(summa))
-    End Sub
-
-    ''' <summary>
     ''' Reads the detail lines below a transaction, from rivit(i) up to the next line that
     ''' begins with a date: a "Viite..." line gives the reference without leading zeros, which
     ''' wins over the first other line (the message). "Arkistointitunnus" lines are skipped.
@@ -75,7 +60,7 @@ Partial Public Class frmVerkkotiliote
             End If
             Dim selite2 As String = spankki_lisatiedot(rivit, i)
             If selite2 = "" Then selite2 = tapahtuma
-            spankki_lisaaRivi(spankki_pvm(pvm1), nimi, selite2, summa)
+            lisaaTapahtumarivi(spankki_pvm(pvm1), nimi, selite2, summa)
         Loop
     End Sub
 
@@ -108,7 +93,7 @@ Partial Public Class frmVerkkotiliote
                     selite2 = ilmanEtunollia(SisainenTrim(selite2.Substring(selite2.IndexOf(" ") + 1)))
                 End If
             End If
-            spankki_lisaaRivi(pvm, rivi.Substring(0, rivi.Length - summa.Length).Trim, selite2, summa)
+            lisaaTapahtumarivi(pvm, rivi.Substring(0, rivi.Length - summa.Length).Trim, selite2, summa)
         Next
     End Sub
 
@@ -146,7 +131,7 @@ Partial Public Class frmVerkkotiliote
             Dim osuma = summaKaava.Match(rivi)
             If Not (onkoPaivamaaraMuotoa(pvm) And osuma.Success) Then Continue Do
             Dim nimi As String = rivi.Substring(pvm.Length, osuma.Index - pvm.Length).Trim
-            spankki_lisaaRivi(spankki_pvm(pvm), nimi, spankki_lisatiedot(rivit, i), osuma.Groups(1).Value)
+            lisaaTapahtumarivi(spankki_pvm(pvm), nimi, spankki_lisatiedot(rivit, i), osuma.Groups(1).Value)
         Loop
     End Sub
 
@@ -167,7 +152,7 @@ Partial Public Class frmVerkkotiliote
             ElseIf pvm <> "" And summa Like "*#,##" And onsumma(summa) Then
                 ' Summarivi päättää tapahtuman: ensimmäinen tekstirivi nimeksi, toinen selitteeksi
                 tekstit.AddRange({"", ""})
-                spankki_lisaaRivi(pvm, tekstit(0), tekstit(1), summa)
+                lisaaTapahtumarivi(pvm, tekstit(0), tekstit(1), summa)
                 pvm = ""
             ElseIf pvm <> "" And rivi.Trim <> "" Then
                 tekstit.Add(rivi.Trim)
@@ -195,7 +180,7 @@ Partial Public Class frmVerkkotiliote
                 Dim lisa As String = rivit(i).Trim
                 i += 1
                 If lisa Like "*#,##[+-]" Then
-                    spankki_lisaaRivi(spankki_pvm(fe_etsiSana(rivi, 1, " ")), nimi, selite2, lisa)
+                    lisaaTapahtumarivi(spankki_pvm(fe_etsiSana(rivi, 1, " ")), nimi, selite2, lisa)
                     Exit Do
                 ElseIf lisa.StartsWith("Viite") Then
                     selite2 = ilmanEtunollia(SisainenTrim(lisa.Substring(lisa.IndexOf(" ") + 1)))
