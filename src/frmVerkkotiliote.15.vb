@@ -175,7 +175,8 @@ Partial Public Class frmVerkkotiliote
         asetukset.DtdProcessing = System.Xml.DtdProcessing.Ignore
         asetukset.XmlResolver = Nothing
         asetukset.IgnoreWhitespace = True
-        Using lukija As System.Xml.XmlReader = System.Xml.XmlReader.Create(polku, asetukset)
+        ' XmlReader.Create(String) takes the name as a URI, which Mono refuses for the program's folder ":\winyr\" on Linux.
+        Using lukija As System.Xml.XmlReader = System.Xml.XmlReader.Create(New System.IO.StringReader(System.IO.File.ReadAllText(polku)), asetukset)
             doc = System.Xml.Linq.XDocument.Load(lukija)
         End Using
 

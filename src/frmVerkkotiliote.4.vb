@@ -112,7 +112,10 @@ vastaus2:
                 End If
 
                 If uusinko Then
+                    ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
+                    grdViimeisimmatVastatilitiedostot.AllowUserToAddRows = False
                     dtViimeisimmatVastatilitiedostot.Rows.Add(New Object() {kaikkitiedostot.FileName})
+                    grdViimeisimmatVastatilitiedostot.AllowUserToAddRows = True
                     dsViimeisimmatVastatilitiedostot.WriteXml(gJuurenPolku + "viimvast.xml", XmlWriteMode.IgnoreSchema)
                     grdViimeisimmatVastatilitiedostot.AutoResizeColumns()
                 End If
@@ -383,8 +386,11 @@ vastaus2:
 
         If System.IO.File.Exists(filename) Then
             Try
+                ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
+                grdViimeisimmatVastatilitiedostot.AllowUserToAddRows = False
                 ' ReadXml(String) takes the name as a URI, which Mono refuses for the program's folder ":\winyr\" on Linux.
                 dsViimeisimmatVastatilitiedostot.ReadXml(New System.IO.StringReader(System.IO.File.ReadAllText(filename)))
+                grdViimeisimmatVastatilitiedostot.AllowUserToAddRows = True
                 grdViimeisimmatVastatilitiedostot.AutoResizeColumns()
 
             Catch ex As Exception

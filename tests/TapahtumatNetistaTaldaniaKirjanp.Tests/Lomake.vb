@@ -13,6 +13,8 @@ Module Lomake
         If mLomake Is Nothing Then
             Dim kansio As String = Path.Combine(Path.GetTempPath(), "tnt-testi-" & Process.GetCurrentProcess().Id) & Path.DirectorySeparatorChar
             Directory.CreateDirectory(kansio)
+            ' The recent rules-files list that Load reads: PainikkeetTest.Vastatilit opens testi.vas from it.
+            File.WriteAllText(kansio & "viimvast.xml", "<NewDataSet><dtViimeisimmatVastatilitiedostot><Tiedostonimi>" & kansio & "testi.vas</Tiedostonimi></dtViimeisimmatVastatilitiedostot></NewDataSet>")
             gJuurenPolku = kansio
             gSoftanPolku = kansio
             gDemoversio = True

@@ -35,7 +35,7 @@ Public Class PainikkeetTest
         Assert.Equal(1, f.grdVastatilit.Rows.Count)
         Assert.Equal("(avatun vastatilitiedoston nimi)", f.lblVastatilitiedosto.Text)
 
-        CType(f.grdViimeisimmatVastatilitiedostot.DataSource, DataView).Table.Rows.Add(tiedosto)
+        Assert.Equal(tiedosto, f.grdViimeisimmatVastatilitiedostot.Item(0, 0).Value)
         f.grdViimeisimmatVastatilitiedostot.CurrentCell = f.grdViimeisimmatVastatilitiedostot.Item(0, 0)
         f.cmdAvaaViimeisimmista.PerformClick()
         Assert.Equal(tiedosto, f.lblVastatilitiedosto.Text)
