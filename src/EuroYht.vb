@@ -297,10 +297,13 @@ L0:
                                 ElseIf TypeOf f.Controls.Item(kk) Is ComboBox Then
                                     Dim t1 As ComboBox
                                     t1 = f.Controls.Item(kk)
-                                    ' An index beyond the current items throws here without a
-                                    ' local Try; the outer Catch then stops reading, so later
-                                    ' lines are not applied.
-                                    t1.SelectedIndex = Val(mjono)
+                                    ' An out-of-range stored index clears the selection instead
+                                    ' of ending the read, as in the group boxes below.
+                                    Try
+                                        t1.SelectedIndex = Val(mjono)
+                                    Catch
+                                        t1.SelectedIndex = -1
+                                    End Try
                                 ElseIf TypeOf f.Controls.Item(kk) Is Label Then
                                     ' Labels named from "Label" keep their text; at top level only
                                     ' the two file-name labels are restored.
@@ -353,10 +356,12 @@ L0:
                                                 Else
                                                     tx = False
                                                 End If
-                                                ' An index beyond the list throws here and ends the
-                                                ' read through the outer Catch; the pass 2 version
-                                                ' catches it locally.
-                                                lb.SetSelected(i, tx)
+                                                ' An index beyond the list is skipped, as in pass 2.
+                                                Try
+                                                    lb.SetSelected(i, tx)
+                                                Catch
+
+                                                End Try
                                             End If
                                         End If
                                     End If

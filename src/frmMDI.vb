@@ -304,15 +304,15 @@ Alku:
     End Sub
 
     Private Sub LisääRiviEteenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LisääRiviEteenToolStripMenuItem.Click
-        ' This needs a current row; with no selected cell, CurrentRow is Nothing and the call
-        ' throws. Inserting at the current index pushes that row down.
-        frmVerkkotiliote.ResultGrid.Rows.Insert(frmVerkkotiliote.ResultGrid.CurrentRow.Index, 1) 'Ensimmäisenä aktivoitu rivi tyhjä rivi tilalle
+        ' This needs a current row; with no selected cell, CurrentRow is Nothing and nothing is
+        ' inserted. Inserting at the current index pushes that row down.
+        If frmVerkkotiliote.ResultGrid.CurrentRow IsNot Nothing Then frmVerkkotiliote.ResultGrid.Rows.Insert(frmVerkkotiliote.ResultGrid.CurrentRow.Index, 1) 'Ensimmäisenä aktivoitu rivi tyhjä rivi tilalle
     End Sub
 
     Private Sub LisääRiviTaakseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LisääRiviTaakseToolStripMenuItem.Click
         ' Inserting at Index + 1 puts the empty row right after the current one, which likewise
         ' must exist.
-        frmVerkkotiliote.ResultGrid.Rows.Insert(frmVerkkotiliote.ResultGrid.CurrentRow.Index + 1, 1) 'Toinen rivi jälkeen  aktiivisen rivin tyhjä rivi tilalle
+        If frmVerkkotiliote.ResultGrid.CurrentRow IsNot Nothing Then frmVerkkotiliote.ResultGrid.Rows.Insert(frmVerkkotiliote.ResultGrid.CurrentRow.Index + 1, 1) 'Toinen rivi jälkeen  aktiivisen rivin tyhjä rivi tilalle
     End Sub
 
     Private Sub LisääRiviLoppuunToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LisääRiviLoppuunToolStripMenuItem.Click
@@ -322,7 +322,7 @@ Alku:
 
     Private Sub PoistaRiviToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PoistaRiviToolStripMenuItem.Click
         ' Removes the row holding the current cell; like the inserts, this requires a current row.
-        frmVerkkotiliote.ResultGrid.Rows.Remove(frmVerkkotiliote.ResultGrid.CurrentRow)
+        If frmVerkkotiliote.ResultGrid.CurrentRow IsNot Nothing Then frmVerkkotiliote.ResultGrid.Rows.Remove(frmVerkkotiliote.ResultGrid.CurrentRow)
     End Sub
 
     Private Sub PuraMakroTulkintatulokseenToolStripMenuItem_Click(sender As Object, e As EventArgs)

@@ -95,6 +95,8 @@ vastaus2:
                 ' Clear first so rows from the previous file are not merged with the new one.
                 ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
                 grdVastatilit.AllowUserToAddRows = False
+                ' No file is named while the rules are cleared, so that a failed read leaves none to be saved over.
+                lblVastatilitiedosto.Text = "(avatun vastatilitiedoston nimi)"
                 dsVastatilit.Clear()
                 ' ReadXml(String) takes the name as a URI, which Mono refuses for the program's folder ":\winyr\" on Linux.
                 dsVastatilit.ReadXml(New System.IO.StringReader(System.IO.File.ReadAllText(kaikkitiedostot.FileName)))
@@ -121,6 +123,7 @@ vastaus2:
                 End If
 
             Catch ex As Exception
+                grdVastatilit.AllowUserToAddRows = True
                 MessageBox.Show(Err.Description)
             End Try
         End If

@@ -323,6 +323,8 @@ Partial Public Class frmVerkkotiliote
         Try
             ' Mono's DataGridView follows rows put into its bound view only while it has no new-row line.
             grdVastatilit.AllowUserToAddRows = False
+            ' No file is named while the rules are cleared, so that a failed read leaves none to be saved over.
+            lblVastatilitiedosto.Text = "(avatun vastatilitiedoston nimi)"
             dsVastatilit.Clear()
             ' ReadXml(String) takes the name as a URI, which Mono refuses for the program's folder ":\winyr\" on Linux.
             dsVastatilit.ReadXml(New System.IO.StringReader(System.IO.File.ReadAllText(tiedosto)))
@@ -330,6 +332,7 @@ Partial Public Class frmVerkkotiliote
             lblVastatilitiedosto.Text = tiedosto
             mTartteeTallentaaVastatilit = False
         Catch ex As Exception
+            grdVastatilit.AllowUserToAddRows = True
             MessageBox.Show(Err.Description)
         End Try
     End Sub

@@ -593,7 +593,6 @@ Module yhteiset
         Dim ret As String = ""
         Dim pituus As Integer = pituus2
 
-        pituus = Len(teksti)
         If pos <= Len(teksti) Then
             If Len(teksti) - pos < pituus Then pituus = Len(teksti) - pos + 1
             ret = teksti.Substring(pos - 1, pituus)
@@ -1169,7 +1168,7 @@ loppu:
         On Error GoTo loppu
         Dim apu As String
         apu = ""
-        apu = Space(pituus - Len(teksti))
+        If Len(teksti) <= pituus Then apu = Space(pituus - Len(teksti))
 
         oikTasattu = Trim(oikTasattu)
 
@@ -1199,7 +1198,7 @@ loppu:
 
 
         apuo = pituus - teksti.Length
-        apua = New String("0", apuo)
+        If teksti.Length <= pituus Then apua = New String("0", apuo)
 
         nollillaTaytetty = ""
 
@@ -1225,7 +1224,7 @@ loppu:
 
         On Error GoTo loppu
         Dim apu As String
-        apu = New String(" ", pituus - teksti.Length)
+        If teksti.Length <= pituus Then apu = New String(" ", pituus - teksti.Length)
 
         oikTasattuMerkitty = Trim(oikTasattuMerkitty)
 

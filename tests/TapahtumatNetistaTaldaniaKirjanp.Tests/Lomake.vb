@@ -32,4 +32,25 @@ Module Lomake
         gTulkinnanTyyppi = ""
         Return mLomake
     End Function
+
+    ''' <summary>
+    ''' Runs the action, closing any message box that it opens (one waits forever under Xvfb);
+    ''' returns "message box " and the caption of the last one closed, or "".
+    ''' </summary>
+    Function Viestit(toiminto As Action) As String
+        Dim viesti As String = ""
+        Dim sulkija As New Timer With {.Interval = 200}
+        AddHandler sulkija.Tick, Sub()
+                                     For Each ikkuna As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                         If ikkuna.Modal AndAlso ikkuna IsNot mLomake Then
+                                             viesti = "message box " & ikkuna.Text
+                                             ikkuna.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        sulkija.Start()
+        toiminto()
+        sulkija.Stop()
+        Return viesti
+    End Function
 End Module

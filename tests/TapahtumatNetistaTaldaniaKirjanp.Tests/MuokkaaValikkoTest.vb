@@ -31,6 +31,13 @@ Public Class MuokkaaValikkoTest
         mdi.PoistaRiviToolStripMenuItem.PerformClick()
         Assert.Equal(Nothing, f.ResultGrid.Rows(0).Cells(5).Value)
         Assert.Equal(4, f.ResultGrid.Rows.Count)
+
+        ' With no current cell the menu leaves the rows as they are.
+        f.ResultGrid.CurrentCell = Nothing
+        mdi.LisääRiviEteenToolStripMenuItem.PerformClick()
+        mdi.LisääRiviTaakseToolStripMenuItem.PerformClick()
+        mdi.PoistaRiviToolStripMenuItem.PerformClick()
+        Assert.Equal(4, f.ResultGrid.Rows.Count)
     End Sub
 
 End Class

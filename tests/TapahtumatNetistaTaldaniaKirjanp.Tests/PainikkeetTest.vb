@@ -40,6 +40,14 @@ Public Class PainikkeetTest
         f.cmdAvaaViimeisimmista.PerformClick()
         Assert.Equal(tiedosto, f.lblVastatilitiedosto.Text)
         Assert.Equal("VUOKRA", f.grdVastatilit.Item(0, 1).Value)
+
+        ' A file that cannot be read leaves no file named, so the old one is not saved over.
+        File.WriteAllText(gJuurenPolku & "rikki.vas", "ei määrityksiä")
+        f.grdViimeisimmatVastatilitiedostot.Item(0, 0).Value = gJuurenPolku & "rikki.vas"
+        Assert.StartsWith("message box", Lomake.Viestit(Sub() f.cmdAvaaViimeisimmista.PerformClick()))
+        Assert.Equal("(avatun vastatilitiedoston nimi)", f.lblVastatilitiedosto.Text)
+        Assert.True(f.grdVastatilit.AllowUserToAddRows)
+        f.grdViimeisimmatVastatilitiedostot.Item(0, 0).Value = tiedosto
         f.cmdUusi.PerformClick()
     End Sub
 
@@ -182,6 +190,20 @@ Public Class PainikkeetTest
         Assert.Equal("00000000000000001245", rivit(2).Substring(43, 20))
         Assert.Equal("0000001250", rivit(2).Substring(77, 10))
         Assert.Equal("9000002" & "00000011250", rivit(3).Substring(0, 18))
+    End Sub
+
+    <Fact>
+    Public Sub ValinnatLuetaanVaikkaIndeksiOnListanUlkopuolella()
+        Dim f = Lomake.Avaa()
+        Dim haku As Integer = f.cboHaeVainKentasta.SelectedIndex
+        Dim tiedosto = gJuurenPolku & "vanha.oma"
+        ' Lue valinnat reads the file that its dialog gives, as Load reads verkkote.oma.
+        File.WriteAllText(tiedosto, "cboHaeVainKentasta = 99" & vbCrLf & "txtTosno = 77" & vbCrLf)
+        se_LueFormi(tiedosto, f, 1)
+        Assert.Equal(-1, f.cboHaeVainKentasta.SelectedIndex)
+        Assert.Equal("77", f.txtTosno.Text)
+        f.txtTosno.Text = ""
+        f.cboHaeVainKentasta.SelectedIndex = haku
     End Sub
 
 End Class

@@ -33,21 +33,8 @@ Public Class TulkintaTaulukko
         f.cboVerkkopankkimuoto.SelectedItem = kentat(1)
         f.cboKopiointitapa.SelectedItem = kentat(2)
         Assert.Equal(String.Join(" | ", kentat.Take(3)), f.cboPankki.Text & " | " & f.cboVerkkopankkimuoto.Text & " | " & f.cboKopiointitapa.Text)
-        ' A parse that throws ends in cmdTulkitse's message box: close it and fail with its text.
-        Dim viesti As String = ""
-        Dim sulkija As New Timer With {.Interval = 200}
-        AddHandler sulkija.Tick, Sub()
-                                     For Each ikkuna As Form In Application.OpenForms.Cast(Of Form).ToArray
-                                         If ikkuna.Modal AndAlso ikkuna IsNot f Then
-                                             viesti = "message box " & ikkuna.Text
-                                             ikkuna.Close()
-                                         End If
-                                     Next
-                                 End Sub
-        sulkija.Start()
-        f.cmdTulkitse.PerformClick()
-        sulkija.Stop()
-        Assert.Equal("", viesti)
+        ' A parse that throws ends in cmdTulkitse's message box: it is closed and the case fails.
+        Assert.Equal("", Lomake.Viestit(Sub() f.cmdTulkitse.PerformClick()))
 
         Dim saadut As New List(Of String)
         For Each r As DataGridViewRow In f.ResultGrid.Rows
