@@ -1253,10 +1253,8 @@ Partial Public Class frmVerkkotiliote
             End Try
 
 
-            ' The defaults replace "????" right after the first, exact-match pass. Once a default
-            ' is filled in, the later passes (contains on Selite1, contains on Selite2, and the
-            ' amount match) find no "????" left on that side and change nothing. A blank default
-            ' field keeps "????", which lets those later passes run.
+            ' The defaults replace the "????" that no pass filled, at the end of the last, amount
+            ' pass. A blank default field keeps "????".
             Dim OltevaDebet As String
             OltevaDebet = "????"
             If Trim(txtOletusdebet.Text) <> "" Then OltevaDebet = txtOletusdebet.Text
@@ -1320,14 +1318,6 @@ Partial Public Class frmVerkkotiliote
                     End If
                 End If
 
-
-
-                If ResultGrid.Item(7, i).Value = "????" Then
-                    ResultGrid.Item(7, i).Value = OltevaDebet
-                End If
-                If ResultGrid.Item(8, i).Value = "????" Then
-                    ResultGrid.Item(8, i).Value = OltevaKredit
-                End If
             Next
 
 
@@ -1471,6 +1461,12 @@ Partial Public Class frmVerkkotiliote
                             End If
                         Next
                     End If
+                End If
+                If ResultGrid.Item(7, i).Value = "????" Then
+                    ResultGrid.Item(7, i).Value = OltevaDebet
+                End If
+                If ResultGrid.Item(8, i).Value = "????" Then
+                    ResultGrid.Item(8, i).Value = OltevaKredit
                 End If
             Next
             ' tunnus, pk and vu hold day, month and year. They are declared outside the loop. A

@@ -49,6 +49,12 @@ Public Class TulkitseTest
         Assert.Equal({"100|02.03.2026|123|Asiakas Oy|1910|1701|1150,00",
                       "101|06.03.2026|124|Maksaja|1910|3000|20,00"}, Tulkitse(f))
 
+        ' A default debit fills only what no rule fills.
+        f.optKaikkiTapahtumat.Checked = True
+        f.txtOletusdebet.Text = "4000"
+        Assert.Equal("101|03.03.2026||Vuokra Huhtikuu|7100|1910|500,00", Tulkitse(f)(1))
+        f.txtOletusdebet.Text = ""
+
         f.optKaikkiTapahtumat.Checked = True
         f.optPKVVVV.Checked = True
         f.optLsnoAina.Checked = True
