@@ -58,7 +58,7 @@ Partial Public Class frmVerkkotiliote
                     ' Val gives 0 for "0" and for non-digits alike, hence the separate "0" test. A
                     ' non-digit here means this dot is not the amount's decimal point, so the
                     ' search is repeated on the text before it.
-                    kohtaOsuu = fe_cposr(osa.Substring(0, kohtaOsuu), ".")
+                    kohtaOsuu = fe_cposr(osa.Substring(0, kohtaOsuu), ".") - 1
                 End If
             End If
             If kohtaOsuu > 0 Then
@@ -90,7 +90,7 @@ Partial Public Class frmVerkkotiliote
                 End If
             Next
             hylatty = hylatty.Trim
-            If hylatty.Substring(0, 2) = ", " Then
+            If hylatty.StartsWith(", ") Then
                 hylatty = hylatty.Substring(2)
             End If
             hylatty = hylatty.Trim
@@ -148,8 +148,9 @@ Partial Public Class frmVerkkotiliote
                 End If
             End If
 
-            ' The description is taken from the second line after the transaction line.
-            selisteSeur = alkuera(i + 2)
+            ' The description is taken from the second line after the transaction line, and is
+            ' left empty when the text ends before it.
+            If i + 2 <= UBound(alkuera) Then selisteSeur = alkuera(i + 2) Else selisteSeur = ""
             hylatty = SisainenTrim(hylatty)
             With ResultGrid
                 'viennin tiedot
@@ -195,9 +196,10 @@ Partial Public Class frmVerkkotiliote
         For Each tapahtuma As XElement In tapahtumat
             vi = CInt(Val(tapahtuma.Descendants(XName.Get("NtryDtls", numeroVertaaja)).Descendants(XName.Get("Btch", numeroVertaaja)).Descendants(XName.Get("NbOfTxs", numeroVertaaja)).Value))
             Dim osat As IEnumerable(Of XElement) = tapahtuma.Descendants(XName.Get("NtryDtls", numeroVertaaja)).Descendants(XName.Get("TxDtls", numeroVertaaja)).Select(Function(osanen) osanen)
-            If osat.Count = 0 Then
-                ' This switch to the empty namespace is never undone, so every later entry is also
-                ' read without a namespace.
+            ' The switch to the empty namespace is made only when the entry has unqualified
+            ' details; an entry without details keeps the file's namespace. The switch is never
+            ' undone, so every later entry is also read without a namespace.
+            If osat.Count = 0 AndAlso tapahtuma.Descendants(XName.Get("NtryDtls", "")).Descendants(XName.Get("TxDtls", "")).Any() Then
                 numeroVertaaja = ""
                 osat = tapahtuma.Descendants(XName.Get("NtryDtls", numeroVertaaja)).Descendants(XName.Get("TxDtls", numeroVertaaja)).Select(Function(osanen) osanen)
             End If

@@ -158,8 +158,9 @@ Partial Public Class frmVerkkotiliote
             ' Summana.
             summa = fe_KorvaaMerkki(summa, ".", "")
             summa = Summana(summa)
-            ' The line two below the dated line fills the reference column, without leading zeros.
-            arvopv = taulu(i + 2)
+            ' The line two below the dated line fills the reference column, without leading zeros,
+            ' and the column stays empty when the text ends before that line.
+            If i + 2 <= UBound(taulu) Then arvopv = taulu(i + 2) Else arvopv = ""
             arvopv = ilmanEtunollia(arvopv)
             Me.ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, apaiv, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, kuvaus1, arvopv, tilinro, vastatili, summa})
         Next
@@ -233,8 +234,8 @@ Partial Public Class frmVerkkotiliote
             If Len(rivi) > 10 Then
                 If rivi.Substring(5, 1) = " " Then
                     ' The fixed year only validates the dd.mm prefix; the row date uses
-                    ' kausivuosi.
-                    If fe_isdate(rivi.Substring(0, 6) & ".2025") Then
+                    ' kausivuosi. It is a leap year, so that 29.02 passes.
+                    If fe_isdate(rivi.Substring(0, 5) & ".2024") Then
                         ' A transaction line must end in an amount with two decimals after a
                         ' comma.
                         If rivi.Substring(Len(rivi) - 3, 1) = "," Then
@@ -262,9 +263,10 @@ Partial Public Class frmVerkkotiliote
                 maksaja = cvalue.Substring(6)
 
                 ' The payer is two lines below the transaction line, and the account or reference
-                ' three below. The jj + 3 at the end skips them.
-                maksaja = taulu(jj + 2)
-                maksajaTilinumero = taulu(jj + 3)
+                ' three below. The jj + 3 at the end skips them. Where the text ends before them,
+                ' the payer stays the line's own text and the account is empty.
+                If jj + 2 <= UBound(taulu) Then maksaja = taulu(jj + 2)
+                If jj + 3 <= UBound(taulu) Then maksajaTilinumero = taulu(jj + 3) Else maksajaTilinumero = ""
                 If tapa = 2 Then
 
                     viiteNumero = ""
@@ -390,7 +392,7 @@ Partial Public Class frmVerkkotiliote
                 End If
                 kuvaus1 = kuvaus1.Trim
                 x = tulos(UBound(tulos))
-                arvopv = ilmanEtunollia(taula(virhe + 2))
+                If virhe + 2 <= UBound(taula) Then arvopv = ilmanEtunollia(taula(virhe + 2)) Else arvopv = ""
                 If x.Contains("-") Then
                     vastatili = txtTili.Text
                     tilinro = "????"
@@ -413,11 +415,13 @@ Partial Public Class frmVerkkotiliote
                 kuvaus1 = kuvaus1.Trim
                 x = tulos(UBound(tulos))
                 ' Rebuilt "JE" lines take their reference from the next line, and all others from
-                ' the line two below.
+                ' the line two below, or none when the text ends before it.
                 If tulos(0) = "JE" Then
                     arvopv = Trim(taula(virhe + 1))
-                Else
+                ElseIf virhe + 2 <= UBound(taula) Then
                     arvopv = ilmanEtunollia(taula(virhe + 2))
+                Else
+                    arvopv = ""
                 End If
                 If x.Contains("-") Then
                     vastatili = txtTili.Text
