@@ -121,9 +121,9 @@ Partial Public Class frmVerkkotiliote
 
                 Dim d As String = fe_etsiSana(rivi, 2, " ")
 
-                ' The row's second word is checked as a day and month, and the fixed year only
-                ' completes it for IsDate.
-                If IsDate(d + ".2022") Then
+                ' The row's second word is checked as a day and month, and the fixed leap year only
+                ' completes it for IsDate, so 29.02 passes too.
+                If IsDate(d + ".2024") Then
                 Else
                     tal = False
                 End If
@@ -168,7 +168,7 @@ Partial Public Class frmVerkkotiliote
                 End If
 
                 r = InStr(viite, " " & Str(pv_maara).Trim & " ")
-                euro = viite.Substring(r + 2)
+                euro = viite.Substring(r + Len(Str(pv_maara).Trim) + 1)
                 ta = viite.Substring(0, r)
                 If chkDebug.Checked = False Then viite = ""
 
@@ -252,7 +252,7 @@ Partial Public Class frmVerkkotiliote
                             ' With no sign in the row's own text, the counter-account is taken
                             ' from the next line, up to the nearer of its first "+" or "-".
                             ' Anything longer than five characters is dropped.
-                            If InStr(rivit(i + 1), "+") > 0 Or InStr(rivit(i + 1), "-") > 0 Then
+                            If i < UBound(rivit) AndAlso (InStr(rivit(i + 1), "+") > 0 Or InStr(rivit(i + 1), "-") > 0) Then
                                 ' onko seuraavalla rivillä vain osamaksut
 
                                 If InStr(rivit(i + 1), "+") > 0 Then
@@ -298,7 +298,7 @@ Partial Public Class frmVerkkotiliote
                     kohde = ""
                 End If
 
-                For j = i + 1 To i + 4
+                For j = i + 1 To Math.Min(i + 4, UBound(rivit))
                     ' tarkasta, onko seuraavaa taulukkoa varten
                     If InStr(rivit(j), " " & Str(pv_maara + 1).Trim & " ") > 0 Then Exit For
 
@@ -325,30 +325,31 @@ Partial Public Class frmVerkkotiliote
                     If InStr(rivit(j), " 720 ") > 0 Then
                         If ta.Trim = "" Then
                             Dim ka As Integer
-                            ka = InStr(rivit(j), " 710 ATM ") + 6
+                            ' Offset 4 lands on the first character after " 720 ".
+                            ka = InStr(rivit(j), " 720 ") + 4
                             ta = rivit(j).Substring(ka).Trim
                             Exit For
                         End If
                     End If
 
                     If InStr(rivit(j), " 720 ") <> 0 Then
-                        viite = rivit(j + 1)
+                        If j < UBound(rivit) Then viite = rivit(j + 1)
                         Exit For
                     End If
 
                     If InStr(rivit(j), " 710 ") <> 0 Then
-                        viite = rivit(j + 1)
+                        If j < UBound(rivit) Then viite = rivit(j + 1)
                         Exit For
                     End If
 
                     If InStr(rivit(j), " 730 ") <> 0 Then
                         If ta.Trim = "" Then ta = "Pankin perimä palkkio"
-                        viite = rivit(j + 1)
+                        If j < UBound(rivit) Then viite = rivit(j + 1)
                         Exit For
                     End If
 
                     If InStr(rivit(j), " 706 ") <> 0 Then
-                        viite = rivit(j + 1)
+                        If j < UBound(rivit) Then viite = rivit(j + 1)
                         Exit For
                     End If
                 Next
@@ -362,7 +363,7 @@ Partial Public Class frmVerkkotiliote
                     If fe_onkoviite(viite) Then viite = fe_etunollatpois(viite)
                 End If
 
-                If ta.Trim = "" Then
+                If ta.Trim = "" And i < UBound(rivit) Then
                     If InStr(rivit(i + 1), "702 TILISIIRTO") > 0 Then ta = "TILISIIRTO"
                     If InStr(rivit(i + 1), "705 VIITESIIRTO") > 0 Then ta = "VIITESIIRTO"
                 End If
@@ -408,7 +409,7 @@ Partial Public Class frmVerkkotiliote
                 End If
 
                 If InStr(lahdetili, "/") > 0 Then
-                    kohdetili = fe_etsiSana(lahdetili, 2, "/").trim
+                    lahdetili = fe_etsiSana(lahdetili, 2, "/").trim
                 End If
 
                 If LCase(ta).EndsWith(" /j") Or LCase(ta).EndsWith(" /k") Or LCase(ta).EndsWith(" /a") Then
