@@ -156,11 +156,11 @@ Partial Public Class frmVerkkotiliote
                             VSLN = VSLN.Substring(10).Trim
                         End If
 
-                        ' This loop has no bound of its own. Every transaction must be followed by
-                        ' an amount line: it starts with + or -, has a digit next and a comma
-                        ' third from the end, as in "-45,00". Without one, rit(a) runs past the
-                        ' array end and throws IndexOutOfRangeException.
-                        Do
+                        ' The amount line starts with + or -, has a digit next and a comma third
+                        ' from the end, as in "-45,00". The search stops at the last line; a
+                        ' transaction with no amount line gives no row.
+                        summa = ""
+                        Do While a < UBound(rit)
                             a = a + 1
                             If rit(a).StartsWith("-") Or rit(a).StartsWith("+") Then
 
@@ -189,7 +189,7 @@ Partial Public Class frmVerkkotiliote
 
                         Loop
 
-                        ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
+                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
 
                         ikS = ikS + 1
 
@@ -372,7 +372,8 @@ Partial Public Class frmVerkkotiliote
                             VSLN = VSLN.Substring(10).Trim
                         End If
 
-                        Do
+                        summa = ""
+                        Do While a < UBound(rit)
                             a = a + 1
                             If rit(a).StartsWith("-") Or rit(a).StartsWith("+") Then
                                 If Len(rit(a)) > 4 Then
@@ -421,7 +422,7 @@ Partial Public Class frmVerkkotiliote
 
                         Loop
 
-                        ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
+                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
 
                     End If
 
@@ -609,7 +610,8 @@ Partial Public Class frmVerkkotiliote
                             VSLN = VSLN.Substring(10).Trim
                         End If
 
-                        Do
+                        summa = ""
+                        Do While a < UBound(rit)
                             a = a + 1
                             If rit(a).StartsWith("-") Or rit(a).StartsWith("+") Then
                                 If Len(rit(a)) > 4 Then
@@ -656,8 +658,8 @@ Partial Public Class frmVerkkotiliote
                         ' Searches from the date line to ten lines below for a reference that
                         ' overrides VSLN. It takes the text after "VIITE = " (8 characters), or
                         ' the line after one with "FIHH" at characters 5 to 8. The search stops at
-                        ' the first amount line.
-                        For i As Long = ioi To ioi + 10
+                        ' the first amount line, which is line a, signed or numbered.
+                        For i As Long = ioi To Math.Min(ioi + 10, a)
                             If rit(i).StartsWith("VIITE =") Then
                                 VSLN = rit(i).Substring(8)
                                 Exit For
@@ -673,7 +675,7 @@ Partial Public Class frmVerkkotiliote
                             End If
                         Next
 
-                        ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
+                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
 
                     End If
 

@@ -134,7 +134,10 @@ Partial Public Class frmVerkkotiliote
                         If KP.StartsWith("ARK.KOD = ") Then KP = KP.Substring(10).Trim
 
 
-                        Do
+                        ' The search stops at the last line; a transaction with no amount line gives
+                        ' no row.
+                        S = ""
+                        Do While i < UBound(aineisto)
                             i = i + 1
                             ' An amount line is signed, longer than four characters, has a comma
                             ' third from the end and a digit after the sign. For example, "-2,37"
@@ -183,7 +186,7 @@ Partial Public Class frmVerkkotiliote
                         Loop
                         'detail1 - tositelaji - kustannuspaikka - kohde - menoperuste - purkuselite - TA/KREV-selite - Debkoodi - Krekoodi - summa
 
-                        ResultGrid.Rows.Add(txtTosno.Text, vv, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, LP, KP, d, k, S)
+                        If S <> "" Then ResultGrid.Rows.Add(txtTosno.Text, vv, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, LP, KP, d, k, S)
                     End If 'If yhteiset.fe_isdate(vv) Then
                 End If 'If yhteiset.fe_isdate(vv & "." & Merkki) Then
             End If 'If vv <> "" Then
@@ -256,10 +259,10 @@ Partial Public Class frmVerkkotiliote
                         sm = lp.Substring(p).Trim
                         lp = lp.Substring(0, p).Trim
                         ta = ""
-                        If putk(i + 3) = "MAKSAJAN VIITE" Then ta = putk(i + 4)
+                        If i + 4 <= UBound(putk) AndAlso putk(i + 3) = "MAKSAJAN VIITE" Then ta = putk(i + 4)
                         ' A "VIITE = " line two rows down overrides a reference found three rows
                         ' down.
-                        If putk(i + 2).StartsWith("VIITE = ") Then ta = putk(i + 2).Substring(8).Trim
+                        If i + 2 <= UBound(putk) AndAlso putk(i + 2).StartsWith("VIITE = ") Then ta = putk(i + 2).Substring(8).Trim
                         If ta = "" Then
                             ' p is 1-based, so Substring(p + 3) starts after the four-character
                             ' marker and Substring(0, p - 1) ends before it. For example, "KAUPPA
@@ -346,9 +349,9 @@ Partial Public Class frmVerkkotiliote
                     sm = rivi.Substring(Len(Str(sa).Trim)).Trim
                 End If
                 ta = ""
-                ' Searches up to eight lines back. A line holding a " J ", " A ", " K " or " JE "
-                ' marker ends the search and gives the reference.
-                For p = i - 1 To i - 8 Step -1
+                ' Searches up to eight lines back, not past the first line. A line holding a " J ",
+                ' " A ", " K " or " JE " marker ends the search and gives the reference.
+                For p = i - 1 To Math.Max(i - 8, 0) Step -1
                     If InStr(putk(p), " J ") > 0 Then
                         rn = InStr(putk(p), " J ")
                         If Len(putk(p)) > rn + 8 Then
@@ -357,15 +360,21 @@ Partial Public Class frmVerkkotiliote
                         Exit For
                     ElseIf InStr(putk(p), " A ") > 0 Then
                         rn = InStr(putk(p), " A ")
-                        ta = putk(p).Substring(rn + 8).Trim
+                        If Len(putk(p)) > rn + 8 Then
+                            ta = putk(p).Substring(rn + 8).Trim
+                        End If
                         Exit For
                     ElseIf InStr(putk(p), " K ") > 0 Then
                         rn = InStr(putk(p), " K ")
-                        ta = putk(p).Substring(rn + 8).Trim
+                        If Len(putk(p)) > rn + 8 Then
+                            ta = putk(p).Substring(rn + 8).Trim
+                        End If
                         Exit For
                     ElseIf InStr(putk(p), " JE ") > 0 Then
                         rn = InStr(putk(p), " JE ")
-                        ta = putk(p).Substring(rn + 9).Trim 'Palkkamaksujen leikkaus
+                        If Len(putk(p)) > rn + 9 Then
+                            ta = putk(p).Substring(rn + 9).Trim 'Palkkamaksujen leikkaus
+                        End If
                         Exit For
                     ElseIf putk(p) = "MAKSAJAN VIITE" Then
                         'OK jatketaan etsimistä
