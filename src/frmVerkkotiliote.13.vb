@@ -43,7 +43,7 @@ Partial Public Class frmVerkkotiliote
 
         tr = False
 
-        For laskuri = 1 To UBound(asetus)
+        For laskuri = 0 To UBound(asetus)
             rivi = asetus(laskuri)
             ' The booking date carries over to every later transaction until the next KIRJAUSPÄIVÄ
             ' line. 13 is the length of "KIRJAUSPÄIVÄ ".
@@ -51,9 +51,9 @@ Partial Public Class frmVerkkotiliote
             tr = False
             summa = ""
             tapvm = ""
-            ' And binds tighter than Or. The test means (line is only the number And the line
-            ' above does not end in " J") Or (line starts with the number and a space).
-            If rivi = Str(tosnopv).Trim And Not asetus(laskuri - 1).EndsWith(" J") Or rivi.StartsWith(Str(tosnopv).Trim & " ") Then
+            ' AndAlso binds tighter than Or. The test means (line is only the number AndAlso the
+            ' line above, if any, does not end in " J") Or (line starts with the number and a space).
+            If rivi = Str(tosnopv).Trim AndAlso (laskuri = 0 OrElse Not asetus(laskuri - 1).EndsWith(" J")) Or rivi.StartsWith(Str(tosnopv).Trim & " ") Then
                 tr = True
             Else
                 ' Single-line form: the number stands between spaces on a line that also carries
@@ -115,9 +115,9 @@ Partial Public Class frmVerkkotiliote
 
                     ' haetaan saaja
                     tapvm = ""
-                    ' Walks back up to 16 lines. The first line with a J, A, K or JE marker gives
-                    ' the payee and ends the search.
-                    For tapposkn = laskuri - 1 To laskuri - 16 Step -1
+                    ' Walks back up to 16 lines, not past the first line. The first line with a J,
+                    ' A, K or JE marker gives the payee and ends the search.
+                    For tapposkn = laskuri - 1 To Math.Max(laskuri - 16, 0) Step -1
                         If InStr(asetus(tapposkn), " J ") > 0 Then
                             num = InStr(asetus(tapposkn), " J ")
                             If Len(asetus(tapposkn)) > num + 8 Then
@@ -311,9 +311,10 @@ Partial Public Class frmVerkkotiliote
                     selite = ""
                     summa = asetus(asrivi + 1)
                     tapvm = ""
-                    ' Walks back up to 10 lines. A five-character line equal to the booking date's
-                    ' "dd.mm" marks the date line, and the payee is the line after it.
-                    For tapposkn = asrivi - 1 To asrivi - 10 Step -1
+                    ' Walks back up to 10 lines, not past the first line. A five-character line equal
+                    ' to the booking date's "dd.mm" marks the date line, and the payee is the line
+                    ' after it.
+                    For tapposkn = asrivi - 1 To Math.Max(asrivi - 10, 0) Step -1
                         If Len(asetus(tapposkn)) = 5 Then
                             If asetus(tapposkn) = pvm.Substring(0, 5) Then
                                 tapvm = asetus(tapposkn + 1)
@@ -343,13 +344,13 @@ Partial Public Class frmVerkkotiliote
                     Next
 
                     ' Fallback: any five-character "dd.mm" line within 10 lines. The year is
-                    ' appended only so the line can be checked as a date.
+                    ' appended only so the line can be checked as a date; a leap year lets 29.02 pass.
                     If tapvm = "" Then
 
-                        For tapposkn = asrivi - 1 To asrivi - 10 Step -1
+                        For tapposkn = asrivi - 1 To Math.Max(asrivi - 10, 0) Step -1
                             If Len(asetus(tapposkn)) = 5 Then
                                 If asetus(tapposkn).Substring(2, 1) = "." Then
-                                    If yhteiset.fe_isdate(asetus(tapposkn) & ".2022") Then
+                                    If yhteiset.fe_isdate(asetus(tapposkn) & ".2024") Then
                                         tapvm = asetus(tapposkn + 1)
                                         Exit For
                                     End If
@@ -359,12 +360,13 @@ Partial Public Class frmVerkkotiliote
 
                     End If
 
-                    ' Wider fallback over 18 lines, without the length check.
+                    ' Wider fallback over 18 lines, with only lines of three or more characters
+                    ' checked for the ".".
                     If tapvm = "" Then
 
-                        For tapposkn = asrivi - 1 To asrivi - 18 Step -1
-                            If asetus(tapposkn).Substring(2, 1) = "." Then
-                                If yhteiset.fe_isdate(asetus(tapposkn) & ".2022") Then
+                        For tapposkn = asrivi - 1 To Math.Max(asrivi - 18, 0) Step -1
+                            If Len(asetus(tapposkn)) > 2 AndAlso asetus(tapposkn).Substring(2, 1) = "." Then
+                                If yhteiset.fe_isdate(asetus(tapposkn) & ".2024") Then
                                     tapvm = asetus(tapposkn + 1)
                                     Exit For
                                 End If
