@@ -16,7 +16,7 @@ Partial Public Class frmVerkkotiliote
         aineisto = Me.txtLahdeAineisto.Text.Split(Chr(13))
         li = 0
         Dim timeraika As Double
-        timeraika = EuroYht.fe_yleisVal(Format(Now(), "hhmmss"))
+        timeraika = Now().TimeOfDay.TotalSeconds
 
         ' onkoTurvaa is the number of lines in the current block, counted up to the next line with
         ' a "." in its first six characters. In this method the search starts at li+2, so it is at
@@ -42,9 +42,9 @@ Partial Public Class frmVerkkotiliote
                     test = aineisto(uc) + "      "
                     pvv = test.Substring(0, 3)
                     vrr = test.Substring(pvv.Length, 3)
-                    ' Gives up on the whole parse once the hhmmss value has grown by more than 3
-                    ' since the last added row.
-                    If EuroYht.fe_yleisVal(Format(Now(), "hhmmss")) - timeraika > 3 Then Exit Sub
+                    ' Gives up on the whole parse once more than 3 seconds have passed since the
+                    ' last added row.
+                    If Now().TimeOfDay.TotalSeconds - timeraika > 3 Then Exit Sub
 
                 Loop
                 onkoTurvaa = uc - li
@@ -204,12 +204,13 @@ velallinenHaettu:
                     pp = 0
                     ' Skips leading commas, signs, blanks, non-breaking spaces (Asc 160), tabs and
                     ' digits so the name starts at its first other character. If nothing else is
-                    ' left, the name is taken from the next line and Velallinen from line li+4.
-                    Do While nimi.Substring(pp, 1) = "," Or nimi.Substring(pp, 1) = "-" Or nimi.Substring(pp, 1) = "+" Or nimi.Substring(pp, 1) = " " Or Asc(nimi.Substring(pp, 1)) = 160 Or nimi.Substring(pp, 1) = vbTab Or nimi.Substring(pp, 1) = "0" Or Val(nimi.Substring(pp, 1)) > 0
+                    ' left, the name is taken from the next line and Velallinen from line li+4,
+                    ' when there is one. An empty name is left empty.
+                    Do While nimi <> "" AndAlso (nimi.Substring(pp, 1) = "," Or nimi.Substring(pp, 1) = "-" Or nimi.Substring(pp, 1) = "+" Or nimi.Substring(pp, 1) = " " Or Asc(nimi.Substring(pp, 1)) = 160 Or nimi.Substring(pp, 1) = vbTab Or nimi.Substring(pp, 1) = "0" Or Val(nimi.Substring(pp, 1)) > 0)
                         pp = pp + 1
                         If pp >= nimi.Length Then
                             nimi = aineisto(li + 1).Trim
-                            Velallinen = aineisto(li + 4).Trim
+                            If li + 4 <= UBound(aineisto) Then Velallinen = aineisto(li + 4).Trim
                             GoTo seuraava
                         End If
                     Loop
@@ -239,7 +240,7 @@ seuraava:
                     End If
 
                     ' Restarting the clock after each row makes that limit apply per transaction.
-                    timeraika = EuroYht.fe_yleisVal(Format(Now(), "hhmmss"))
+                    timeraika = Now().TimeOfDay.TotalSeconds
                 End If
 
             End If
@@ -335,7 +336,7 @@ seuraava:
                     li = li + 1
                     rs = aineisto(CLng(li)).Trim.Split(" ")
                     If rs(0).Length >= 6 Then
-                        testtikaa = rs(0).Substring(0, rs(0).Length - 4) & "20" & rs(0).Substring(rs(0).Length - 2, 2)
+                        testtikaa = rs(0).Substring(0, rs(0).Length - 2) & "20" & rs(0).Substring(rs(0).Length - 2, 2)
                     Else
                         testtikaa = "999.999.99999"
                     End If
@@ -428,7 +429,7 @@ tilioteOhitettu:
                             End If
 
 
-                        ElseIf aineisto(staikapaikka + 1).Substring(0, 6).Contains(".") Then
+                        ElseIf (aineisto(staikapaikka + 1) + "      ").Substring(0, 6).Contains(".") Then
                             If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 15"
 
                             If UBound(rs3) >= 2 Then
@@ -441,7 +442,7 @@ tilioteOhitettu:
                                     End If
                                 End If
                             End If
-                        ElseIf Val(aineisto(staikapaikka + 1).Substring(0, 1)) > 0 Then
+                        ElseIf Val((aineisto(staikapaikka + 1) + " ").Substring(0, 1)) > 0 Then
                             If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 16"
 
                             If UBound(rs3) >= 2 Then
@@ -457,8 +458,8 @@ tilioteOhitettu:
                         ElseIf aineisto(staikapaikka + 1).ToLower.StartsWith("fi") Then
                             If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 17"
 
-                            nimi = rs3(2)
-                            If EuroYht.fe_yleisVal(nimi) > 0 Then
+                            If UBound(rs3) >= 2 Then nimi = rs3(2)
+                            If EuroYht.fe_yleisVal(nimi) > 0 And UBound(rs3) >= 3 Then
                                 nimi = rs3(3)
 
                             End If
@@ -474,7 +475,7 @@ tilioteOhitettu:
                             ' then drops a trailing "*". For "ABC OY * FI5", InStr gives 10, so
                             ' the name becomes "ABC OY". Only the first "fi" is tested.
                             kirkk = InStr(nimi.ToLower, "fi")
-                            If kirkk > 1 Then
+                            If kirkk > 1 And kirkk + 1 < nimi.Length Then
                                 Dim kdfgh As String
                                 kdfgh = nimi.Substring(kirkk + 1, 1)
                                 If kdfgh = "0" Or Val(kdfgh) > 0 Then
@@ -559,13 +560,13 @@ velallinenHaettu:
 
                         pp = 0
                         ' This only tests nimi and never shortens it. If every character is a
-                        ' digit, sign, separator or blank, Velallinen comes from line li+4 and the
-                        ' "UTV" trim runs. Otherwise the jump to valmis adds the row with nimi as
-                        ' it is.
-                        Do While nimi.Substring(pp, 1) = "," Or nimi.Substring(pp, 1) = "-" Or nimi.Substring(pp, 1) = "+" Or nimi.Substring(pp, 1) = " " Or Asc(nimi.Substring(pp, 1)) = 160 Or nimi.Substring(pp, 1) = vbTab Or nimi.Substring(pp, 1) = "0" Or Val(nimi.Substring(pp, 1)) > 0
+                        ' digit, sign, separator or blank, Velallinen comes from line li+4, when
+                        ' there is one, and the "UTV" trim runs. Otherwise the jump to valmis adds
+                        ' the row with nimi as it is, also when nimi is empty.
+                        Do While nimi <> "" AndAlso (nimi.Substring(pp, 1) = "," Or nimi.Substring(pp, 1) = "-" Or nimi.Substring(pp, 1) = "+" Or nimi.Substring(pp, 1) = " " Or Asc(nimi.Substring(pp, 1)) = 160 Or nimi.Substring(pp, 1) = vbTab Or nimi.Substring(pp, 1) = "0" Or Val(nimi.Substring(pp, 1)) > 0)
                             pp = pp + 1
                             If pp >= nimi.Length Then
-                                Velallinen = aineisto(li + 4).Trim
+                                If li + 4 <= UBound(aineisto) Then Velallinen = aineisto(li + 4).Trim
                                 GoTo seuraava
                             End If
                         Loop
