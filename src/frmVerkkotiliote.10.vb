@@ -25,7 +25,7 @@ Partial Public Class frmVerkkotiliote
         ' Kohdista pankin tiliotteelta pysyvät tiedot
         aineistorivit = txtLahdeAineisto.Text.Split(vbLf)
         alku = 3
-        For n = alku To UBound(aineistorivit) - 1
+        For n = alku To UBound(aineistorivit)
             ' Jos alkaa euromerkillä, niin ei ole maksunsaaja/maksaja, vaan jatkoa selitteeseen
             If aineistorivit(n).StartsWith("€") Then
                 If Len(aineistorivit(n)) > 5 Then
@@ -125,10 +125,10 @@ Partial Public Class frmVerkkotiliote
             s = ""
             If poimintarivi Then
                 ' Seuraava rivi voi sisältää muistiinpanon jatkoksi tai se on seuraavan rivin jatkoa
-                If Len(aineistorivit(n + 1)) > 6 Then
+                If n < UBound(aineistorivit) AndAlso Len(aineistorivit(n + 1)) > 6 Then
                     If aineistorivit(n + 1).Substring(0, 5) = "Fee: " Then
                         s = aineistorivit(n + 1)
-                        aineistorivi = aineistorivi + " " + aineistorivit(n + 2)
+                        If n + 2 <= UBound(aineistorivit) Then aineistorivi = aineistorivi + " " + aineistorivit(n + 2)
                     End If
                 End If
 
@@ -270,7 +270,7 @@ Partial Public Class frmVerkkotiliote
 
                 maara = fe_etsiSana(Aineistorivi, 1, " ").trim
 
-                Do
+                Do While n > 0
                     n = n - 1
                     Aineistorivi = aineistorivit(n).Trim
 
@@ -390,7 +390,7 @@ Partial Public Class frmVerkkotiliote
                     If as2.Substring(0, 5) = pvm.Substring(0, 5) Then
 
                         If Len(as2) > 5 Then
-                            as3 = as2.Substring(5, Len(as2) - 1 - 5).Trim
+                            as3 = as2.Substring(5, Len(as2) - 5).Trim
                         Else
                             ' laskujen tilulta maksuun siirto # 88
                             as3 = aineisto(n + 1)

@@ -114,7 +114,7 @@ Partial Public Class frmVerkkotiliote
 
                                 ' Drops a one-character suffix after a slash, so "TILISIIRTO /X"
                                 ' becomes "TILISIIRTO".
-                                If kirjausselite.Substring(kirjausselite.Length - 2, 1) = "/" Then
+                                If kirjausselite.Length > 1 AndAlso kirjausselite.Substring(kirjausselite.Length - 2, 1) = "/" Then
                                     kirjausselite = kirjausselite.Substring(0, kirjausselite.Length - 2).Trim
                                 End If
                             End If
@@ -309,7 +309,7 @@ Partial Public Class frmVerkkotiliote
             Next i
         End If
 
-        If UBound(tt) > 2 Then
+        If tt IsNot Nothing AndAlso UBound(tt) > 2 Then
             alkua = True : i3 = 0
             For i = 0 To UBound(tt)
                 ' With tapa 2, a line starting with ";" stops copying. A line starting "SALDO ",
@@ -339,7 +339,7 @@ Partial Public Class frmVerkkotiliote
         ' From here the block loop matches tulk_op_yr_tiliote_pdf_tyyppi5 but works on tpl, and
         ' most labels are matched without their colons.
         i = 0
-        Do While i < UBound(tpl)
+        Do While tpl IsNot Nothing AndAlso i < UBound(tpl)
 
             Dim i2 As Int32 = i + 2
             Dim riveja As Int32
@@ -410,7 +410,7 @@ Partial Public Class frmVerkkotiliote
                                 Next i20
                                 kirjausselite = kirjausselite.Trim
 
-                                If kirjausselite.Substring(kirjausselite.Length - 2, 1) = "/" Then
+                                If kirjausselite.Length > 1 AndAlso kirjausselite.Substring(kirjausselite.Length - 2, 1) = "/" Then
                                     kirjausselite = kirjausselite.Substring(0, kirjausselite.Length - 2).Trim
                                 End If
                             End If
@@ -520,7 +520,7 @@ Partial Public Class frmVerkkotiliote
                                         i20 = i20 + 1
 
                                         If i20 < UBound(tpl) Then
-                                            Do Until tpl(i20).StartsWith("Viesti") Or tpl(i20).StartsWith("RAHAMÄÄRÄ:") Or i20 >= i + riveja - 1
+                                            Do Until tpl(i20).StartsWith("Viesti") Or tpl(i20).StartsWith("RAHAMÄÄRÄ") Or i20 >= i + riveja - 1
                                                 i20 = i20 + 1
                                                 If i20 >= UBound(tpl) Then ohita = True : Exit Do
                                             Loop
