@@ -51,7 +51,7 @@ Partial Public Class frmVerkkotiliote
 
         For j As Integer = i To sarakkeita.Length - 2
             If sarakkeita(j).Trim = "SIIRTO" Then
-                If sarakkeita(j + 14).Trim.StartsWith("Aktia Pankki Oyj") Then
+                If j + 14 <= UBound(sarakkeita) AndAlso sarakkeita(j + 14).Trim.StartsWith("Aktia Pankki Oyj") Then
                     For k As Integer = j To sarakkeita.Length - 16
                         sarakkeita(k) = sarakkeita(k + 15)
                     Next
@@ -63,8 +63,8 @@ Partial Public Class frmVerkkotiliote
         Next
 
         ' Finds the first "SALDO " line whose second word is a date and takes its third word as
-        ' the opening balance; a trailing "-" makes it negative. The next loop starts at the line
-        ' where this one stopped.
+        ' the opening balance; a trailing "-" makes it negative. The next loop starts at that
+        ' line, or at the top when none is found.
         i = 0
         summa_tilielaisesta = ""
         Do While i < sarakkeita.Length - 2
@@ -85,6 +85,7 @@ Partial Public Class frmVerkkotiliote
 
             i = i + 1
         Loop
+        If summa_tilielaisesta = "" Then i = 0
 
         Do While i < sarakkeita.Length - 2
 
@@ -210,7 +211,7 @@ Partial Public Class frmVerkkotiliote
 
             summa = summa.Trim
 
-            If summa.Substring(0, 2) = ", " Then
+            If summa.StartsWith(", ") Then
                 summa = summa.Substring(2)
             End If
 
@@ -257,7 +258,7 @@ Partial Public Class frmVerkkotiliote
                 nimirivi2 = nimi2.Split("/")
                 nimi2 = nimirivi2(0).Trim
 
-                If UBound(nimirivi2) = 0 Then
+                If UBound(nimirivi2) = 0 And nimi2 <> "" Then
 
                     Dim suuntaviivaaa1 As Integer = nimi2.Length - 1
                     suurisumma1 = nimi2.Substring(suuntaviivaaa1, 1)
@@ -299,7 +300,7 @@ Partial Public Class frmVerkkotiliote
                         If fe_onkoviite(nimi) Then nimi = fe_etunollatpois(nimi)
                         uusiRivinkorkeus = 4
                     Else
-                        If Not fe_onkoviite(nimi) And fe_onkoviite(fe_KorvaaMerkki(sarakkeita(i + 4), vbCr, "")) Then
+                        If Not fe_onkoviite(nimi) AndAlso i + 4 <= UBound(sarakkeita) AndAlso fe_onkoviite(fe_KorvaaMerkki(sarakkeita(i + 4), vbCr, "")) Then
                             nimi = sarakkeita(i + 4).Trim
                             If fe_onkoviite(nimi) Then nimi = fe_etunollatpois(nimi)
                             uusiRivinkorkeus = 4
@@ -432,7 +433,7 @@ Partial Public Class frmVerkkotiliote
         i = 0
         Dim ps As Boolean = False
 
-        Dim LOO() As String
+        Dim LOO() As String = {}
 
         ' Marks everything from a "TILIOTE N:o" line through the bank footer line, including both,
         ' with a marker line. If the footer never appears, every later line is marked.
@@ -581,7 +582,7 @@ Partial Public Class frmVerkkotiliote
 
             summa = summa.Trim
 
-            If summa.Substring(0, 2) = ", " Then
+            If summa.StartsWith(", ") Then
                 summa = summa.Substring(2)
             End If
 
@@ -625,7 +626,7 @@ Partial Public Class frmVerkkotiliote
                 nimirivi2 = nimi2.Split("/")
                 nimi2 = nimirivi2(0).Trim
 
-                If UBound(nimirivi2) = 0 Then
+                If UBound(nimirivi2) = 0 And nimi2 <> "" Then
 
                     Dim suuntaviivaaa1 As Integer = nimi2.Length - 1
                     suurisumma1 = nimi2.Substring(suuntaviivaaa1, 1)
