@@ -81,9 +81,9 @@ Partial Public Class frmVerkkotiliote
             If maksaja.Length >= pp + 9 Then
                 maksaja = maksaja.Substring(pp + 9, 35).Trim
             End If
-            saaja = rr(ww + 2).Trim
+            saaja = rr(Math.Min(ww + 2, UBound(rr))).Trim
             ' The line two below is kept only when vainNumerot leaves it unchanged; otherwise the
-            ' next line is used.
+            ' next line is used, as it is for a row on the second-to-last line.
             If saaja <> vainNumerot(saaja) Then
                 saaja = rr(ww + 1).Trim
             End If
@@ -236,6 +236,7 @@ Partial Public Class frmVerkkotiliote
                     ' box.
                     alkuSaldoStr = alkuSaldoStr.Substring(0, Len(alkuSaldoStr) - 1)
                     txtAlkuSaldo.Text = alkuSaldoStr
+                    alkuSaldo = fe_yleisVal(alkuSaldoStr)
                 End If
             End If
 
@@ -296,7 +297,7 @@ Partial Public Class frmVerkkotiliote
                     ' the row instead, and msg becomes the line two below it.
                     If rr(op + 2) = "00000001" Then
                         For op = ii + 3 To ii + 8
-                            If IsDate(rr(op).Substring(0, 6) + "2024") Then
+                            If Len(rr(op)) > 5 AndAlso IsDate(rr(op).Substring(0, 6) + "2024") Then
                                 Selite = fe_etsiSana(rr(op), 2, "/").trim
                                 If Selite = "" Then
                                     Selite = msg
@@ -568,12 +569,12 @@ Partial Public Class frmVerkkotiliote
         For i = 0 To UBound(rr)
             If IsDate(fe_etsiSana(rr(i), 1, " ")) Then
                 If IsDate(fe_etsiSana(rr(i), 2, " ")) Then
-                    ' A dated row with no third word, or one not followed by another dated row, is
-                    ' joined with the lines after it. All but the last continuation are joined
-                    ' with a space and the last with " ¨ ", which is turned back into a space
-                    ' further down.
+                    ' A dated row with no third word, or one followed by a line that is not another
+                    ' dated row, is joined with the lines after it. All but the last continuation
+                    ' are joined with a space and the last with " ¨ ", which is turned back into a
+                    ' space further down.
                     If fe_etsiSana(rr(i), 3, " ") = "" Or
-                        Not (IsDate(fe_etsiSana(rr(i + 1), 1, " ")) And IsDate(fe_etsiSana(rr(i + 1), 2, " "))) Then
+                        (i < UBound(rr) AndAlso Not (IsDate(fe_etsiSana(rr(i + 1), 1, " ")) And IsDate(fe_etsiSana(rr(i + 1), 2, " ")))) Then
                         For i2 = i + 1 To UBound(rr) - 1
                             Dim os1 As String = rr(i)
                             Dim os2 As String = rr(i2)
@@ -749,15 +750,17 @@ Partial Public Class frmVerkkotiliote
         rr = txtLahdeAineisto.Text.Split(Chr(10))
         Dim i As Integer = 0
         ' This skips to the first row that starts with "1 " or ends with a sign, then steps back
-        ' six lines so the first transaction's date line is scanned too.
+        ' six lines, or to the first line, so the first transaction's date line is scanned too.
         Do While i < UBound(rr) - 2 And Not rr(i).StartsWith("1 ") And Not (rr(i).Trim.EndsWith("+") Or rr(i).Trim.EndsWith("-"))
             i = i + 1
         Loop
         If i > 6 Then
             i = i - 6
+        Else
+            i = 0
         End If
 
-        Do While i < UBound(rr) - 2
+        Do While i < UBound(rr) - 1
             ' Päivämäärä on rivin ensimmäinen tai toinen sana
 
             rw = rr(i) + Space(2)
@@ -767,12 +770,12 @@ Partial Public Class frmVerkkotiliote
             ' This advances to a line whose first word is a date with a second word after it, or
             ' whose second word is a date (or whose first word has 32 characters) with a third
             ' word after it.
-            Do While i < UBound(rr) - 2 And (s_(1).Trim = "" Or Not onkoPaivamaaraMuotoa(s_(0))) And (s_(2).Trim = "" Or (Not onkoPaivamaaraMuotoa(s_(1)) And Not s_(0).Length = 32))
+            Do While i < UBound(rr) - 1 And (s_(1).Trim = "" Or Not onkoPaivamaaraMuotoa(s_(0))) And (s_(2).Trim = "" Or (Not onkoPaivamaaraMuotoa(s_(1)) And Not s_(0).Length = 32))
                 i = i + 1
                 rw = rr(i) + Space(2)
                 s_ = rw.Split(" ")
             Loop
-            If i = UBound(rr) - 2 Then Exit Sub
+            If i = UBound(rr) - 1 Then Exit Sub
             If onkoPaivamaaraMuotoa(s_(0)) Then
                 pvm = s_(0)
                 msg = ""
@@ -795,7 +798,7 @@ Partial Public Class frmVerkkotiliote
             i = i + 1
             ' The amount row starts with the running number or ends with a sign. The line above it
             ' is the recipient, without any "viite:" or "viesti:" prefix.
-            Do While i < (UBound(rr) - 2) And Not rr(i).StartsWith(lskno + " ") And Not (rr(i).Trim.EndsWith("+") Or rr(i).Trim.EndsWith("-"))
+            Do While i < UBound(rr) And Not rr(i).StartsWith(lskno + " ") And Not (rr(i).Trim.EndsWith("+") Or rr(i).Trim.EndsWith("-"))
                 i = i + 1
             Loop
             saaja = rr(i - 1)

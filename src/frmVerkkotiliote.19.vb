@@ -76,8 +76,9 @@ Partial Public Class frmVerkkotiliote
             End If
 
             If debctrl Then
-                ' The date line that follows the "EUR statement" heading is not an entry.
-                If rivit(ind - 1) = "EUR statement" Then debctrl = False
+                ' The date line that follows the "EUR statement" heading is not an entry, nor is a
+                ' date line with no amount line after it.
+                If ind = UBound(rivit) OrElse (ind > 0 AndAlso rivit(ind - 1) = "EUR statement") Then debctrl = False
             End If
 
             If debctrl Then
@@ -111,7 +112,7 @@ Partial Public Class frmVerkkotiliote
                     End If
                 End If
 
-                selite = rivit(ind - 1)
+                If ind > 0 Then selite = rivit(ind - 1) Else selite = ""
 
                 ' Fixed prefixes are cut so only the merchant or reference remains.
                 If selite.StartsWith("Card transaction of EUR issued by ") Then selite = selite.Substring(Len("Card transaction of EUR issued by "))
@@ -244,7 +245,7 @@ Partial Public Class frmVerkkotiliote
             pvm = erotettu(3)
             summa = ""
             maara = fe_yleisVal(erotettu(6))
-            code2 = fe_etsiSana(rivit(ind + 1), 4, ";") ' Tilinro talteen seuraavalta riviltä
+            If ind < UBound(rivit) Then code2 = fe_etsiSana(rivit(ind + 1), 4, ";") Else code2 = "" ' Tilinro talteen seuraavalta riviltä
             code2 = Trim(fe_etsiSana(code2, 1, ":"))
 
             ' Sales mirror purchases: a negative amount puts the account in the first column and
@@ -305,7 +306,7 @@ Partial Public Class frmVerkkotiliote
             ' continues on the next line and is joined.
             If summa.EndsWith(" e") Then
                 summa = ecom3summaapois2(summa)
-            Else
+            ElseIf ind < UBound(rivit) Then
                 summa = (summa & " " & rivit(ind + 1)).Trim ' toinen rivi mukaan tähän
             End If
 
@@ -314,8 +315,10 @@ Partial Public Class frmVerkkotiliote
 
             ' Moves the outer loop index forward through the lines of this entry until a line
             ' whose first word ends in ":". The text before that colon is the account and is kept
-            ' in pvm. Lines passed here are not read again by the For loop.
-            Do
+            ' in pvm. Lines passed here are not read again by the For loop. The walk ends at the last
+            ' line, and pvm stays empty when no such line follows.
+            pvm = ""
+            Do While ind < UBound(rivit)
 
                 ind += 1
                 If nd = "" Then
@@ -562,8 +565,8 @@ Partial Public Class frmVerkkotiliote
 
                 ' The account is the first word of the next line, or of the fourth line down when
                 ' that word is not four characters long.
-                pvm = fe_etsiSana(rivit(ind + 1), 1, " ")
-                If Len(pvm) <> 4 Then pvm = fe_etsiSana(rivit(ind + 4), 1, " ")
+                If ind < UBound(rivit) Then pvm = fe_etsiSana(rivit(ind + 1), 1, " ") Else pvm = ""
+                If Len(pvm) <> 4 And ind + 4 <= UBound(rivit) Then pvm = fe_etsiSana(rivit(ind + 4), 1, " ")
 
                 ' The amount is the second piece from the right when the line is split at "e". It
                 ' fills the last column and adds to the running total.
