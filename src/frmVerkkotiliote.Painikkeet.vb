@@ -166,16 +166,16 @@ Partial Public Class frmVerkkotiliote
             End If
         End If
 
-        Dim aste As String = SisainenTrim(ResultGrid.Item(9, i).Value)
+        Dim summa As String = SisainenTrim(ResultGrid.Item(9, i).Value)
         ' An amount shorter than three characters makes Substring throw. That
         ' lands in the outer Catch and marks the result "pulmailmoitus" rather
         ' than "epäsopiva".
-        If (aste.Substring(aste.Length - 3, 1) <> "," And aste.Substring(aste.Length - 3, 1) <> ".") Then
+        If (summa.Substring(summa.Length - 3, 1) <> "," And summa.Substring(summa.Length - 3, 1) <> ".") Then
             Return False
         Else
-            aste = aste.Replace(",", "")
-            aste = aste.Replace(".", "")
-            If vainNumerot(aste) <> aste Or fe_yleisVal(aste) = 0 Then
+            summa = summa.Replace(",", "")
+            summa = summa.Replace(".", "")
+            If vainNumerot(summa) <> summa Or fe_yleisVal(summa) = 0 Then
                 If SisainenTrim(ResultGrid.Item(9, i).Value) <> "0,00" Then
                     Return False
                 End If
@@ -189,77 +189,77 @@ Partial Public Class frmVerkkotiliote
     ''' closing balance in lblPanotYht, lblOtotYht and lblRivejaKpl, from the grid as it stands.
     ''' </summary>
     Private Sub LaskeYhteissummat()
-        ' otoKertymaPainovoima and OtoLkm sum the rows where the tracked account is the debit,
-        ' and they are shown as "Panot" (or "Debet"). panoKertymaPainovoima and PanoLkm sum
+        ' panoKertyma and PanoLkm sum the rows where the tracked account is the debit,
+        ' and they are shown as "Panot" (or "Debet"). otoKertyma and OtoLkm sum
         ' the credit side and are shown as "Otot" (or "Kredit"). The tracked account is
         ' txtOstovelkatili for "osto", txtMyyntisaamistili for "myynti", any account other
         ' than "****" for "dk", and txtTili otherwise. Split rows are included, because
         ' splitting has already run.
-        Dim otoKertymaPainovoima As Double = 0
-        Dim panoKertymaPainovoima As Double = 0
-        Dim OtoLkm As Long = 0
+        Dim panoKertyma As Double = 0
+        Dim otoKertyma As Double = 0
         Dim PanoLkm As Long = 0
+        Dim OtoLkm As Long = 0
         For i = 0 To ResultGrid.Rows.Count - 1
             ' gTulkinnanTyyppi was cleared at the start of the click. Unless the called
             ' routine set it, the totals use the txtTili case.
             Select Case gTulkinnanTyyppi
                 Case "osto"
                     If ResultGrid.Item(7, i).Value = txtOstovelkatili.Text Then
-                        otoKertymaPainovoima = otoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                        OtoLkm = OtoLkm + 1
+                        panoKertyma = panoKertyma + fe_yleisVal(ResultGrid.Item(9, i).Value)
+                        PanoLkm = PanoLkm + 1
                     End If
                     If ResultGrid.Item(8, i).Value = txtOstovelkatili.Text Then
-                        panoKertymaPainovoima = panoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                        PanoLkm = PanoLkm + 1
+                        otoKertyma = otoKertyma + fe_yleisVal(ResultGrid.Item(9, i).Value)
+                        OtoLkm = OtoLkm + 1
                     End If
                 Case "myynti"
                     If ResultGrid.Item(7, i).Value = txtMyyntisaamistili.Text Then
-                        otoKertymaPainovoima = otoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                        OtoLkm = OtoLkm + 1
+                        panoKertyma = panoKertyma + fe_yleisVal(ResultGrid.Item(9, i).Value)
+                        PanoLkm = PanoLkm + 1
                     End If
                     If ResultGrid.Item(8, i).Value = txtMyyntisaamistili.Text Then
-                        panoKertymaPainovoima = panoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                        PanoLkm = PanoLkm + 1
+                        otoKertyma = otoKertyma + fe_yleisVal(ResultGrid.Item(9, i).Value)
+                        OtoLkm = OtoLkm + 1
                     End If
                 Case "dk"
                     If ResultGrid.Item(7, i).Value <> "****" Then
-                        otoKertymaPainovoima = otoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                        OtoLkm = OtoLkm + 1
+                        panoKertyma = panoKertyma + fe_yleisVal(ResultGrid.Item(9, i).Value)
+                        PanoLkm = PanoLkm + 1
                     End If
                     If ResultGrid.Item(8, i).Value <> "****" Then
-                        panoKertymaPainovoima = panoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                        PanoLkm = PanoLkm + 1
+                        otoKertyma = otoKertyma + fe_yleisVal(ResultGrid.Item(9, i).Value)
+                        OtoLkm = OtoLkm + 1
                     End If
                 Case Else ' tili-pankki
                     If ResultGrid.Item(7, i).Value = txtTili.Text Then
-                        otoKertymaPainovoima = otoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                        OtoLkm = OtoLkm + 1
+                        panoKertyma = panoKertyma + fe_yleisVal(ResultGrid.Item(9, i).Value)
+                        PanoLkm = PanoLkm + 1
                     End If
                     If ResultGrid.Item(8, i).Value = txtTili.Text Then
-                        panoKertymaPainovoima = panoKertymaPainovoima + fe_yleisVal(ResultGrid.Item(9, i).Value)
-                        PanoLkm = PanoLkm + 1
+                        otoKertyma = otoKertyma + fe_yleisVal(ResultGrid.Item(9, i).Value)
+                        OtoLkm = OtoLkm + 1
                     End If
             End Select
         Next
         lblRivejaKpl.Text = "Rivejä: " & ResultGrid.Rows.Count & " kpl"
         ' When both sums are zero, which includes the case of no rows, the labels keep the
         ' blanks set earlier and the placeholder text is shown instead.
-        If otoKertymaPainovoima <> 0 Or panoKertymaPainovoima <> 0 Then
+        If panoKertyma <> 0 Or otoKertyma <> 0 Then
             If gTulkinnanTyyppi = "dk" Then
-                lblPanotYht.Text = "Debet " & OtoLkm & " kpl, yhteensä     " & otoKertymaPainovoima.ToString("### ### ##0.00")
-                lblOtotYht.Text = "Kredit " & PanoLkm & " kpl, yhteensä     " & panoKertymaPainovoima.ToString("### ### ##0.00")
+                lblPanotYht.Text = "Debet " & PanoLkm & " kpl, yhteensä     " & panoKertyma.ToString("### ### ##0.00")
+                lblOtotYht.Text = "Kredit " & OtoLkm & " kpl, yhteensä     " & otoKertyma.ToString("### ### ##0.00")
             Else
-                lblPanotYht.Text = "Panot " & OtoLkm & " kpl, yhteensä     " & otoKertymaPainovoima.ToString("### ### ##0.00")
-                lblOtotYht.Text = "Otot " & PanoLkm & " kpl, yhteensä     " & panoKertymaPainovoima.ToString("### ### ##0.00")
+                lblPanotYht.Text = "Panot " & PanoLkm & " kpl, yhteensä     " & panoKertyma.ToString("### ### ##0.00")
+                lblOtotYht.Text = "Otot " & OtoLkm & " kpl, yhteensä     " & otoKertyma.ToString("### ### ##0.00")
                 If gTulkinnanTyyppi = "myynti" Then
                     ' For "myynti", the net booked to the receivable account is debit minus
                     ' credit. For example, 500,00 debited and 120,00 credited shows 380,00.
-                    lblRivejaKpl.Text = "Tilille " & txtMyyntisaamistili.Text & " kirjattu " & (otoKertymaPainovoima - panoKertymaPainovoima).ToString("### ### ##0.00") & "             " & lblRivejaKpl.Text
+                    lblRivejaKpl.Text = "Tilille " & txtMyyntisaamistili.Text & " kirjattu " & (panoKertyma - otoKertyma).ToString("### ### ##0.00") & "             " & lblRivejaKpl.Text
                 Else
                     ' This line is shown only when txtAlkuSaldo is filled in. The closing
                     ' balance is opening balance plus debits minus credits, so 1 000,00 +
                     ' 300,00 − 200,00 gives 1 100,00.
-                    If txtAlkuSaldo.Text.Trim() <> "" Then lblRivejaKpl.Text = "Alkusaldo " & fe_yleisVal(txtAlkuSaldo.Text).ToString("### ### ##0.00") & ", Loppusaldo " & (fe_yleisVal(txtAlkuSaldo.Text) + otoKertymaPainovoima - panoKertymaPainovoima).ToString("### ### ##0.00") & "             " & lblRivejaKpl.Text
+                    If txtAlkuSaldo.Text.Trim() <> "" Then lblRivejaKpl.Text = "Alkusaldo " & fe_yleisVal(txtAlkuSaldo.Text).ToString("### ### ##0.00") & ", Loppusaldo " & (fe_yleisVal(txtAlkuSaldo.Text) + panoKertyma - otoKertyma).ToString("### ### ##0.00") & "             " & lblRivejaKpl.Text
                 End If
             End If
         Else 'Tulkinta ei ole käynnistynyt
@@ -268,13 +268,13 @@ Partial Public Class frmVerkkotiliote
             End If
         End If
         If gTulkinnanTyyppi = "dk" Then
-            If otoKertymaPainovoima = panoKertymaPainovoima Then
+            If panoKertyma = otoKertyma Then
             Else
                 ' With a debit total of 150,00 and a credit total of 100,00, the label shows a
                 ' difference of 50,00, a half of 25,00 and a double of 100,00. A single amount
                 ' booked on the wrong side makes the difference twice that amount, so the half
                 ' equals it.
-                lblRivejaKpl.Text = "DK-Ero " & Format(otoKertymaPainovoima - panoKertymaPainovoima, "### ### ##0.00") & ", josta puolet:  " & Format((otoKertymaPainovoima - panoKertymaPainovoima) / 2, "### ### ##0.00") & "  ja tuplat: " & Format((otoKertymaPainovoima - panoKertymaPainovoima) * 2, "### ### ##0.00") & "   " & lblRivejaKpl.Text
+                lblRivejaKpl.Text = "DK-Ero " & Format(panoKertyma - otoKertyma, "### ### ##0.00") & ", josta puolet:  " & Format((panoKertyma - otoKertyma) / 2, "### ### ##0.00") & "  ja tuplat: " & Format((panoKertyma - otoKertyma) * 2, "### ### ##0.00") & "   " & lblRivejaKpl.Text
             End If
         End If
 
