@@ -5,8 +5,8 @@ Partial Public Class frmVerkkotiliote
 
         '6.10.2020
 
-        Dim pv0 As String, li As Long, nimi As String, rnro As String, rs() As String
-        Dim Velallinen As String, tilino As String, vastatili As String
+        Dim pv0 As String, li As Long, nimi As String, summa As String, rs() As String
+        Dim viite As String, tilino As String, vastatili As String
         Dim rivi As String
         Dim rs2 As String()
         Dim rs3 As String()
@@ -18,16 +18,16 @@ Partial Public Class frmVerkkotiliote
         Dim timeraika As Double
         timeraika = Now().TimeOfDay.TotalSeconds
 
-        ' onkoTurvaa is the number of lines in the current block, counted up to the next line with
+        ' riveja is the number of lines in the current block, counted up to the next line with
         ' a "." in its first six characters. In this method the search starts at li+2, so it is at
         ' least 2 unless the end of the text is near.
         Do While li < UBound(aineisto)
 
             Dim uc As Integer
-            Dim onkoTurvaa As Integer
+            Dim riveja As Integer
             uc = li + 2
             If uc >= UBound(aineisto) Then
-                onkoTurvaa = UBound(aineisto) - li + 1
+                riveja = UBound(aineisto) - li + 1
             Else
                 Dim test As String
                 Dim pvv As String
@@ -47,11 +47,11 @@ Partial Public Class frmVerkkotiliote
                     If Now().TimeOfDay.TotalSeconds - timeraika > 3 Then Exit Sub
 
                 Loop
-                onkoTurvaa = uc - li
+                riveja = uc - li
 
 
                 ' When the scan stopped on the last line, that line also belongs to the block.
-                If uc = UBound(aineisto) Then onkoTurvaa = onkoTurvaa + 1
+                If uc = UBound(aineisto) Then riveja = riveja + 1
 
             End If
 
@@ -102,29 +102,29 @@ tilioteOhitettu:
 
                 ElseIf pv0.Substring(pv0.Length - 5, 1) = "." Then
 
-                    rnro = ""
+                    summa = ""
                     Dim l2 As Integer
                     l2 = 0
 
                     ' Joins the tokens after the date until one holds a comma, because a spaced
                     ' amount splits into several tokens. For example "-1" and "234,50" give
                     ' "-1234,50". l2 ends on the token that holds the comma.
-                    Do While Not rnro.Contains(",") And l2 < UBound(rs2)
+                    Do While Not summa.Contains(",") And l2 < UBound(rs2)
                         l2 = l2 + 1
-                        rnro = rnro + rs2(l2)
+                        summa = summa + rs2(l2)
                     Loop
 
-                    Velallinen = ""
+                    viite = ""
                     ' The token two places after the amount counts as the reference only if it is
                     ' all digits; leading zeros are then dropped. Otherwise, and only for a 5-line
                     ' block, the whole line li+3 is used.
                     If UBound(rs2) >= (l2 + 2) Then
                         If rs2(l2 + 2) = vainNumerot(rs2(l2 + 2)) Then
-                            Velallinen = ilmanEtunollia(vainNumerot(rs2(l2 + 2)))
+                            viite = ilmanEtunollia(vainNumerot(rs2(l2 + 2)))
                         End If
 
                     Else
-                        If onkoTurvaa = 5 Then Velallinen = aineisto(li + 3)
+                        If riveja = 5 Then viite = aineisto(li + 3)
                     End If
 
                     nimi = ""
@@ -143,7 +143,7 @@ tilioteOhitettu:
                     nimi = nimi.Trim
                     Dim pp As Integer, qq As Integer
                     If nimi = "" Then
-                        If onkoTurvaa = 2 Then
+                        If riveja = 2 Then
                             If UBound(rs2) >= 2 Then
                                 nimi = nimi + rs2(2) + " "
                                 nimi = nimi.Trim
@@ -154,34 +154,34 @@ tilioteOhitettu:
 
                     End If
 
-                    If Velallinen = "" Then
+                    If viite = "" Then
 
                         pp = li
-                        If pp > UBound(aineisto) Then GoTo velallinenHaettu
+                        If pp > UBound(aineisto) Then GoTo viiteHaettu
                         ' The reference is the lines after the "Viesti:" line up to the
                         ' next-to-last line of the block, cut to 30 characters. For example, a
                         ' 6-line block with "Viesti:" at li+2 yields lines li+3 and li+4.
-                        Do While pp < li + onkoTurvaa - 1 And Not aineisto(CLng(pp)).Contains("Viesti:")
+                        Do While pp < li + riveja - 1 And Not aineisto(CLng(pp)).Contains("Viesti:")
                             pp = pp + 1
-                            If pp > UBound(aineisto) Then GoTo velallinenHaettu
+                            If pp > UBound(aineisto) Then GoTo viiteHaettu
                         Loop
 
-                        If pp < li + onkoTurvaa - 1 Then
+                        If pp < li + riveja - 1 Then
 
-                            For qq = (pp - li + 1) To (onkoTurvaa - 2)
-                                Velallinen = Velallinen + aineisto(CLng(li + qq)) + " "
+                            For qq = (pp - li + 1) To (riveja - 2)
+                                viite = viite + aineisto(CLng(li + qq)) + " "
                             Next
-                            Velallinen = Velallinen.Trim
-                            If Velallinen.Length > 30 Then Velallinen = Velallinen.Substring(0, 30)
+                            viite = viite.Trim
+                            If viite.Length > 30 Then viite = viite.Substring(0, 30)
 
                         End If
 
                     End If
-velallinenHaettu:
+viiteHaettu:
                     ' The sign must be read before it is stripped below. A minus marks an outgoing
                     ' payment: the txtTili account goes to the tilino column and the other side is
                     ' left as "????" to be filled in by hand. Otherwise the two sides swap.
-                    If rnro.Contains("-") Then
+                    If summa.Contains("-") Then
                         tilino = Me.txtTili.Text
                         vastatili = "????"
 
@@ -193,24 +193,24 @@ velallinenHaettu:
 
                     ' The stored amount is unsigned, because the direction is already carried by
                     ' which column holds the account.
-                    rnro = yhteiset.fe_KorvaaMerkki(rnro, "-", "")
-                    rnro = yhteiset.fe_KorvaaMerkki(rnro, "+", "")
+                    summa = yhteiset.fe_KorvaaMerkki(summa, "-", "")
+                    summa = yhteiset.fe_KorvaaMerkki(summa, "+", "")
 
-                    rnro = yhteiset.Summana(rnro)
+                    summa = yhteiset.Summana(summa)
 
                     ' Removes non-breaking spaces, which PDF text uses as thousands separators.
-                    rnro = yhteiset.fe_KorvaaMerkki(rnro, Chr(160), "")
+                    summa = yhteiset.fe_KorvaaMerkki(summa, Chr(160), "")
 
                     pp = 0
                     ' Skips leading commas, signs, blanks, non-breaking spaces (Asc 160), tabs and
                     ' digits so the name starts at its first other character. If nothing else is
-                    ' left, the name is taken from the next line and Velallinen from line li+4,
+                    ' left, the name is taken from the next line and viite from line li+4,
                     ' when there is one. An empty name is left empty.
                     Do While nimi <> "" AndAlso (nimi.Substring(pp, 1) = "," Or nimi.Substring(pp, 1) = "-" Or nimi.Substring(pp, 1) = "+" Or nimi.Substring(pp, 1) = " " Or Asc(nimi.Substring(pp, 1)) = 160 Or nimi.Substring(pp, 1) = vbTab Or nimi.Substring(pp, 1) = "0" Or Val(nimi.Substring(pp, 1)) > 0)
                         pp = pp + 1
                         If pp >= nimi.Length Then
                             nimi = aineisto(li + 1).Trim
-                            If li + 4 <= UBound(aineisto) Then Velallinen = aineisto(li + 4).Trim
+                            If li + 4 <= UBound(aineisto) Then viite = aineisto(li + 4).Trim
                             GoTo seuraava
                         End If
                     Loop
@@ -231,11 +231,11 @@ seuraava:
 
 
                     ' Zero amounts add no row.
-                    If EuroYht.fe_yleisVal(rnro) = 0 Then
+                    If EuroYht.fe_yleisVal(summa) = 0 Then
 
                     Else
 
-                        ResultGrid.Rows.Add(Me.txtTosno.Text, pv0, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, nimi, Velallinen, vastatili, tilino, rnro)
+                        ResultGrid.Rows.Add(Me.txtTosno.Text, pv0, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, nimi, viite, vastatili, tilino, summa)
 
                     End If
 
@@ -252,8 +252,8 @@ seuraava:
 
     Sub tulk_op_yr_tiliote_pdf_tyyppiF()
 
-        Dim pv0 As String, li As Long, nimi As String, rnro As String, rs() As String
-        Dim Velallinen As String, tilino As String, vastatili As String
+        Dim pv0 As String, li As Long, nimi As String, summa As String, rs() As String
+        Dim viite As String, tilino As String, vastatili As String
         Dim rivi As String
         Dim rs2 As String()
         Dim rs3 As String()
@@ -273,7 +273,7 @@ seuraava:
         aineisto = uusiaineisto.Split(Chr(13))
 
         li = 0
-        Dim onkoTurvaa As Integer
+        Dim riveja As Integer
 
         Do While li < UBound(aineisto)
 
@@ -282,7 +282,7 @@ seuraava:
             ' Starts at li+1, so a block here may be a single line.
             uc = li + 1
             If uc >= UBound(aineisto) Then
-                onkoTurvaa = UBound(aineisto) - li + 1
+                riveja = UBound(aineisto) - li + 1
             Else
                 Dim test As String
                 Dim pvv As String
@@ -300,10 +300,10 @@ seuraava:
 
             rivi = aineisto(CLng(li)).Trim
 
-            Dim staikapaikka As Integer
+            Dim alkurivi As Integer
             ' Keeps the start line, because li moves past date and header lines before the name is
             ' read.
-            staikapaikka = li
+            alkurivi = li
 
             rs2 = rivi.Split(" ")
 
@@ -312,36 +312,36 @@ seuraava:
 
             If test3.Substring(0, 8).Contains(".") And rivi.Contains(",") And Not rivi.Trim.EndsWith("Saldo") Then
 
-                onkoTurvaa = uc - li
+                riveja = uc - li
 
-                If uc = UBound(aineisto) Then onkoTurvaa = onkoTurvaa + 1
+                If uc = UBound(aineisto) Then riveja = riveja + 1
 
                 Dim kokeillaankoTulkintaohjeita = False
                 If Not Me.mEtsitaanSopivaaTulkintaohjetta Then kokeillaankoTulkintaohjeita = False
 
-                If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 1"
+                If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 1"
 
                 rs = aineisto(CLng(li)).Trim.Split(" ")
 
-                Dim testtikaa As String
+                Dim pvm As String
                 If rs(0).Length >= 6 Then
                     ' Expands a two-digit year for the date check. "06.10.20" becomes
                     ' "06.10.2020".
-                    testtikaa = rs(0).Substring(0, rs(0).Length - 2) & "20" & rs(0).Substring(rs(0).Length - 2, 2)
+                    pvm = rs(0).Substring(0, rs(0).Length - 2) & "20" & rs(0).Substring(rs(0).Length - 2, 2)
                 Else
-                    testtikaa = "999.999.99999"
+                    pvm = "999.999.99999"
                 End If
 
-                Do While li < UBound(aineisto) And UBound(rs) > 0 And Not yhteiset.fe_isdate(testtikaa)
+                Do While li < UBound(aineisto) And UBound(rs) > 0 And Not yhteiset.fe_isdate(pvm)
                     li = li + 1
                     rs = aineisto(CLng(li)).Trim.Split(" ")
                     If rs(0).Length >= 6 Then
-                        testtikaa = rs(0).Substring(0, rs(0).Length - 2) & "20" & rs(0).Substring(rs(0).Length - 2, 2)
+                        pvm = rs(0).Substring(0, rs(0).Length - 2) & "20" & rs(0).Substring(rs(0).Length - 2, 2)
                     Else
-                        testtikaa = "999.999.99999"
+                        pvm = "999.999.99999"
                     End If
                 Loop
-                If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 2"
+                If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 2"
 
 
 
@@ -358,61 +358,61 @@ seuraava:
                     Loop
                     li = li + 1
                 End If
-                If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 3"
+                If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 3"
 
 tilioteOhitettu:
-                If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 4"
+                If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 4"
 
                 rs3 = aineisto(CLng(li)).Trim.Split(" ")
 
                 pv0 = rs2(0)
-                If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 5"
+                If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 5"
 
                 If pv0.Length < 6 Then
-                    If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 6"
+                    If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 6"
                     li = li - 1
-                    If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 7"
+                    If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 7"
 
 
                 Else
-                    If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 8"
+                    If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 8"
 
 
                     ' Expects dd.mm.yy, where "06.10.20" has its "." third from the end.
                     If pv0.Substring(pv0.Length - 3, 1) = "." Then
 
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 9"
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 9"
 
 
-                        rnro = ""
+                        summa = ""
                         Dim l2 As Integer
                         l2 = 0
 
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 10"
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 10"
 
-                        Do While Not rnro.Contains(",") And l2 < UBound(rs2)
+                        Do While Not summa.Contains(",") And l2 < UBound(rs2)
                             l2 = l2 + 1
-                            rnro = rnro + rs2(l2)
+                            summa = summa + rs2(l2)
                         Loop
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 11"
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 11"
 
-                        Velallinen = ""
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 12"
+                        viite = ""
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 12"
 
                         If UBound(rs2) >= (l2 + 2) Then
                             If rs2(l2 + 2) = vainNumerot(rs2(l2 + 2)) Then
-                                Velallinen = ilmanEtunollia(vainNumerot(rs2(l2 + 2)))
+                                viite = ilmanEtunollia(vainNumerot(rs2(l2 + 2)))
                             End If
                         Else
                             ' Blocks of 4 or 5 lines take the whole line li+3 as the reference.
-                            If onkoTurvaa = 4 Or onkoTurvaa = 5 Then Velallinen = aineisto(li + 3)
+                            If riveja = 4 Or riveja = 5 Then viite = aineisto(li + 3)
                         End If
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 13"
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 13"
 
                         nimi = ""
-                        If onkoTurvaa = 1 Then
+                        If riveja = 1 Then
 
-                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 14"
+                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 14"
 
 
                             ' The name is the third token, or the fourth when the third reads as a
@@ -429,8 +429,8 @@ tilioteOhitettu:
                             End If
 
 
-                        ElseIf (aineisto(staikapaikka + 1) + "      ").Substring(0, 6).Contains(".") Then
-                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 15"
+                        ElseIf (aineisto(alkurivi + 1) + "      ").Substring(0, 6).Contains(".") Then
+                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 15"
 
                             If UBound(rs3) >= 2 Then
                                 nimi = rs3(2)
@@ -442,8 +442,8 @@ tilioteOhitettu:
                                     End If
                                 End If
                             End If
-                        ElseIf Val((aineisto(staikapaikka + 1) + " ").Substring(0, 1)) > 0 Then
-                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 16"
+                        ElseIf Val((aineisto(alkurivi + 1) + " ").Substring(0, 1)) > 0 Then
+                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 16"
 
                             If UBound(rs3) >= 2 Then
                                 nimi = rs3(2)
@@ -455,8 +455,8 @@ tilioteOhitettu:
                                     End If
                                 End If
                             End If
-                        ElseIf aineisto(staikapaikka + 1).ToLower.StartsWith("fi") Then
-                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 17"
+                        ElseIf aineisto(alkurivi + 1).ToLower.StartsWith("fi") Then
+                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 17"
 
                             If UBound(rs3) >= 2 Then nimi = rs3(2)
                             If EuroYht.fe_yleisVal(nimi) > 0 And UBound(rs3) >= 3 Then
@@ -465,21 +465,21 @@ tilioteOhitettu:
                             End If
                             If nimi = "LUOTON" Then nimi = "LUOTON MAKSU"
                         Else
-                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 18"
+                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 18"
 
 
-                            nimi = aineisto(staikapaikka + 1)
+                            nimi = aineisto(alkurivi + 1)
 
-                            Dim kirkk As Integer
+                            Dim kohta As Integer
                             ' Cuts the name before the first "fi" that is followed by a digit,
                             ' then drops a trailing "*". For "ABC OY * FI5", InStr gives 10, so
                             ' the name becomes "ABC OY". Only the first "fi" is tested.
-                            kirkk = InStr(nimi.ToLower, "fi")
-                            If kirkk > 1 And kirkk + 1 < nimi.Length Then
-                                Dim kdfgh As String
-                                kdfgh = nimi.Substring(kirkk + 1, 1)
-                                If kdfgh = "0" Or Val(kdfgh) > 0 Then
-                                    nimi = nimi.Substring(0, kirkk - 1).Trim
+                            kohta = InStr(nimi.ToLower, "fi")
+                            If kohta > 1 And kohta + 1 < nimi.Length Then
+                                Dim merkki As String
+                                merkki = nimi.Substring(kohta + 1, 1)
+                                If merkki = "0" Or Val(merkki) > 0 Then
+                                    nimi = nimi.Substring(0, kohta - 1).Trim
                                     If nimi.EndsWith("*") Then
                                         If nimi.Length > 1 Then
                                             nimi = nimi.Substring(0, nimi.Length - 1).Trim
@@ -495,15 +495,15 @@ tilioteOhitettu:
                         End If
 
 
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 19"
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 19"
 
                         If nimi = "" Then
-                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 20"
+                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 20"
 
-                            If onkoTurvaa = 2 Or onkoTurvaa = 1 Then
+                            If riveja = 2 Or riveja = 1 Then
 
                                 If UBound(rs2) >= 2 Then
-                                    If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 21"
+                                    If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 21"
 
                                     nimi = nimi + rs2(2) + " "
                                     nimi = nimi.Trim
@@ -516,31 +516,31 @@ tilioteOhitettu:
 
 
                         Dim pp As Integer, qq As Integer
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 22"
-                        If Velallinen = "" Then
-                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 23"
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 22"
+                        If viite = "" Then
+                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 23"
 
                             pp = li
-                            If pp > UBound(aineisto) Then GoTo velallinenHaettu
-                            Do While pp < li + onkoTurvaa - 1 And Not aineisto(CLng(pp)).Contains("Viesti:")
+                            If pp > UBound(aineisto) Then GoTo viiteHaettu
+                            Do While pp < li + riveja - 1 And Not aineisto(CLng(pp)).Contains("Viesti:")
                                 pp = pp + 1
-                                If pp > UBound(aineisto) Then GoTo velallinenHaettu
+                                If pp > UBound(aineisto) Then GoTo viiteHaettu
                             Loop
 
-                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 24"
+                            If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 24"
 
-                            If pp < li + onkoTurvaa - 1 Then
-                                For qq = (pp - li + 1) To (onkoTurvaa - 2)
-                                    Velallinen = Velallinen + aineisto(CLng(li + qq)) + " "
+                            If pp < li + riveja - 1 Then
+                                For qq = (pp - li + 1) To (riveja - 2)
+                                    viite = viite + aineisto(CLng(li + qq)) + " "
                                 Next
-                                Velallinen = Velallinen.Trim
-                                If Velallinen.Length > 30 Then Velallinen = Velallinen.Substring(0, 30)
+                                viite = viite.Trim
+                                If viite.Length > 30 Then viite = viite.Substring(0, 30)
                             End If
                         End If
-velallinenHaettu:
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 25"
+viiteHaettu:
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 25"
 
-                        If rnro.Contains("-") Then
+                        If summa.Contains("-") Then
                             tilino = Me.txtTili.Text
                             vastatili = "????"
 
@@ -549,28 +549,28 @@ velallinenHaettu:
                             tilino = "????"
 
                         End If
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 26"
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 26"
 
-                        rnro = yhteiset.fe_KorvaaMerkki(rnro, "-", "")
-                        rnro = yhteiset.fe_KorvaaMerkki(rnro, "+", "")
+                        summa = yhteiset.fe_KorvaaMerkki(summa, "-", "")
+                        summa = yhteiset.fe_KorvaaMerkki(summa, "+", "")
 
-                        rnro = yhteiset.Summana(rnro)
+                        summa = yhteiset.Summana(summa)
 
-                        rnro = yhteiset.fe_KorvaaMerkki(rnro, Chr(160), "")
+                        summa = yhteiset.fe_KorvaaMerkki(summa, Chr(160), "")
 
                         pp = 0
                         ' This only tests nimi and never shortens it. If every character is a
-                        ' digit, sign, separator or blank, Velallinen comes from line li+4, when
+                        ' digit, sign, separator or blank, viite comes from line li+4, when
                         ' there is one, and the "UTV" trim runs. Otherwise the jump to valmis adds
                         ' the row with nimi as it is, also when nimi is empty.
                         Do While nimi <> "" AndAlso (nimi.Substring(pp, 1) = "," Or nimi.Substring(pp, 1) = "-" Or nimi.Substring(pp, 1) = "+" Or nimi.Substring(pp, 1) = " " Or Asc(nimi.Substring(pp, 1)) = 160 Or nimi.Substring(pp, 1) = vbTab Or nimi.Substring(pp, 1) = "0" Or Val(nimi.Substring(pp, 1)) > 0)
                             pp = pp + 1
                             If pp >= nimi.Length Then
-                                If li + 4 <= UBound(aineisto) Then Velallinen = aineisto(li + 4).Trim
+                                If li + 4 <= UBound(aineisto) Then viite = aineisto(li + 4).Trim
                                 GoTo seuraava
                             End If
                         Loop
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 27"
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 27"
 
                         GoTo valmis
 seuraava:
@@ -585,11 +585,11 @@ seuraava:
                             End If
                         End If
 
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 28"
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 28"
 
 valmis:
-                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & onkoTurvaa & " / " & "Paikka 29"
-                        ResultGrid.Rows.Add(Me.txtTosno.Text, pv0, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, nimi, Velallinen, vastatili, tilino, rnro)
+                        If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 29"
+                        ResultGrid.Rows.Add(Me.txtTosno.Text, pv0, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, nimi, viite, vastatili, tilino, summa)
 
                     End If
 
