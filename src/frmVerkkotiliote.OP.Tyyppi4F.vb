@@ -55,7 +55,7 @@ Partial Public Class frmVerkkotiliote
 
             End If
 
-            rivi = aineisto(CLng(li)).Trim
+            rivi = aineisto(li).Trim
             rs2 = rivi.Split(" ")
 
             Dim test3 As String
@@ -65,31 +65,31 @@ Partial Public Class frmVerkkotiliote
             ' (the decimal amount). Lines ending with "Saldo" are balance lines and are skipped.
             If test3.Substring(0, 8).Contains(".") And rivi.Contains(",") And Not rivi.Trim.EndsWith("Saldo") Then
 
-                rs = aineisto(CLng(li)).Trim.Split(" ")
+                rs = aineisto(li).Trim.Split(" ")
                 Do While li < UBound(aineisto) And UBound(rs) > 0 And Not yhteiset.fe_isdate(rs(0))
                     li = li + 1
-                    rs = aineisto(CLng(li)).Trim.Split(" ")
+                    rs = aineisto(li).Trim.Split(" ")
                 Loop
 
 
                 ' Skips a page header. A line that is exactly "tiliote" runs to just past "Saajan
                 ' pankin BIC"; any other line containing "tiliote" runs to just past "Päivä Määrä
                 ' Selite". Reaching the end jumps to the label with li at the last line.
-                If aineisto(CLng(li)).Trim.ToLower = "tiliote" Then
-                    Do While Not aineisto(CLng(li)).Contains("Saajan pankin BIC")
+                If aineisto(li).Trim.ToLower = "tiliote" Then
+                    Do While Not aineisto(li).Contains("Saajan pankin BIC")
                         li = li + 1
                         If li >= UBound(aineisto) Then GoTo tilioteOhitettu
                     Loop
                     li = li + 1
-                ElseIf aineisto(CLng(li)).ToLower.Contains("tiliote") Then
-                    Do While Not aineisto(CLng(li)).Contains("Päivä Määrä Selite")
+                ElseIf aineisto(li).ToLower.Contains("tiliote") Then
+                    Do While Not aineisto(li).Contains("Päivä Määrä Selite")
                         li = li + 1
                         If li >= UBound(aineisto) Then GoTo tilioteOhitettu
                     Loop
                     li = li + 1
                 End If
 tilioteOhitettu:
-                rs3 = aineisto(CLng(li)).Trim.Split(" ")
+                rs3 = aineisto(li).Trim.Split(" ")
 
                 ' The date comes from the original start line in rs2, not from the line li may
                 ' have moved to.
@@ -169,7 +169,7 @@ tilioteOhitettu:
                         If pp < li + riveja - 1 Then
 
                             For qq = (pp - li + 1) To (riveja - 2)
-                                viite = viite + aineisto(CLng(li + qq)) + " "
+                                viite = viite + aineisto(li + qq) + " "
                             Next
                             viite = viite.Trim
                             If viite.Length > 30 Then viite = viite.Substring(0, 30)
@@ -298,7 +298,7 @@ seuraava:
                 Loop
             End If
 
-            rivi = aineisto(CLng(li)).Trim
+            rivi = aineisto(li).Trim
 
             Dim alkurivi As Integer
             ' Keeps the start line, because li moves past date and header lines before the name is
@@ -321,7 +321,7 @@ seuraava:
 
                 If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 1"
 
-                rs = aineisto(CLng(li)).Trim.Split(" ")
+                rs = aineisto(li).Trim.Split(" ")
 
                 Dim pvm As String
                 If rs(0).Length >= 6 Then
@@ -334,7 +334,7 @@ seuraava:
 
                 Do While li < UBound(aineisto) And UBound(rs) > 0 And Not yhteiset.fe_isdate(pvm)
                     li = li + 1
-                    rs = aineisto(CLng(li)).Trim.Split(" ")
+                    rs = aineisto(li).Trim.Split(" ")
                     If rs(0).Length >= 6 Then
                         pvm = rs(0).Substring(0, rs(0).Length - 2) & "20" & rs(0).Substring(rs(0).Length - 2, 2)
                     Else
@@ -345,14 +345,14 @@ seuraava:
 
 
 
-                If aineisto(CLng(li)).Trim.ToLower = "tiliote" Then
-                    Do While Not aineisto(CLng(li)).Contains("Saajan pankin BIC")
+                If aineisto(li).Trim.ToLower = "tiliote" Then
+                    Do While Not aineisto(li).Contains("Saajan pankin BIC")
                         li = li + 1
                         If li >= UBound(aineisto) Then GoTo tilioteOhitettu
                     Loop
                     li = li + 1
-                ElseIf aineisto(CLng(li)).ToLower.Contains("tiliote") Then
-                    Do While Not aineisto(CLng(li)).Contains("Päivä Määrä Selite")
+                ElseIf aineisto(li).ToLower.Contains("tiliote") Then
+                    Do While Not aineisto(li).Contains("Päivä Määrä Selite")
                         li = li + 1
                         If li >= UBound(aineisto) Then GoTo tilioteOhitettu
                     Loop
@@ -363,7 +363,7 @@ seuraava:
 tilioteOhitettu:
                 If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 4"
 
-                rs3 = aineisto(CLng(li)).Trim.Split(" ")
+                rs3 = aineisto(li).Trim.Split(" ")
 
                 pv0 = rs2(0)
                 If kokeillaankoTulkintaohjeita Then Me.Text = "tr = " & riveja & " / " & "Paikka 5"
@@ -531,7 +531,7 @@ tilioteOhitettu:
 
                             If pp < li + riveja - 1 Then
                                 For qq = (pp - li + 1) To (riveja - 2)
-                                    viite = viite + aineisto(CLng(li + qq)) + " "
+                                    viite = viite + aineisto(li + qq) + " "
                                 Next
                                 viite = viite.Trim
                                 If viite.Length > 30 Then viite = viite.Substring(0, 30)
