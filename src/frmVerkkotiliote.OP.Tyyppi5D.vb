@@ -7,7 +7,7 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Public Sub tulk_op_yr_tiliote_pdf_tyyppi5() 'OP_tiliote WordPadista
 
-        Dim Sarake(), s(), rivi, kirjausselite, eranumero1, kysaaja, tilinumero, rahamaara, tapahtuma_pvm As String
+        Dim rivit(), s(), rivi, kirjausselite, viite, saaja, tilinumero, rahamaara, tapahtuma_pvm As String
         Dim i As Long
 
         Dim ot As String = txtLahdeAineisto.Text
@@ -15,29 +15,29 @@ Partial Public Class frmVerkkotiliote
         ' Each line break becomes a single CR, so splitting on Chr(13) gives one entry per line.
         ot = ot.Replace(vbLf, "")
 
-        Sarake = ot.Split(Chr(13))
+        rivit = ot.Split(Chr(13))
 
         i = 0
         ' The last line never starts a block, because the loop stops before UBound.
-        Do While i < UBound(Sarake)
+        Do While i < UBound(rivit)
 
             Dim i2 As Int32 = i + 2
             Dim riveja As Int32
             ' Near the end of the text there is no marker search, and the block simply runs to the
             ' last line.
-            If i2 >= UBound(Sarake) Then
-                riveja = UBound(Sarake) - i + 1
+            If i2 >= UBound(rivit) Then
+                riveja = UBound(rivit) - i + 1
             Else
-                Do While i2 < UBound(Sarake) And Not Sarake(i2 - 1).Contains(" J ") And Not Sarake(i2 - 1).Contains(" A ") And Not Sarake(i2 - 1).Contains(" K ")
+                Do While i2 < UBound(rivit) And Not rivit(i2 - 1).Contains(" J ") And Not rivit(i2 - 1).Contains(" A ") And Not rivit(i2 - 1).Contains(" K ")
                     i2 = i2 + 1
                 Loop
                 riveja = i2 - i
                 ' If the search ran out without finding a marker, the last line is counted into
                 ' the block too.
-                If i2 = UBound(Sarake) Then riveja = riveja + 1
+                If i2 = UBound(rivit) Then riveja = riveja + 1
             End If
             i = i2 - 1
-            rivi = Sarake(i)
+            rivi = rivit(i)
 
             ' Only lines longer than 35 characters can be transactions. The first 20 characters
             ' are skipped, and a dd.mm.yy date must start the rest.
@@ -53,7 +53,7 @@ Partial Public Class frmVerkkotiliote
 
                         s = rivi.Split(" ")
 
-                        ' From here Sarake(i) is the description line and Sarake(i + 1) the first
+                        ' From here rivit(i) is the description line and rivit(i + 1) the first
                         ' reference candidate.
                         i = i + 1
 
@@ -79,27 +79,27 @@ Partial Public Class frmVerkkotiliote
                             ' The line after the description holds the reference. A 7-character
                             ' "Viite" label at the start is cut off; when the label starts at
                             ' index 9, the first 16 characters are cut instead.
-                            eranumero1 = Sarake(i + 1)
+                            viite = rivit(i + 1)
 
-                            If eranumero1.ToLower.StartsWith("viite") Then
-                                eranumero1 = yhteiset.SisainenTrim(eranumero1.Substring(7))
+                            If viite.ToLower.StartsWith("viite") Then
+                                viite = yhteiset.SisainenTrim(viite.Substring(7))
                             End If
-                            If eranumero1.Length > 16 Then
-                                If eranumero1.Substring(9).ToLower.StartsWith("viite") Then
-                                    eranumero1 = yhteiset.SisainenTrim(eranumero1.Substring(16))
+                            If viite.Length > 16 Then
+                                If viite.Substring(9).ToLower.StartsWith("viite") Then
+                                    viite = yhteiset.SisainenTrim(viite.Substring(16))
                                 End If
                             End If
 
                             ' When the value differs from vainNumerot of itself, the next line is
                             ' tried. A bare "Viesti:" line passes on to the line after it.
-                            If Not eranumero1 = vainNumerot(eranumero1) Then
-                                eranumero1 = Sarake(i + 2)
+                            If Not viite = vainNumerot(viite) Then
+                                viite = rivit(i + 2)
                             End If
-                            If eranumero1.ToLower.Trim = "viesti:" Then
-                                eranumero1 = Sarake(i + 3)
+                            If viite.ToLower.Trim = "viesti:" Then
+                                viite = rivit(i + 3)
                             End If
 
-                            kirjausselite = Sarake(i)
+                            kirjausselite = rivit(i)
                             Dim sx() As String = kirjausselite.Split(" ") 'Alkuperäinen rivi
                             kirjausselite = ""
 
@@ -122,10 +122,10 @@ Partial Public Class frmVerkkotiliote
                             ' Removes a leading short date. With "12.03.24 MAKSU" the first dot is
                             ' at position 3 (InStr counts from 1) and index 5 is also a dot, so
                             ' Substring(8) leaves "MAKSU".
-                            Dim kvx As Int32 = InStr(kirjausselite, ".")
-                            If kirjausselite.Length > kvx + 5 Then
-                                If kirjausselite.Substring(kvx + 2, 1) = "." Then
-                                    kirjausselite = kirjausselite.Substring(kvx + 5).Trim
+                            Dim piste As Int32 = InStr(kirjausselite, ".")
+                            If kirjausselite.Length > piste + 5 Then
+                                If kirjausselite.Substring(piste + 2, 1) = "." Then
+                                    kirjausselite = kirjausselite.Substring(piste + 5).Trim
                                 End If
                             End If
 
@@ -133,35 +133,35 @@ Partial Public Class frmVerkkotiliote
 
                             ' With no reference yet, the lines after a "Viesti:" line up to the
                             ' end of the block are joined into one.
-                            If eranumero1 = "" Then
+                            If viite = "" Then
                                 Dim xo As Int32 = i
-                                Do While xo < i + riveja - 1 And Not Sarake(xo).Contains("Viesti:")
+                                Do While xo < i + riveja - 1 And Not rivit(xo).Contains("Viesti:")
                                     xo = xo + 1
                                 Loop
 
                                 If xo < i + riveja - 1 Then
                                     For i20 As Int32 = xo - i + 1 To riveja - 2
-                                        eranumero1 = eranumero1 & Sarake(i + i20) & " "
+                                        viite = viite & rivit(i + i20) & " "
                                     Next i20
-                                    eranumero1 = eranumero1.Trim
+                                    viite = viite.Trim
                                 End If
                             End If
 
                             ' The sign must be read here, before the spaces and signs are stripped
                             ' below; after that the text carries no sign. The own account goes to
-                            ' tilinumero for outflows and to kysaaja for inflows. The other side
+                            ' tilinumero for outflows and to saaja for inflows. The other side
                             ' gets "****" for TILISIIRTO, which is itemised below, or "????"
                             ' otherwise.
                             If rahamaara.Contains("-") Then
                                 tilinumero = txtTili.Text
 
                                 If kirjausselite = "TILISIIRTO" Then
-                                    kysaaja = "****"
+                                    saaja = "****"
                                 Else
-                                    kysaaja = "????"
+                                    saaja = "????"
                                 End If
                             Else
-                                kysaaja = txtTili.Text
+                                saaja = txtTili.Text
                                 If kirjausselite = "TILISIIRTO" Then
                                     tilinumero = "****"
                                 Else
@@ -176,10 +176,10 @@ Partial Public Class frmVerkkotiliote
 
                             ' The reference is cut to 30 characters, and any text containing SALDO
                             ' is cleared rather than used as a reference.
-                            If eranumero1.Length > 30 Then eranumero1 = eranumero1.Substring(0, 30)
+                            If viite.Length > 30 Then viite = viite.Substring(0, 30)
 
-                            If eranumero1.ToUpper.Contains("SALDO") Then eranumero1 = ""
-                            ResultGrid.Rows.Add(txtTosno.Text, tapahtuma_pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, kirjausselite, eranumero1, kysaaja, tilinumero, rahamaara)
+                            If viite.ToUpper.Contains("SALDO") Then viite = ""
+                            ResultGrid.Rows.Add(txtTosno.Text, tapahtuma_pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, kirjausselite, viite, saaja, tilinumero, rahamaara)
 
                             ' A TILISIIRTO block can list several payments, and each RAHAMÄÄRÄ:
                             ' line adds its own row. The payee comes from the following SAAJA:
@@ -188,13 +188,13 @@ Partial Public Class frmVerkkotiliote
                             If kirjausselite = "TILISIIRTO" Then 'Erottele tilisiirtojen määrät
                                 Dim i20 As Long = i + 1
                                 Do While i20 < i + riveja - 1
-                                    Do While i20 < UBound(Sarake) And Not Sarake(i20).StartsWith("RAHAMÄÄRÄ:") And i20 < i + riveja - 1
+                                    Do While i20 < UBound(rivit) And Not rivit(i20).StartsWith("RAHAMÄÄRÄ:") And i20 < i + riveja - 1
                                         i20 = i20 + 1
                                     Loop
-                                    If Sarake(i20).StartsWith("RAHAMÄÄRÄ:") Then
+                                    If rivit(i20).StartsWith("RAHAMÄÄRÄ:") Then
                                         ' Takes the text between the label and the trailing "
                                         ' EUROA", so "RAHAMÄÄRÄ: 120,50 EUROA" gives "120,50".
-                                        rahamaara = Sarake(i20).Substring(Len("RAHAMÄÄRÄ: "), Len(Sarake(i20)) - Len("RAHAMÄÄRÄ: ") - Len(" EUROA"))
+                                        rahamaara = rivit(i20).Substring(Len("RAHAMÄÄRÄ: "), Len(rivit(i20)) - Len("RAHAMÄÄRÄ: ") - Len(" EUROA"))
                                     ElseIf i20 = i + riveja - 1 Then
                                         Exit Do
                                     End If
@@ -204,26 +204,26 @@ Partial Public Class frmVerkkotiliote
                                     ' ohita is set when a search reaches the last line of the
                                     ' text, and it skips the remaining lookups for this payment.
                                     Dim ohita As Boolean = False
-                                    If i20 < UBound(Sarake) Then
-                                        Do Until Sarake(i20).StartsWith("SAAJA:") Or i20 >= i + riveja - 1
+                                    If i20 < UBound(rivit) Then
+                                        Do Until rivit(i20).StartsWith("SAAJA:") Or i20 >= i + riveja - 1
                                             i20 = i20 + 1
-                                            If i20 >= UBound(Sarake) Then ohita = True : Exit Do
+                                            If i20 >= UBound(rivit) Then ohita = True : Exit Do
                                         Loop
-                                        If Not ohita AndAlso Sarake(i20).StartsWith("SAAJA:") Then
-                                            kirjausselite = Sarake(i20).Substring(Len("SAAJA: "))
+                                        If Not ohita AndAlso rivit(i20).StartsWith("SAAJA:") Then
+                                            kirjausselite = rivit(i20).Substring(Len("SAAJA: "))
                                         End If
                                     End If
 
                                     If Not ohita Then
                                         i20 = i20 + 1
 
-                                        If i20 < UBound(Sarake) Then
-                                            Do Until Sarake(i20).StartsWith("Viesti:") Or Sarake(i20).StartsWith("RAHAMÄÄRÄ:") Or i20 >= i + riveja - 1
+                                        If i20 < UBound(rivit) Then
+                                            Do Until rivit(i20).StartsWith("Viesti:") Or rivit(i20).StartsWith("RAHAMÄÄRÄ:") Or i20 >= i + riveja - 1
                                                 i20 = i20 + 1
-                                                If i20 >= UBound(Sarake) Then ohita = True : Exit Do
+                                                If i20 >= UBound(rivit) Then ohita = True : Exit Do
                                             Loop
-                                            If Not ohita AndAlso Sarake(i20).StartsWith("Viesti:") Then
-                                                eranumero1 = Sarake(i20 + 1)
+                                            If Not ohita AndAlso rivit(i20).StartsWith("Viesti:") Then
+                                                viite = rivit(i20 + 1)
                                             End If
                                         End If
                                     End If
@@ -233,11 +233,11 @@ Partial Public Class frmVerkkotiliote
                                     If rahamaara.Contains("-") Then
                                         ' For itemised rows the placeholders sit the other way
                                         ' round from the main row: a negative amount puts "****"
-                                        ' in tilinumero, otherwise it goes in kysaaja.
+                                        ' in tilinumero, otherwise it goes in saaja.
                                         tilinumero = "****"
-                                        kysaaja = "????"
+                                        saaja = "????"
                                     Else
-                                        kysaaja = "****"
+                                        saaja = "****"
                                         tilinumero = "????"
                                     End If
 
@@ -246,11 +246,11 @@ Partial Public Class frmVerkkotiliote
                                     rahamaara = yhteiset.fe_KorvaaMerkki(rahamaara, "+", "")
                                     rahamaara = yhteiset.Summana(rahamaara)
 
-                                    If eranumero1.Length > 30 Then eranumero1 = eranumero1.Substring(0, 30)
+                                    If viite.Length > 30 Then viite = viite.Substring(0, 30)
 
-                                    If eranumero1.ToUpper.Contains("SALDO") Then eranumero1 = ""
+                                    If viite.ToUpper.Contains("SALDO") Then viite = ""
 
-                                    ResultGrid.Rows.Add(txtTosno.Text, tapahtuma_pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, kirjausselite, eranumero1, kysaaja, tilinumero, rahamaara)
+                                    ResultGrid.Rows.Add(txtTosno.Text, tapahtuma_pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, kirjausselite, viite, saaja, tilinumero, rahamaara)
                                 Loop
 
                                 ' After the i += 1 at the end of the loop, scanning resumes at i20
@@ -281,7 +281,7 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Public Sub tulk_op_yr_tiliote_pdf_tyyppiD(tapa As Integer) 'OP_tiliote kopioimalla raakatekstistä. Tyypin nimi mukaan listasta
 
-        Dim s(), tpl(), tt(), rivi, kirjausselite, eranumero1, kysaaja, tilinumero, rahamaara, tapahtuma_pvm As String
+        Dim s(), tpl(), tt(), rivi, kirjausselite, viite, saaja, tilinumero, rahamaara, tapahtuma_pvm As String
         Dim i, i3 As Long
         Dim lahde As String = txtLahdeAineisto.Text
 
@@ -382,22 +382,22 @@ Partial Public Class frmVerkkotiliote
                                 rahamaara = rivi.Substring(apu - 1)
                             End If
 
-                            eranumero1 = tpl(i + 1)
+                            viite = tpl(i + 1)
 
-                            If eranumero1.ToLower.StartsWith("viite") Then
-                                eranumero1 = yhteiset.SisainenTrim(eranumero1.Substring(7))
+                            If viite.ToLower.StartsWith("viite") Then
+                                viite = yhteiset.SisainenTrim(viite.Substring(7))
                             End If
-                            If eranumero1.Length > 16 Then
-                                If eranumero1.Substring(9).ToLower.StartsWith("viite") Then
-                                    eranumero1 = yhteiset.SisainenTrim(eranumero1.Substring(16))
+                            If viite.Length > 16 Then
+                                If viite.Substring(9).ToLower.StartsWith("viite") Then
+                                    viite = yhteiset.SisainenTrim(viite.Substring(16))
                                 End If
                             End If
 
-                            If Not eranumero1 = vainNumerot(eranumero1) Then
-                                eranumero1 = tpl(i + 2)
+                            If Not viite = vainNumerot(viite) Then
+                                viite = tpl(i + 2)
                             End If
-                            If eranumero1.ToLower.Trim = "viesti:" Then
-                                eranumero1 = tpl(i + 3)
+                            If viite.ToLower.Trim = "viesti:" Then
+                                viite = tpl(i + 3)
                             End If
 
                             kirjausselite = tpl(i)
@@ -415,10 +415,10 @@ Partial Public Class frmVerkkotiliote
                                 End If
                             End If
 
-                            Dim kvx As Int32 = InStr(kirjausselite, ".")
-                            If kirjausselite.Length > kvx + 5 Then
-                                If kirjausselite.Substring(kvx + 2, 1) = "." Then
-                                    kirjausselite = kirjausselite.Substring(kvx + 5).Trim
+                            Dim piste As Int32 = InStr(kirjausselite, ".")
+                            If kirjausselite.Length > piste + 5 Then
+                                If kirjausselite.Substring(piste + 2, 1) = "." Then
+                                    kirjausselite = kirjausselite.Substring(piste + 5).Trim
                                 End If
                             End If
 
@@ -426,31 +426,31 @@ Partial Public Class frmVerkkotiliote
 
                             ' A repeated SEPA-MAKSU line means the reference is on the line after
                             ' the second one.
-                            If eranumero1 = "SEPA-MAKSU" Then
+                            If viite = "SEPA-MAKSU" Then
                                 If tpl(i + 2) = "SEPA-MAKSU" Then
-                                    eranumero1 = tpl(i + 3)
+                                    viite = tpl(i + 3)
                                 End If
                             End If
 
                             ' For SEPA PIKASIIRTO the reference is the line after "MXaksajan
                             ' viite:" when that label is on line i + 5. Otherwise line i + 3 is
                             ' used, with line i + 4 appended unless it is one of the listed codes.
-                            If eranumero1 = "SEPA PIKASIIRTO" Then
+                            If viite = "SEPA PIKASIIRTO" Then
                                 If tpl(i + 2) = "SEPA PIKASIIRTO" Then
                                     If tpl(i + 5) = "MXaksajan viite:" Then
-                                        eranumero1 = tpl(i + 6)
+                                        viite = tpl(i + 6)
                                     Else
-                                        eranumero1 = tpl(i + 3)
+                                        viite = tpl(i + 3)
                                         Select Case tpl(i + 4)
                                             Case "HELSFIHH", "BIGKFIH1", "CITIFIHX", "DABAFIHH", "DABAFIHX", "DNBAFIHX", "HANDFIHH", "HOLVFIHH", "NDEAFIHH", "OMASP", "OKOYFIHH", "POPFFI22", "SBANFIHH", "ESSEFIHX", "SWEDFIHH", "ITELFIHH", "AABAFI22"
                                             Case Else
-                                                eranumero1 = eranumero1 & " " & tpl(i + 4)
+                                                viite = viite & " " & tpl(i + 4)
                                         End Select
                                     End If
                                 End If
                             End If
 
-                            If eranumero1 = "" Then
+                            If viite = "" Then
                                 Dim xo As Int32 = i
                                 Do While xo < i + riveja - 1 And Not tpl(xo).Contains("Viesti")
                                     xo = xo + 1
@@ -458,9 +458,9 @@ Partial Public Class frmVerkkotiliote
 
                                 If xo < i + riveja - 1 Then
                                     For i20 As Int32 = xo - i + 1 To riveja - 2
-                                        eranumero1 = eranumero1 & tpl(i + i20) & " "
+                                        viite = viite & tpl(i + i20) & " "
                                     Next i20
-                                    eranumero1 = eranumero1.Trim
+                                    viite = viite.Trim
                                 End If
                             End If
 
@@ -468,12 +468,12 @@ Partial Public Class frmVerkkotiliote
                                 tilinumero = txtTili.Text
 
                                 If kirjausselite = "TILISIIRTO" Then
-                                    kysaaja = "****"
+                                    saaja = "****"
                                 Else
-                                    kysaaja = "????"
+                                    saaja = "????"
                                 End If
                             Else
-                                kysaaja = txtTili.Text
+                                saaja = txtTili.Text
                                 If kirjausselite = "TILISIIRTO" Then
                                     tilinumero = "****"
                                 Else
@@ -486,10 +486,10 @@ Partial Public Class frmVerkkotiliote
                             rahamaara = yhteiset.fe_KorvaaMerkki(rahamaara, "+", "")
                             rahamaara = yhteiset.Summana(rahamaara)
 
-                            If eranumero1.Length > 30 Then eranumero1 = eranumero1.Substring(0, 30)
+                            If viite.Length > 30 Then viite = viite.Substring(0, 30)
 
-                            If eranumero1.ToUpper.Contains("SALDO") Then eranumero1 = ""
-                            ResultGrid.Rows.Add(txtTosno.Text, tapahtuma_pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, kirjausselite, eranumero1, kysaaja, tilinumero, rahamaara)
+                            If viite.ToUpper.Contains("SALDO") Then viite = ""
+                            ResultGrid.Rows.Add(txtTosno.Text, tapahtuma_pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, kirjausselite, viite, saaja, tilinumero, rahamaara)
 
                             If kirjausselite = "TILISIIRTO" Then 'Erottele tilisiirtojen määrät
                                 Dim i20 As Long = i + 1
@@ -525,7 +525,7 @@ Partial Public Class frmVerkkotiliote
                                                 If i20 >= UBound(tpl) Then ohita = True : Exit Do
                                             Loop
                                             If Not ohita AndAlso tpl(i20).StartsWith("Viesti") Then
-                                                eranumero1 = tpl(i20 + 1)
+                                                viite = tpl(i20 + 1)
                                             End If
                                         End If
                                     End If
@@ -534,9 +534,9 @@ Partial Public Class frmVerkkotiliote
 
                                     If rahamaara.Contains("-") Then
                                         tilinumero = "****"
-                                        kysaaja = "????"
+                                        saaja = "????"
                                     Else
-                                        kysaaja = "****"
+                                        saaja = "****"
                                         tilinumero = "????"
                                     End If
 
@@ -545,11 +545,11 @@ Partial Public Class frmVerkkotiliote
                                     rahamaara = yhteiset.fe_KorvaaMerkki(rahamaara, "+", "")
                                     rahamaara = yhteiset.Summana(rahamaara)
 
-                                    If eranumero1.Length > 30 Then eranumero1 = eranumero1.Substring(0, 30)
+                                    If viite.Length > 30 Then viite = viite.Substring(0, 30)
 
-                                    If eranumero1.ToUpper.Contains("SALDO") Then eranumero1 = ""
+                                    If viite.ToUpper.Contains("SALDO") Then viite = ""
 
-                                    ResultGrid.Rows.Add(txtTosno.Text, tapahtuma_pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, kirjausselite, eranumero1, kysaaja, tilinumero, rahamaara)
+                                    ResultGrid.Rows.Add(txtTosno.Text, tapahtuma_pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, kirjausselite, viite, saaja, tilinumero, rahamaara)
                                 Loop
                             End If
 
