@@ -1143,20 +1143,20 @@ Partial Public Class frmVerkkotiliote
             ElseIf optIsotAlkukirjaimet.Checked Then
                 For i = 0 To ResultGrid.Rows.Count - 1
                     For j = 5 To 6
-                        Dim sana As String = ResultGrid.Item(j, i).Value 'Siistitään selitekenttää siten, että kaikki sanat kirjoitetaan isolla alkukirjaimella
-                        If sana.Length > 0 Then
-                            Dim korjattuSana As String = ""
-                            Dim osat() As String = sana.Split(CType(" ", Char()))
+                        Dim selite As String = ResultGrid.Item(j, i).Value 'Siistitään selitekenttää siten, että kaikki sanat kirjoitetaan isolla alkukirjaimella
+                        If selite.Length > 0 Then
+                            Dim korjattuSelite As String = ""
+                            Dim osat() As String = selite.Split(CType(" ", Char()))
                             For k = 0 To UBound(osat)
                                 If osat(k).Length > 0 Then
                                     osat(k) = osat(k).Substring(0, 1).ToUpper & osat(k).Substring(1, osat(k).Length - 1).ToLower
                                 End If
-                                korjattuSana = korjattuSana & osat(k) & " "
+                                korjattuSelite = korjattuSelite & osat(k) & " "
                             Next
-                            korjattuSana = korjattuSana.Trim
-                            korjattuSana = fe_isotAlkukirjaimet(sana) 'siistitään vielä tarvittaessa lyhennepisteet tai roomalaiset numerot tällä koodilla
+                            korjattuSelite = korjattuSelite.Trim
+                            korjattuSelite = fe_isotAlkukirjaimet(selite) 'siistitään vielä tarvittaessa lyhennepisteet tai roomalaiset numerot tällä koodilla
 
-                            ResultGrid.Item(j, i).Value = korjattuSana
+                            ResultGrid.Item(j, i).Value = korjattuSelite
                         End If
 
                     Next
