@@ -1181,34 +1181,34 @@ Partial Public Class frmVerkkotiliote
                 If Not optLsnoAina.Checked() Then
                     For i = 0 To ResultGrid.Rows.Count - 1
                         If ResultGrid.Item(8, i).Value = "????" Then
-                            Dim teksti1 As String = SisainenTrim(ResultGrid.Item(6, i).Value)
+                            Dim viite As String = SisainenTrim(ResultGrid.Item(6, i).Value)
 
-                            ' teksti2 stays True only when every character of Selite2 is a digit.
+                            ' kaikkiNumeroita stays True only when every character of Selite2 is a digit.
                             ' Val gives 0 for a non-digit, so "0" itself is told apart explicitly,
                             ' and "&" is rejected on its own. An empty Selite2 also passes, with
-                            ' teksti1 empty.
-                            Dim teksti2 As Boolean = True
-                            For j = 0 To teksti1.Length - 1
-                                Dim merkki As String = teksti1.Substring(j, 1)
+                            ' viite empty.
+                            Dim kaikkiNumeroita As Boolean = True
+                            For j = 0 To viite.Length - 1
+                                Dim merkki As String = viite.Substring(j, 1)
                                 If merkki <> "&" Then
                                     If Val(merkki) = 0 And merkki <> "0" Then
-                                        teksti2 = False
+                                        kaikkiNumeroita = False
                                         Exit For
                                     End If
                                 Else
-                                    teksti2 = False
+                                    kaikkiNumeroita = False
                                     Exit For
                                 End If
                             Next
-                            If teksti2 = True Then
+                            If kaikkiNumeroita = True Then
                                 ' When Selite2 was empty, this copies an empty string into Lsno.
                                 If optLsnoViiteSellaisenaan.Checked Then
-                                    ResultGrid.Item(4, i).Value = teksti1
+                                    ResultGrid.Item(4, i).Value = viite
                                 ElseIf optViiteIlmanTarkistetta.Checked Then
                                     ' The last character is dropped as the check digit, so
                                     ' "123453" gives "12345".
-                                    If teksti1.Length > 0 Then
-                                        ResultGrid.Item(4, i).Value = teksti1.Substring(0, teksti1.Length - 1)
+                                    If viite.Length > 0 Then
+                                        ResultGrid.Item(4, i).Value = viite.Substring(0, viite.Length - 1)
                                     End If
                                 ElseIf optViitteenLopusta.Checked Then
                                     ' This takes the last N digits after the check digit is
@@ -1216,11 +1216,11 @@ Partial Public Class frmVerkkotiliote
                                     ' "1234567" with N = 3 becomes "123456" and then "456". If N
                                     ' exceeds the remaining length, Lsno is left unchanged. An
                                     ' empty field makes N 0, which sets Lsno to an empty string.
-                                    If teksti1.Length > 0 Then
-                                        teksti1 = teksti1.Substring(0, teksti1.Length - 1)
+                                    If viite.Length > 0 Then
+                                        viite = viite.Substring(0, viite.Length - 1)
                                     End If
-                                    If teksti1.Length >= Val(txtViitteenLopusta.Text) Then
-                                        ResultGrid.Item(4, i).Value = teksti1.Substring(teksti1.Length - Val(txtViitteenLopusta.Text))
+                                    If viite.Length >= Val(txtViitteenLopusta.Text) Then
+                                        ResultGrid.Item(4, i).Value = viite.Substring(viite.Length - Val(txtViitteenLopusta.Text))
                                         If ResultGrid.Item(4, i).Value.length > Val(txtViitteenLopusta.Text) Then
                                             ResultGrid.Item(4, i).Value = ResultGrid.Item(4, i).Value.substring(0, Val(txtViitteenLopusta.Text))
                                         End If
@@ -1232,10 +1232,10 @@ Partial Public Class frmVerkkotiliote
                                     ' = 3 becomes "123456", then "23456", then "234". An empty or
                                     ' zero M makes the start index -1, which throws and ends in
                                     ' the Catch below.
-                                    If teksti1.Length > 0 Then
-                                        teksti1 = teksti1.Substring(0, teksti1.Length - 1)
-                                        If teksti1.Length >= Val(txtViitteenMerkista.Text) Then
-                                            ResultGrid.Item(4, i).Value = teksti1.Substring(Val(txtViitteenMerkista.Text) - 1)
+                                    If viite.Length > 0 Then
+                                        viite = viite.Substring(0, viite.Length - 1)
+                                        If viite.Length >= Val(txtViitteenMerkista.Text) Then
+                                            ResultGrid.Item(4, i).Value = viite.Substring(Val(txtViitteenMerkista.Text) - 1)
                                             If ResultGrid.Item(4, i).Value.length > Val(txtViitteenMerkkia.Text) Then
                                                 ResultGrid.Item(4, i).Value = ResultGrid.Item(4, i).Value.substring(0, Val(txtViitteenMerkkia.Text))
                                             End If
