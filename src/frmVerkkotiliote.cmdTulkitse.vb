@@ -1255,12 +1255,12 @@ Partial Public Class frmVerkkotiliote
 
             ' The defaults replace the "????" that no pass filled, at the end of the last, amount
             ' pass. A blank default field keeps "????".
-            Dim OltevaDebet As String
-            OltevaDebet = "????"
-            If Trim(txtOletusdebet.Text) <> "" Then OltevaDebet = txtOletusdebet.Text
-            Dim OltevaKredit As String
-            OltevaKredit = "????"
-            If Trim(txtOletuskredit.Text) <> "" Then OltevaKredit = txtOletuskredit.Text
+            Dim oletusDebet As String
+            oletusDebet = "????"
+            If Trim(txtOletusdebet.Text) <> "" Then oletusDebet = txtOletusdebet.Text
+            Dim oletusKredit As String
+            oletusKredit = "????"
+            If Trim(txtOletuskredit.Text) <> "" Then oletusKredit = txtOletuskredit.Text
 
             ' Pass 1 fills a debit or credit that is still "????" from grdVastatilit. Column 0
             ' holds the text to match and column 1 the account. Here Selite1 must equal the rule
@@ -1463,10 +1463,10 @@ Partial Public Class frmVerkkotiliote
                     End If
                 End If
                 If ResultGrid.Item(7, i).Value = "????" Then
-                    ResultGrid.Item(7, i).Value = OltevaDebet
+                    ResultGrid.Item(7, i).Value = oletusDebet
                 End If
                 If ResultGrid.Item(8, i).Value = "????" Then
-                    ResultGrid.Item(8, i).Value = OltevaKredit
+                    ResultGrid.Item(8, i).Value = oletusKredit
                 End If
             Next
             ' tunnus, pk and vu hold day, month and year. They are declared outside the loop. A
