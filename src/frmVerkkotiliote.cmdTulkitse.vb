@@ -1469,34 +1469,34 @@ Partial Public Class frmVerkkotiliote
                     ResultGrid.Item(8, i).Value = oletusKredit
                 End If
             Next
-            ' tunnus, pk and vu hold day, month and year. They are declared outside the loop. A
+            ' pv, kk and vu hold day, month and year. They are declared outside the loop. A
             ' row whose date fits none of the patterns therefore keeps the previous row's values,
             ' and a dotted date with no year part keeps the previous row's year. On the first row
             ' the fallback year is 0, which becomes 2000.
-            Dim tunnus As Integer
-            Dim pk As Integer
+            Dim pv As Integer
+            Dim kk As Integer
             Dim vu As Integer
 
-            Dim etsittavaPvm As String = ""
+            Dim pvm As String = ""
             For i = 0 To ResultGrid.Rows.Count - 1
-                etsittavaPvm = ResultGrid.Item(1, i).Value
+                pvm = ResultGrid.Item(1, i).Value
                 ' "5.3.24" gives 5, 3 and 24. A trailing dot with no year, as in "5.3.", gives
                 ' year 0, which becomes 2000.
-                If etsittavaPvm.Contains(".") Then
-                    Dim pvmOsat() As String = etsittavaPvm.Split(".")
-                    tunnus = Val(pvmOsat(0))
-                    pk = Val(pvmOsat(1))
+                If pvm.Contains(".") Then
+                    Dim pvmOsat() As String = pvm.Split(".")
+                    pv = Val(pvmOsat(0))
+                    kk = Val(pvmOsat(1))
                     If UBound(pvmOsat) > 1 Then
                         vu = Val(pvmOsat(2))
                     End If
-                ElseIf etsittavaPvm.Length = 6 Then
-                    tunnus = Val(etsittavaPvm.Substring(0, 2))
-                    pk = Val(etsittavaPvm.Substring(2, 2))
-                    vu = Val(etsittavaPvm.Substring(4, 2))
-                ElseIf etsittavaPvm.Length = 8 Then
-                    tunnus = Val(etsittavaPvm.Substring(0, 2))
-                    pk = Val(etsittavaPvm.Substring(2, 2))
-                    vu = Val(etsittavaPvm.Substring(4, 4))
+                ElseIf pvm.Length = 6 Then
+                    pv = Val(pvm.Substring(0, 2))
+                    kk = Val(pvm.Substring(2, 2))
+                    vu = Val(pvm.Substring(4, 2))
+                ElseIf pvm.Length = 8 Then
+                    pv = Val(pvm.Substring(0, 2))
+                    kk = Val(pvm.Substring(2, 2))
+                    vu = Val(pvm.Substring(4, 4))
                 End If
                 ' Two-digit years are placed in 2000–2099, so "99" becomes 2099.
                 If vu < 100 Then
@@ -1507,13 +1507,13 @@ Partial Public Class frmVerkkotiliote
                 ' "5.3.24" with PKVV and "05.03.24" with PPKKVV. When no option is checked, the
                 ' column stays as the parsing routine wrote it.
                 If optPPKKVVVV.Checked Then
-                    ResultGrid.Item(1, i).Value = Format(tunnus, "00") & "." & Format(pk, "00") & "." & Format(vu, "0000")
+                    ResultGrid.Item(1, i).Value = Format(pv, "00") & "." & Format(kk, "00") & "." & Format(vu, "0000")
                 ElseIf optPKVVVV.Checked Then
-                    ResultGrid.Item(1, i).Value = tunnus & "." & pk & "." & vu
+                    ResultGrid.Item(1, i).Value = pv & "." & kk & "." & vu
                 ElseIf optPKVV.Checked Then
-                    ResultGrid.Item(1, i).Value = tunnus & "." & pk & "." & Format(vu - 2000, "00")
+                    ResultGrid.Item(1, i).Value = pv & "." & kk & "." & Format(vu - 2000, "00")
                 ElseIf optPPKKVV.Checked Then
-                    ResultGrid.Item(1, i).Value = Format(tunnus, "00") & "." & Format(pk, "00") & "." & Format(vu - 2000, "00")
+                    ResultGrid.Item(1, i).Value = Format(pv, "00") & "." & Format(kk, "00") & "." & Format(vu - 2000, "00")
                 End If
             Next
 
