@@ -1525,8 +1525,8 @@ Partial Public Class frmVerkkotiliote
 
             End If
 
-            Dim alku(9) As String
-            Dim debAlku As String
+            Dim kentat(9) As String
+            Dim osa As String
 
             ' Split rows. A debit or credit cell that contains "/" is expanded into extra rows.
             ' Parts are separated by "#", and each part has up to ten "/"-separated fields for
@@ -1540,65 +1540,65 @@ Partial Public Class frmVerkkotiliote
                 ' voucher numbering, so a part shares the original voucher number only when its
                 ' first field is ".".
                 If ResultGrid.Item(7, i).Value.contains("/") Then
-                    Dim debKertymaPainovoima As Double
-                    debKertymaPainovoima = fe_yleisVal(ResultGrid.Item(9, i).Value)
+                    Dim jaannos As Double
+                    jaannos = fe_yleisVal(ResultGrid.Item(9, i).Value)
                     ' At most 30 debit parts are read. An empty result from fe_etsiSana for part j
                     ' ends the list earlier.
                     For j = 1 To 30 'Debetkentän vastatilit
-                        debAlku = fe_etsiSana(ResultGrid.Item(7, i).Value, j, "#")
-                        If debAlku = "" Then
+                        osa = fe_etsiSana(ResultGrid.Item(7, i).Value, j, "#")
+                        If osa = "" Then
                             Exit For
                         End If
                         For k = 0 To 9
-                            Select Case fe_etsiSana(debAlku, k + 1, "/")
+                            Select Case fe_etsiSana(osa, k + 1, "/")
                                 Case "." 'nykyistä arvoa
-                                    alku(k) = CType(ResultGrid.Item(k, i).Value, String)
+                                    kentat(k) = CType(ResultGrid.Item(k, i).Value, String)
                                 Case ""
-                                    alku(k) = ""
+                                    kentat(k) = ""
                                 Case "*"
                                     ' On the debit side, "*" in a field other than the amount
                                     ' stays a literal "*". The credit branch below turns the same
                                     ' code into an empty field.
                                     If k = 9 Then
-                                        alku(k) = Format(debKertymaPainovoima, "0.00")
+                                        kentat(k) = Format(jaannos, "0.00")
                                     Else
-                                        alku(k) = "*"
+                                        kentat(k) = "*"
                                     End If
                                 Case Else
-                                    alku(k) = fe_etsiSana(debAlku, k + 1, "/")
+                                    kentat(k) = fe_etsiSana(osa, k + 1, "/")
                             End Select
                         Next
                         'tässä korvataan kentän 9 summa %-arvosta
-                        If alku(9).Contains("%") Then
-                            alku(9) = fe_KorvaaMerkki(alku(9), "%", "")
+                        If kentat(9).Contains("%") Then
+                            kentat(9) = fe_KorvaaMerkki(kentat(9), "%", "")
                             ' The percentage is always taken of the original row's amount, not of
                             ' the remainder. 25% of 200,00 gives 50,00 even when earlier parts
                             ' have already used part of it.
-                            alku(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(alku(9)) / 100, "0.00")
+                            kentat(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(kentat(9)) / 100, "0.00")
                         End If
                         ' In a debit-side part, an empty debit or credit becomes "****", so the
                         ' part counts as one side of a multi-row voucher. The credit branch has no
                         ' such step.
-                        If alku(7) = "" Then
-                            alku(7) = "****"
+                        If kentat(7) = "" Then
+                            kentat(7) = "****"
                         End If
-                        If alku(8) = "" Then
-                            alku(8) = "****"
+                        If kentat(8) = "" Then
+                            kentat(8) = "****"
                         End If
                         ' A part with a real debit account reduces the remainder, and one with a
                         ' real credit account increases it. A part with both sides "****" leaves
                         ' the remainder unchanged.
-                        If alku(7) <> "****" Then
-                            debKertymaPainovoima = debKertymaPainovoima - fe_yleisVal(alku(9))
+                        If kentat(7) <> "****" Then
+                            jaannos = jaannos - fe_yleisVal(kentat(9))
                         End If
 
-                        If alku(8) <> "****" Then
-                            debKertymaPainovoima = debKertymaPainovoima + fe_yleisVal(alku(9))
+                        If kentat(8) <> "****" Then
+                            jaannos = jaannos + fe_yleisVal(kentat(9))
                         End If
-                        alku(9) = Format(fe_yleisVal(alku(9)), "0.00")
+                        kentat(9) = Format(fe_yleisVal(kentat(9)), "0.00")
                         ' Part j goes to position i+j, so the parts appear below the original row
                         ' in the order they are written in the specification.
-                        ResultGrid.Rows.Insert(i + j, New Object() {alku(0), alku(1), alku(2), alku(3), alku(4), alku(5), alku(6), alku(7), alku(8), alku(9)})
+                        ResultGrid.Rows.Insert(i + j, New Object() {kentat(0), kentat(1), kentat(2), kentat(3), kentat(4), kentat(5), kentat(6), kentat(7), kentat(8), kentat(9)})
                     Next
                     ' The original row keeps its full amount and gets "****" on the split side,
                     ' which makes it the counterpart row of its parts.
@@ -1609,46 +1609,46 @@ Partial Public Class frmVerkkotiliote
                 ' credit parts are also inserted from i+1. They therefore end up directly below
                 ' the original row and push the debit parts down.
                 If ResultGrid.Item(8, i).Value.contains("/") Then
-                    Dim debKertymaPainovoima As Double
-                    debKertymaPainovoima = fe_yleisVal(ResultGrid.Item(9, i).Value)
+                    Dim jaannos As Double
+                    jaannos = fe_yleisVal(ResultGrid.Item(9, i).Value)
                     For j = 1 To 10 'Kreditkentän vastatilit
-                        debAlku = fe_etsiSana(ResultGrid.Item(8, i).Value, j, "#")
-                        If debAlku = "" Then
+                        osa = fe_etsiSana(ResultGrid.Item(8, i).Value, j, "#")
+                        If osa = "" Then
                             Exit For
                         End If
                         For k = 0 To 9
-                            Select Case fe_etsiSana(debAlku, k + 1, "/")
+                            Select Case fe_etsiSana(osa, k + 1, "/")
                                 Case "." 'nykyistä arvoa
-                                    alku(k) = CType(ResultGrid.Item(k, i).Value, String)
+                                    kentat(k) = CType(ResultGrid.Item(k, i).Value, String)
                                 Case ""
-                                    alku(k) = ""
+                                    kentat(k) = ""
                                 Case "*"
                                     If k = 9 Then
-                                        alku(k) = Format(debKertymaPainovoima, "0.00")
+                                        kentat(k) = Format(jaannos, "0.00")
                                     Else
-                                        alku(k) = ""
+                                        kentat(k) = ""
                                     End If
                                 Case Else
-                                    alku(k) = fe_etsiSana(debAlku, k + 1, "/")
+                                    kentat(k) = fe_etsiSana(osa, k + 1, "/")
                             End Select
                         Next
                         'tässä korvataan kentän 9 summa %-arvosta
-                        If alku(9).Contains("%") Then
-                            alku(9) = fe_KorvaaMerkki(alku(9), "%", "")
+                        If kentat(9).Contains("%") Then
+                            kentat(9) = fe_KorvaaMerkki(kentat(9), "%", "")
 
-                            alku(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(alku(9)) / 100, "0.00")
+                            kentat(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(kentat(9)) / 100, "0.00")
                         End If
                         ' The signs mirror the debit branch. A part with a real credit account
                         ' reduces the remainder, and one with a real debit account increases it.
-                        If alku(8) <> "****" Then
-                            debKertymaPainovoima = debKertymaPainovoima - fe_yleisVal(alku(9))
+                        If kentat(8) <> "****" Then
+                            jaannos = jaannos - fe_yleisVal(kentat(9))
                         End If
 
-                        If alku(7) <> "****" Then
-                            debKertymaPainovoima = debKertymaPainovoima + fe_yleisVal(alku(9))
+                        If kentat(7) <> "****" Then
+                            jaannos = jaannos + fe_yleisVal(kentat(9))
                         End If
-                        alku(9) = Format(fe_yleisVal(alku(9)), "0.00")
-                        ResultGrid.Rows.Insert(i + j, New Object() {alku(0), alku(1), alku(2), alku(3), alku(4), alku(5), alku(6), alku(7), alku(8), alku(9)})
+                        kentat(9) = Format(fe_yleisVal(kentat(9)), "0.00")
+                        ResultGrid.Rows.Insert(i + j, New Object() {kentat(0), kentat(1), kentat(2), kentat(3), kentat(4), kentat(5), kentat(6), kentat(7), kentat(8), kentat(9)})
                     Next
                     ResultGrid.Item(8, i).Value = "****"
                 End If
