@@ -72,10 +72,9 @@ Partial Public Class frmVerkkotiliote
         End If
         If Not vastatilitTallennettu Then
             Dim objSaveFileDialog As New System.Windows.Forms.SaveFileDialog
-            Dim strIniPath As String = Globalit.gJuurenPolku
 
             With objSaveFileDialog
-                .InitialDirectory = strIniPath
+                .InitialDirectory = Globalit.gJuurenPolku
                 .Filter = "Vastatilimääritykset (*.vas)|*.vas|Kaikki tiedostot (*.*)|*.*"
                 .FilterIndex = 1
                 .RestoreDirectory = True
