@@ -72,10 +72,9 @@ Partial Public Class frmVerkkotiliote
         End If
         If Not vastatilitTallennettu Then
             Dim objSaveFileDialog As New System.Windows.Forms.SaveFileDialog
-            Dim strIniPath As String = Globalit.gJuurenPolku
 
             With objSaveFileDialog
-                .InitialDirectory = strIniPath
+                .InitialDirectory = Globalit.gJuurenPolku
                 .Filter = "Vastatilimääritykset (*.vas)|*.vas|Kaikki tiedostot (*.*)|*.*"
                 .FilterIndex = 1
                 .RestoreDirectory = True
@@ -1143,20 +1142,20 @@ Partial Public Class frmVerkkotiliote
             ElseIf optIsotAlkukirjaimet.Checked Then
                 For i = 0 To ResultGrid.Rows.Count - 1
                     For j = 5 To 6
-                        Dim sana As String = ResultGrid.Item(j, i).Value 'Siistitään selitekenttää siten, että kaikki sanat kirjoitetaan isolla alkukirjaimella
-                        If sana.Length > 0 Then
-                            Dim korjattuSana As String = ""
-                            Dim osat() As String = sana.Split(CType(" ", Char()))
+                        Dim selite As String = ResultGrid.Item(j, i).Value 'Siistitään selitekenttää siten, että kaikki sanat kirjoitetaan isolla alkukirjaimella
+                        If selite.Length > 0 Then
+                            Dim korjattuSelite As String = ""
+                            Dim osat() As String = selite.Split(CType(" ", Char()))
                             For k = 0 To UBound(osat)
                                 If osat(k).Length > 0 Then
                                     osat(k) = osat(k).Substring(0, 1).ToUpper & osat(k).Substring(1, osat(k).Length - 1).ToLower
                                 End If
-                                korjattuSana = korjattuSana & osat(k) & " "
+                                korjattuSelite = korjattuSelite & osat(k) & " "
                             Next
-                            korjattuSana = korjattuSana.Trim
-                            korjattuSana = fe_isotAlkukirjaimet(sana) 'siistitään vielä tarvittaessa lyhennepisteet tai roomalaiset numerot tällä koodilla
+                            korjattuSelite = korjattuSelite.Trim
+                            korjattuSelite = fe_isotAlkukirjaimet(selite) 'siistitään vielä tarvittaessa lyhennepisteet tai roomalaiset numerot tällä koodilla
 
-                            ResultGrid.Item(j, i).Value = korjattuSana
+                            ResultGrid.Item(j, i).Value = korjattuSelite
                         End If
 
                     Next
@@ -1181,34 +1180,34 @@ Partial Public Class frmVerkkotiliote
                 If Not optLsnoAina.Checked() Then
                     For i = 0 To ResultGrid.Rows.Count - 1
                         If ResultGrid.Item(8, i).Value = "????" Then
-                            Dim teksti1 As String = SisainenTrim(ResultGrid.Item(6, i).Value)
+                            Dim viite As String = SisainenTrim(ResultGrid.Item(6, i).Value)
 
-                            ' teksti2 stays True only when every character of Selite2 is a digit.
+                            ' kaikkiNumeroita stays True only when every character of Selite2 is a digit.
                             ' Val gives 0 for a non-digit, so "0" itself is told apart explicitly,
                             ' and "&" is rejected on its own. An empty Selite2 also passes, with
-                            ' teksti1 empty.
-                            Dim teksti2 As Boolean = True
-                            For j = 0 To teksti1.Length - 1
-                                Dim merkki As String = teksti1.Substring(j, 1)
+                            ' viite empty.
+                            Dim kaikkiNumeroita As Boolean = True
+                            For j = 0 To viite.Length - 1
+                                Dim merkki As String = viite.Substring(j, 1)
                                 If merkki <> "&" Then
                                     If Val(merkki) = 0 And merkki <> "0" Then
-                                        teksti2 = False
+                                        kaikkiNumeroita = False
                                         Exit For
                                     End If
                                 Else
-                                    teksti2 = False
+                                    kaikkiNumeroita = False
                                     Exit For
                                 End If
                             Next
-                            If teksti2 = True Then
+                            If kaikkiNumeroita = True Then
                                 ' When Selite2 was empty, this copies an empty string into Lsno.
                                 If optLsnoViiteSellaisenaan.Checked Then
-                                    ResultGrid.Item(4, i).Value = teksti1
+                                    ResultGrid.Item(4, i).Value = viite
                                 ElseIf optViiteIlmanTarkistetta.Checked Then
                                     ' The last character is dropped as the check digit, so
                                     ' "123453" gives "12345".
-                                    If teksti1.Length > 0 Then
-                                        ResultGrid.Item(4, i).Value = teksti1.Substring(0, teksti1.Length - 1)
+                                    If viite.Length > 0 Then
+                                        ResultGrid.Item(4, i).Value = viite.Substring(0, viite.Length - 1)
                                     End If
                                 ElseIf optViitteenLopusta.Checked Then
                                     ' This takes the last N digits after the check digit is
@@ -1216,11 +1215,11 @@ Partial Public Class frmVerkkotiliote
                                     ' "1234567" with N = 3 becomes "123456" and then "456". If N
                                     ' exceeds the remaining length, Lsno is left unchanged. An
                                     ' empty field makes N 0, which sets Lsno to an empty string.
-                                    If teksti1.Length > 0 Then
-                                        teksti1 = teksti1.Substring(0, teksti1.Length - 1)
+                                    If viite.Length > 0 Then
+                                        viite = viite.Substring(0, viite.Length - 1)
                                     End If
-                                    If teksti1.Length >= Val(txtViitteenLopusta.Text) Then
-                                        ResultGrid.Item(4, i).Value = teksti1.Substring(teksti1.Length - Val(txtViitteenLopusta.Text))
+                                    If viite.Length >= Val(txtViitteenLopusta.Text) Then
+                                        ResultGrid.Item(4, i).Value = viite.Substring(viite.Length - Val(txtViitteenLopusta.Text))
                                         If ResultGrid.Item(4, i).Value.length > Val(txtViitteenLopusta.Text) Then
                                             ResultGrid.Item(4, i).Value = ResultGrid.Item(4, i).Value.substring(0, Val(txtViitteenLopusta.Text))
                                         End If
@@ -1232,10 +1231,10 @@ Partial Public Class frmVerkkotiliote
                                     ' = 3 becomes "123456", then "23456", then "234". An empty or
                                     ' zero M makes the start index -1, which throws and ends in
                                     ' the Catch below.
-                                    If teksti1.Length > 0 Then
-                                        teksti1 = teksti1.Substring(0, teksti1.Length - 1)
-                                        If teksti1.Length >= Val(txtViitteenMerkista.Text) Then
-                                            ResultGrid.Item(4, i).Value = teksti1.Substring(Val(txtViitteenMerkista.Text) - 1)
+                                    If viite.Length > 0 Then
+                                        viite = viite.Substring(0, viite.Length - 1)
+                                        If viite.Length >= Val(txtViitteenMerkista.Text) Then
+                                            ResultGrid.Item(4, i).Value = viite.Substring(Val(txtViitteenMerkista.Text) - 1)
                                             If ResultGrid.Item(4, i).Value.length > Val(txtViitteenMerkkia.Text) Then
                                                 ResultGrid.Item(4, i).Value = ResultGrid.Item(4, i).Value.substring(0, Val(txtViitteenMerkkia.Text))
                                             End If
@@ -1255,12 +1254,12 @@ Partial Public Class frmVerkkotiliote
 
             ' The defaults replace the "????" that no pass filled, at the end of the last, amount
             ' pass. A blank default field keeps "????".
-            Dim OltevaDebet As String
-            OltevaDebet = "????"
-            If Trim(txtOletusdebet.Text) <> "" Then OltevaDebet = txtOletusdebet.Text
-            Dim OltevaKredit As String
-            OltevaKredit = "????"
-            If Trim(txtOletuskredit.Text) <> "" Then OltevaKredit = txtOletuskredit.Text
+            Dim oletusDebet As String
+            oletusDebet = "????"
+            If Trim(txtOletusdebet.Text) <> "" Then oletusDebet = txtOletusdebet.Text
+            Dim oletusKredit As String
+            oletusKredit = "????"
+            If Trim(txtOletuskredit.Text) <> "" Then oletusKredit = txtOletuskredit.Text
 
             ' Pass 1 fills a debit or credit that is still "????" from grdVastatilit. Column 0
             ' holds the text to match and column 1 the account. Here Selite1 must equal the rule
@@ -1463,40 +1462,40 @@ Partial Public Class frmVerkkotiliote
                     End If
                 End If
                 If ResultGrid.Item(7, i).Value = "????" Then
-                    ResultGrid.Item(7, i).Value = OltevaDebet
+                    ResultGrid.Item(7, i).Value = oletusDebet
                 End If
                 If ResultGrid.Item(8, i).Value = "????" Then
-                    ResultGrid.Item(8, i).Value = OltevaKredit
+                    ResultGrid.Item(8, i).Value = oletusKredit
                 End If
             Next
-            ' tunnus, pk and vu hold day, month and year. They are declared outside the loop. A
+            ' pv, kk and vu hold day, month and year. They are declared outside the loop. A
             ' row whose date fits none of the patterns therefore keeps the previous row's values,
             ' and a dotted date with no year part keeps the previous row's year. On the first row
             ' the fallback year is 0, which becomes 2000.
-            Dim tunnus As Integer
-            Dim pk As Integer
+            Dim pv As Integer
+            Dim kk As Integer
             Dim vu As Integer
 
-            Dim etsittavaPvm As String = ""
+            Dim pvm As String = ""
             For i = 0 To ResultGrid.Rows.Count - 1
-                etsittavaPvm = ResultGrid.Item(1, i).Value
+                pvm = ResultGrid.Item(1, i).Value
                 ' "5.3.24" gives 5, 3 and 24. A trailing dot with no year, as in "5.3.", gives
                 ' year 0, which becomes 2000.
-                If etsittavaPvm.Contains(".") Then
-                    Dim pvmOsat() As String = etsittavaPvm.Split(".")
-                    tunnus = Val(pvmOsat(0))
-                    pk = Val(pvmOsat(1))
+                If pvm.Contains(".") Then
+                    Dim pvmOsat() As String = pvm.Split(".")
+                    pv = Val(pvmOsat(0))
+                    kk = Val(pvmOsat(1))
                     If UBound(pvmOsat) > 1 Then
                         vu = Val(pvmOsat(2))
                     End If
-                ElseIf etsittavaPvm.Length = 6 Then
-                    tunnus = Val(etsittavaPvm.Substring(0, 2))
-                    pk = Val(etsittavaPvm.Substring(2, 2))
-                    vu = Val(etsittavaPvm.Substring(4, 2))
-                ElseIf etsittavaPvm.Length = 8 Then
-                    tunnus = Val(etsittavaPvm.Substring(0, 2))
-                    pk = Val(etsittavaPvm.Substring(2, 2))
-                    vu = Val(etsittavaPvm.Substring(4, 4))
+                ElseIf pvm.Length = 6 Then
+                    pv = Val(pvm.Substring(0, 2))
+                    kk = Val(pvm.Substring(2, 2))
+                    vu = Val(pvm.Substring(4, 2))
+                ElseIf pvm.Length = 8 Then
+                    pv = Val(pvm.Substring(0, 2))
+                    kk = Val(pvm.Substring(2, 2))
+                    vu = Val(pvm.Substring(4, 4))
                 End If
                 ' Two-digit years are placed in 2000–2099, so "99" becomes 2099.
                 If vu < 100 Then
@@ -1507,13 +1506,13 @@ Partial Public Class frmVerkkotiliote
                 ' "5.3.24" with PKVV and "05.03.24" with PPKKVV. When no option is checked, the
                 ' column stays as the parsing routine wrote it.
                 If optPPKKVVVV.Checked Then
-                    ResultGrid.Item(1, i).Value = Format(tunnus, "00") & "." & Format(pk, "00") & "." & Format(vu, "0000")
+                    ResultGrid.Item(1, i).Value = Format(pv, "00") & "." & Format(kk, "00") & "." & Format(vu, "0000")
                 ElseIf optPKVVVV.Checked Then
-                    ResultGrid.Item(1, i).Value = tunnus & "." & pk & "." & vu
+                    ResultGrid.Item(1, i).Value = pv & "." & kk & "." & vu
                 ElseIf optPKVV.Checked Then
-                    ResultGrid.Item(1, i).Value = tunnus & "." & pk & "." & Format(vu - 2000, "00")
+                    ResultGrid.Item(1, i).Value = pv & "." & kk & "." & Format(vu - 2000, "00")
                 ElseIf optPPKKVV.Checked Then
-                    ResultGrid.Item(1, i).Value = Format(tunnus, "00") & "." & Format(pk, "00") & "." & Format(vu - 2000, "00")
+                    ResultGrid.Item(1, i).Value = Format(pv, "00") & "." & Format(kk, "00") & "." & Format(vu - 2000, "00")
                 End If
             Next
 
@@ -1525,8 +1524,8 @@ Partial Public Class frmVerkkotiliote
 
             End If
 
-            Dim alku(9) As String
-            Dim debAlku As String
+            Dim kentat(9) As String
+            Dim osa As String
 
             ' Split rows. A debit or credit cell that contains "/" is expanded into extra rows.
             ' Parts are separated by "#", and each part has up to ten "/"-separated fields for
@@ -1540,65 +1539,65 @@ Partial Public Class frmVerkkotiliote
                 ' voucher numbering, so a part shares the original voucher number only when its
                 ' first field is ".".
                 If ResultGrid.Item(7, i).Value.contains("/") Then
-                    Dim debKertymaPainovoima As Double
-                    debKertymaPainovoima = fe_yleisVal(ResultGrid.Item(9, i).Value)
+                    Dim jaannos As Double
+                    jaannos = fe_yleisVal(ResultGrid.Item(9, i).Value)
                     ' At most 30 debit parts are read. An empty result from fe_etsiSana for part j
                     ' ends the list earlier.
                     For j = 1 To 30 'Debetkentän vastatilit
-                        debAlku = fe_etsiSana(ResultGrid.Item(7, i).Value, j, "#")
-                        If debAlku = "" Then
+                        osa = fe_etsiSana(ResultGrid.Item(7, i).Value, j, "#")
+                        If osa = "" Then
                             Exit For
                         End If
                         For k = 0 To 9
-                            Select Case fe_etsiSana(debAlku, k + 1, "/")
+                            Select Case fe_etsiSana(osa, k + 1, "/")
                                 Case "." 'nykyistä arvoa
-                                    alku(k) = CType(ResultGrid.Item(k, i).Value, String)
+                                    kentat(k) = CType(ResultGrid.Item(k, i).Value, String)
                                 Case ""
-                                    alku(k) = ""
+                                    kentat(k) = ""
                                 Case "*"
                                     ' On the debit side, "*" in a field other than the amount
                                     ' stays a literal "*". The credit branch below turns the same
                                     ' code into an empty field.
                                     If k = 9 Then
-                                        alku(k) = Format(debKertymaPainovoima, "0.00")
+                                        kentat(k) = Format(jaannos, "0.00")
                                     Else
-                                        alku(k) = "*"
+                                        kentat(k) = "*"
                                     End If
                                 Case Else
-                                    alku(k) = fe_etsiSana(debAlku, k + 1, "/")
+                                    kentat(k) = fe_etsiSana(osa, k + 1, "/")
                             End Select
                         Next
                         'tässä korvataan kentän 9 summa %-arvosta
-                        If alku(9).Contains("%") Then
-                            alku(9) = fe_KorvaaMerkki(alku(9), "%", "")
+                        If kentat(9).Contains("%") Then
+                            kentat(9) = fe_KorvaaMerkki(kentat(9), "%", "")
                             ' The percentage is always taken of the original row's amount, not of
                             ' the remainder. 25% of 200,00 gives 50,00 even when earlier parts
                             ' have already used part of it.
-                            alku(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(alku(9)) / 100, "0.00")
+                            kentat(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(kentat(9)) / 100, "0.00")
                         End If
                         ' In a debit-side part, an empty debit or credit becomes "****", so the
                         ' part counts as one side of a multi-row voucher. The credit branch has no
                         ' such step.
-                        If alku(7) = "" Then
-                            alku(7) = "****"
+                        If kentat(7) = "" Then
+                            kentat(7) = "****"
                         End If
-                        If alku(8) = "" Then
-                            alku(8) = "****"
+                        If kentat(8) = "" Then
+                            kentat(8) = "****"
                         End If
                         ' A part with a real debit account reduces the remainder, and one with a
                         ' real credit account increases it. A part with both sides "****" leaves
                         ' the remainder unchanged.
-                        If alku(7) <> "****" Then
-                            debKertymaPainovoima = debKertymaPainovoima - fe_yleisVal(alku(9))
+                        If kentat(7) <> "****" Then
+                            jaannos = jaannos - fe_yleisVal(kentat(9))
                         End If
 
-                        If alku(8) <> "****" Then
-                            debKertymaPainovoima = debKertymaPainovoima + fe_yleisVal(alku(9))
+                        If kentat(8) <> "****" Then
+                            jaannos = jaannos + fe_yleisVal(kentat(9))
                         End If
-                        alku(9) = Format(fe_yleisVal(alku(9)), "0.00")
+                        kentat(9) = Format(fe_yleisVal(kentat(9)), "0.00")
                         ' Part j goes to position i+j, so the parts appear below the original row
                         ' in the order they are written in the specification.
-                        ResultGrid.Rows.Insert(i + j, New Object() {alku(0), alku(1), alku(2), alku(3), alku(4), alku(5), alku(6), alku(7), alku(8), alku(9)})
+                        ResultGrid.Rows.Insert(i + j, New Object() {kentat(0), kentat(1), kentat(2), kentat(3), kentat(4), kentat(5), kentat(6), kentat(7), kentat(8), kentat(9)})
                     Next
                     ' The original row keeps its full amount and gets "****" on the split side,
                     ' which makes it the counterpart row of its parts.
@@ -1609,46 +1608,46 @@ Partial Public Class frmVerkkotiliote
                 ' credit parts are also inserted from i+1. They therefore end up directly below
                 ' the original row and push the debit parts down.
                 If ResultGrid.Item(8, i).Value.contains("/") Then
-                    Dim debKertymaPainovoima As Double
-                    debKertymaPainovoima = fe_yleisVal(ResultGrid.Item(9, i).Value)
+                    Dim jaannos As Double
+                    jaannos = fe_yleisVal(ResultGrid.Item(9, i).Value)
                     For j = 1 To 10 'Kreditkentän vastatilit
-                        debAlku = fe_etsiSana(ResultGrid.Item(8, i).Value, j, "#")
-                        If debAlku = "" Then
+                        osa = fe_etsiSana(ResultGrid.Item(8, i).Value, j, "#")
+                        If osa = "" Then
                             Exit For
                         End If
                         For k = 0 To 9
-                            Select Case fe_etsiSana(debAlku, k + 1, "/")
+                            Select Case fe_etsiSana(osa, k + 1, "/")
                                 Case "." 'nykyistä arvoa
-                                    alku(k) = CType(ResultGrid.Item(k, i).Value, String)
+                                    kentat(k) = CType(ResultGrid.Item(k, i).Value, String)
                                 Case ""
-                                    alku(k) = ""
+                                    kentat(k) = ""
                                 Case "*"
                                     If k = 9 Then
-                                        alku(k) = Format(debKertymaPainovoima, "0.00")
+                                        kentat(k) = Format(jaannos, "0.00")
                                     Else
-                                        alku(k) = ""
+                                        kentat(k) = ""
                                     End If
                                 Case Else
-                                    alku(k) = fe_etsiSana(debAlku, k + 1, "/")
+                                    kentat(k) = fe_etsiSana(osa, k + 1, "/")
                             End Select
                         Next
                         'tässä korvataan kentän 9 summa %-arvosta
-                        If alku(9).Contains("%") Then
-                            alku(9) = fe_KorvaaMerkki(alku(9), "%", "")
+                        If kentat(9).Contains("%") Then
+                            kentat(9) = fe_KorvaaMerkki(kentat(9), "%", "")
 
-                            alku(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(alku(9)) / 100, "0.00")
+                            kentat(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(kentat(9)) / 100, "0.00")
                         End If
                         ' The signs mirror the debit branch. A part with a real credit account
                         ' reduces the remainder, and one with a real debit account increases it.
-                        If alku(8) <> "****" Then
-                            debKertymaPainovoima = debKertymaPainovoima - fe_yleisVal(alku(9))
+                        If kentat(8) <> "****" Then
+                            jaannos = jaannos - fe_yleisVal(kentat(9))
                         End If
 
-                        If alku(7) <> "****" Then
-                            debKertymaPainovoima = debKertymaPainovoima + fe_yleisVal(alku(9))
+                        If kentat(7) <> "****" Then
+                            jaannos = jaannos + fe_yleisVal(kentat(9))
                         End If
-                        alku(9) = Format(fe_yleisVal(alku(9)), "0.00")
-                        ResultGrid.Rows.Insert(i + j, New Object() {alku(0), alku(1), alku(2), alku(3), alku(4), alku(5), alku(6), alku(7), alku(8), alku(9)})
+                        kentat(9) = Format(fe_yleisVal(kentat(9)), "0.00")
+                        ResultGrid.Rows.Insert(i + j, New Object() {kentat(0), kentat(1), kentat(2), kentat(3), kentat(4), kentat(5), kentat(6), kentat(7), kentat(8), kentat(9)})
                     Next
                     ResultGrid.Item(8, i).Value = "****"
                 End If
