@@ -35,14 +35,13 @@ Module EuroYht
     ''' </summary>
     Public Function StartExe(exeName As String, DocName As String) As Long
 
-        Dim ikkuna As IntPtr, kahva As IntPtr, toiminto As String, parametrit As String, hakemisto As String
+        Dim ikkuna As IntPtr, toiminto As String, parametrit As String, hakemisto As String
         ikkuna = GetDesktopWindow()
-        kahva = ikkuna
         toiminto = "Open"
         parametrit = ""
         hakemisto = "c:\mik4\winkp\softa"
         ' Show command 1 displays the window in its normal size and position.
-        StartExe = ShellExecute(kahva, toiminto, DocName, parametrit, hakemisto, 1).ToInt64()
+        StartExe = ShellExecute(ikkuna, toiminto, DocName, parametrit, hakemisto, 1).ToInt64()
     End Function
     ''' <summary>
     ''' Reads numbers written with either ',' or '.' as thousand or decimal separator. Only the last
@@ -107,11 +106,9 @@ L4:
         Return (0)
     End Function
     Public Function fe_yleisVal2desim(ByVal luku As String) As Double
-        Dim d As Double
         ' Int rounds down, so adding half a cent first rounds to the nearest cent: 12.346 gives
         ' 12.35, 12.344 gives 12.34 and -12.346 gives -12.35.
-        d = Int((fe_yleisVal(luku) + 0.005) * 100) / 100
-        Return (d)
+        Return (Int((fe_yleisVal(luku) + 0.005) * 100) / 100)
     End Function
 
     ''' <summary>
@@ -547,12 +544,12 @@ L0:
     mHakuavain = Trim(avain) & "="
     mArvo = ""
     Dim t As String = ""
-    Dim talo() As String
-    talo = System.IO.File.ReadAllLines(tiedosto)
+    Dim rivit() As String
+    rivit = System.IO.File.ReadAllLines(tiedosto)
     Dim i As Integer
 
-        For i = 0 To UBound(talo)
-            mRivi = SisainenTrim(talo(i))
+        For i = 0 To UBound(rivit)
+            mRivi = SisainenTrim(rivit(i))
             ' StartsWith with a string argument is case-sensitive, so the key must match in case.
             If mRivi.StartsWith(mHakuavain) Then
                 mArvo = mRivi.Substring(Len(mHakuavain))
