@@ -464,17 +464,17 @@ Module yhteiset
     Sub merkisto_LueANSItiedostoLeikepoydalle()
         'lukee ANSI tiedoston leikepöydalle
         Dim name As String = "c:\mirezo\roska.txt"
-        Dim monta As Integer
+        Dim tavu As Integer
         Dim tst As String = ""
         Using reader As New BinaryReader(File.Open(name, FileMode.Open))
 
             Do
                 Try
-                    monta = reader.ReadByte
+                    tavu = reader.ReadByte
                 Catch
                     Exit Do
                 End Try
-                tst = tst & Chr(monta)
+                tst = tst & Chr(tavu)
             Loop
         End Using
         Clipboard.SetText(tst)
@@ -746,7 +746,7 @@ Module yhteiset
     ''' </summary>
     Public Sub merkisto_LueANSItiedostoUnicodeTiedostoksi(ByVal tsto As String)
         'lukee ANSI tiedoston unicodeksi ja kirjoittaa sen tilapäistiedostoon
-        Dim monta As Integer = 0
+        Dim tavu As Integer = 0
         Dim st As String = ""
         Dim sty As String = ""
         ' The file name is joined to gAppPath with no separator added.
@@ -761,13 +761,13 @@ Module yhteiset
 
                 Do
                     Try
-                        monta = reader.ReadByte
+                        tavu = reader.ReadByte
                     Catch
                         Exit Do
                     End Try
 
-                    st = Chr(monta)
-                    sty = sty & ChrW(monta)
+                    st = Chr(tavu)
+                    sty = sty & ChrW(tavu)
                 Loop
                 writer1.Write(sty)
                 writer1.Close()
@@ -805,7 +805,7 @@ Module yhteiset
     ''' </summary>
     Public Function fe_etsiSana(ByVal rivi As String, ByVal monesko As Integer, ByVal erotin As String)
         On Error GoTo loppu
-        Dim pituus As Long
+        Dim paikka As Long
         Dim apu As String = ""
         Dim apu2 As String = ""
         Dim i As Long
@@ -818,11 +818,11 @@ Module yhteiset
         Next
         apu = erotin & rivi & apu2
         For i = 1 To monesko
-            pituus = InStr(apu, erotin)
-            apu = Mid(apu, CInt(pituus) + 1)
+            paikka = InStr(apu, erotin)
+            apu = Mid(apu, CInt(paikka) + 1)
         Next
-        pituus = InStr(apu, erotin)
-        apu = Left(apu, CInt(pituus - 1))
+        paikka = InStr(apu, erotin)
+        apu = Left(apu, CInt(paikka - 1))
         Return apu
 loppu:
     End Function
@@ -1117,14 +1117,14 @@ loppu:
     ''' Returns the 1-based position of the last occurrence, or 0 if there is none. ("1,2,3",
     ''' ",") gives 4.
     ''' </summary>
-    Public Function fe_cposr(ByVal tiedosto As String, ByVal etsittava As String) As Integer
+    Public Function fe_cposr(ByVal teksti As String, ByVal etsittava As String) As Integer
 
         ' palautetaan etsittävän merkkijonon viimeinen esiintymäpaikka
-        viimeinenPaikka = InStr(tiedosto, etsittava)
+        viimeinenPaikka = InStr(teksti, etsittava)
 
         If viimeinenPaikka > 0 Then
-            Do While (InStr(CInt(viimeinenPaikka + 1), tiedosto, etsittava) > 0)
-                viimeinenPaikka = InStr(CInt(viimeinenPaikka + 1), tiedosto, etsittava)
+            Do While (InStr(CInt(viimeinenPaikka + 1), teksti, etsittava) > 0)
+                viimeinenPaikka = InStr(CInt(viimeinenPaikka + 1), teksti, etsittava)
             Loop
         End If
         Return viimeinenPaikka
@@ -1139,7 +1139,7 @@ loppu:
         ' stringin luvun sinällään muunto euroksi
         Dim alku As String
         Dim paluu As String
-        Dim sana As String
+        Dim merkki As String
         Dim i As Integer
         alku = lahto.Trim
         paluu = ""
@@ -1148,9 +1148,9 @@ loppu:
 
         paluu = "," & paluu
         For i = alku.Length - 4 To 0 Step -1
-            sana = alku.Substring(i, 1)
-            If sana <> "," And sana <> "." And sana <> " " Then
-                paluu = sana & paluu
+            merkki = alku.Substring(i, 1)
+            If merkki <> "," And merkki <> "." And merkki <> " " Then
+                paluu = merkki & paluu
             End If
         Next i
 
@@ -1193,17 +1193,17 @@ loppu:
         ' nollia
 
         On Error GoTo loppu
-        Dim apua As String
-        Dim apuo As Integer
+        Dim nollat As String
+        Dim lkm As Integer
 
 
-        apuo = pituus - teksti.Length
-        If teksti.Length <= pituus Then apua = New String("0", apuo)
+        lkm = pituus - teksti.Length
+        If teksti.Length <= pituus Then nollat = New String("0", lkm)
 
         nollillaTaytetty = ""
 
         If teksti.Length <= pituus Then
-            nollillaTaytetty = apua & teksti
+            nollillaTaytetty = nollat & teksti
         Else
             If pituus > 0 Then
                 nollillaTaytetty = Right(teksti, pituus)
