@@ -138,8 +138,7 @@ Module yhteiset
     End Function
 
     Public Function fe_danske2408pvm_fi(ByVal rivi As String) As String
-        Dim pvm As String = Mid(rivi, 1, 6)
-        Return pvm
+        Return Mid(rivi, 1, 6)
     End Function
 
     ''' <summary>
@@ -186,8 +185,7 @@ Module yhteiset
     End Function
 
     Public Function fe_danske2408pvm(ByVal rivi As String) As String
-        Dim pvm As String = Mid(rivi, 1, 5)
-        Return pvm
+        Return Mid(rivi, 1, 5)
     End Function
 
     Public Function fe_danske2408summa(ByVal rivi As String) As String
@@ -489,8 +487,7 @@ Module yhteiset
         If Len(pvm) = 10 Then
             If Mid(pvm, 3, 1) = "/" Then
                 If Mid(pvm, 6, 1) = "/" Then
-                    Dim pvm2 As String = fe_KorvaaMerkki(pvm, "/", ".")
-                    If IsDate(pvm2) Then ok = True
+                    If IsDate(fe_KorvaaMerkki(pvm, "/", ".")) Then ok = True
                 End If
             End If
         End If
@@ -680,13 +677,11 @@ Module yhteiset
     ''' "000120" gives "120". Text made only of zeros, or empty text, gives "".
     ''' </summary>
     Public Function fe_etunollatpois(arvo As String) As Object
-        Dim mx As String = ""
         Dim j As String = ""
-        mx = arvo
         Dim i As Integer
-        For i = 1 To Len(mx)
-            If mx.Substring(i - 1, 1) <> "0" Then
-                j = mx.Substring(i - 1)
+        For i = 1 To Len(arvo)
+            If arvo.Substring(i - 1, 1) <> "0" Then
+                j = arvo.Substring(i - 1)
                 Exit For
             End If
         Next
@@ -782,12 +777,10 @@ Module yhteiset
     ''' </summary>
     Public Sub merkisto_KirjoitaBinaaritiedostoon(ByVal sw As BinaryWriter, ByVal teksti As String)
         Dim i As Integer
-        Dim text As String
-        text = teksti
 
-        If text.Length > 0 Then
-            For i = 1 To text.Length
-                Dim merkki As String = text.Substring(i - 1, 1)
+        If teksti.Length > 0 Then
+            For i = 1 To teksti.Length
+                Dim merkki As String = teksti.Substring(i - 1, 1)
 
                 sw.Write(merkki)
 
@@ -1047,16 +1040,14 @@ loppu:
     Public Function SisainenTrim(ByVal teksti As String) As String
         ' karsitaan välilyönnit
         Dim tunnus As String
-        Dim o As String
         Dim p As String
 
         Dim i As Integer
-        o = teksti
         tunnus = ""
         p = ""
-        If o.Length > 0 Then
-            For i = 0 To o.Length - 1
-                tunnus = o.Substring(i, 1)
+        If teksti.Length > 0 Then
+            For i = 0 To teksti.Length - 1
+                tunnus = teksti.Substring(i, 1)
                 If tunnus <> " " Then
                     p = p & tunnus
                 End If
@@ -1067,16 +1058,14 @@ loppu:
     Public Function SisainenTrim2(ByVal teksti As String) As String
         ' karsitaan välilyönnit
         Dim tunnus As String
-        Dim o As String
         Dim p As String
 
         Dim i As Integer
-        o = teksti
         tunnus = ""
         p = ""
-        If o.Length > 0 Then
-            For i = 0 To o.Length - 1
-                tunnus = o.Substring(i, 1)
+        If teksti.Length > 0 Then
+            For i = 0 To teksti.Length - 1
+                tunnus = teksti.Substring(i, 1)
                 ' Also drops Asc code 160, the no-break space in the usual Windows ANSI code
                 ' page.
                 If tunnus <> " " And Asc(tunnus) <> 160 Then
@@ -1093,17 +1082,15 @@ loppu:
     Public Function ilmanRivinvaihtoja(ByVal teksti As String) As String
         ' karsitaan ylimääräiset rivinvaihdot
         Dim tunnus As String
-        Dim o As String
         Dim p As String
 
         Dim i As Integer
-        o = teksti
         tunnus = ""
         p = ""
-        If Not o Is Nothing Then
-            If o.Length > 0 Then
-                For i = 0 To o.Length - 1
-                    tunnus = o.Substring(i, 1)
+        If Not teksti Is Nothing Then
+            If teksti.Length > 0 Then
+                For i = 0 To teksti.Length - 1
+                    tunnus = teksti.Substring(i, 1)
                     If Asc(tunnus) <> 10 And Asc(tunnus) <> 13 Then
                         p = p & tunnus
                     End If
@@ -1123,8 +1110,8 @@ loppu:
         viimeinenPaikka = InStr(teksti, etsittava)
 
         If viimeinenPaikka > 0 Then
-            Do While (InStr(CInt(viimeinenPaikka + 1), teksti, etsittava) > 0)
-                viimeinenPaikka = InStr(CInt(viimeinenPaikka + 1), teksti, etsittava)
+            Do While (InStr(viimeinenPaikka + 1, teksti, etsittava) > 0)
+                viimeinenPaikka = InStr(viimeinenPaikka + 1, teksti, etsittava)
             Loop
         End If
         Return viimeinenPaikka
@@ -1256,8 +1243,7 @@ loppu:
         If pituus > 0 Then
             apu = Left(teksti, pituus)
             If apu.Length < pituus Then
-                Dim apu2 = New String(" ", pituus - apu.Length)
-                apu = apu & apu2
+                apu = apu & New String(" ", pituus - apu.Length)
             End If
         End If
         Return apu
