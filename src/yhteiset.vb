@@ -138,8 +138,7 @@ Module yhteiset
     End Function
 
     Public Function fe_danske2408pvm_fi(ByVal rivi As String) As String
-        Dim pvm As String = Mid(rivi, 1, 6)
-        Return pvm
+        Return Mid(rivi, 1, 6)
     End Function
 
     ''' <summary>
@@ -186,8 +185,7 @@ Module yhteiset
     End Function
 
     Public Function fe_danske2408pvm(ByVal rivi As String) As String
-        Dim pvm As String = Mid(rivi, 1, 5)
-        Return pvm
+        Return Mid(rivi, 1, 5)
     End Function
 
     Public Function fe_danske2408summa(ByVal rivi As String) As String
@@ -464,17 +462,17 @@ Module yhteiset
     Sub merkisto_LueANSItiedostoLeikepoydalle()
         'lukee ANSI tiedoston leikepöydalle
         Dim name As String = "c:\mirezo\roska.txt"
-        Dim monta As Integer
+        Dim tavu As Integer
         Dim tst As String = ""
         Using reader As New BinaryReader(File.Open(name, FileMode.Open))
 
             Do
                 Try
-                    monta = reader.ReadByte
+                    tavu = reader.ReadByte
                 Catch
                     Exit Do
                 End Try
-                tst = tst & Chr(monta)
+                tst = tst & Chr(tavu)
             Loop
         End Using
         Clipboard.SetText(tst)
@@ -489,8 +487,7 @@ Module yhteiset
         If Len(pvm) = 10 Then
             If Mid(pvm, 3, 1) = "/" Then
                 If Mid(pvm, 6, 1) = "/" Then
-                    Dim pvm2 As String = fe_KorvaaMerkki(pvm, "/", ".")
-                    If IsDate(pvm2) Then ok = True
+                    If IsDate(fe_KorvaaMerkki(pvm, "/", ".")) Then ok = True
                 End If
             End If
         End If
@@ -680,13 +677,11 @@ Module yhteiset
     ''' "000120" gives "120". Text made only of zeros, or empty text, gives "".
     ''' </summary>
     Public Function fe_etunollatpois(arvo As String) As Object
-        Dim mx As String = ""
         Dim j As String = ""
-        mx = arvo
         Dim i As Integer
-        For i = 1 To Len(mx)
-            If mx.Substring(i - 1, 1) <> "0" Then
-                j = mx.Substring(i - 1)
+        For i = 1 To Len(arvo)
+            If arvo.Substring(i - 1, 1) <> "0" Then
+                j = arvo.Substring(i - 1)
                 Exit For
             End If
         Next
@@ -746,7 +741,7 @@ Module yhteiset
     ''' </summary>
     Public Sub merkisto_LueANSItiedostoUnicodeTiedostoksi(ByVal tsto As String)
         'lukee ANSI tiedoston unicodeksi ja kirjoittaa sen tilapäistiedostoon
-        Dim monta As Integer = 0
+        Dim tavu As Integer = 0
         Dim st As String = ""
         Dim sty As String = ""
         ' The file name is joined to gAppPath with no separator added.
@@ -761,13 +756,13 @@ Module yhteiset
 
                 Do
                     Try
-                        monta = reader.ReadByte
+                        tavu = reader.ReadByte
                     Catch
                         Exit Do
                     End Try
 
-                    st = Chr(monta)
-                    sty = sty & ChrW(monta)
+                    st = Chr(tavu)
+                    sty = sty & ChrW(tavu)
                 Loop
                 writer1.Write(sty)
                 writer1.Close()
@@ -782,12 +777,10 @@ Module yhteiset
     ''' </summary>
     Public Sub merkisto_KirjoitaBinaaritiedostoon(ByVal sw As BinaryWriter, ByVal teksti As String)
         Dim i As Integer
-        Dim text As String
-        text = teksti
 
-        If text.Length > 0 Then
-            For i = 1 To text.Length
-                Dim merkki As String = text.Substring(i - 1, 1)
+        If teksti.Length > 0 Then
+            For i = 1 To teksti.Length
+                Dim merkki As String = teksti.Substring(i - 1, 1)
 
                 sw.Write(merkki)
 
@@ -805,7 +798,7 @@ Module yhteiset
     ''' </summary>
     Public Function fe_etsiSana(ByVal rivi As String, ByVal monesko As Integer, ByVal erotin As String)
         On Error GoTo loppu
-        Dim pituus As Long
+        Dim paikka As Long
         Dim apu As String = ""
         Dim apu2 As String = ""
         Dim i As Long
@@ -818,11 +811,11 @@ Module yhteiset
         Next
         apu = erotin & rivi & apu2
         For i = 1 To monesko
-            pituus = InStr(apu, erotin)
-            apu = Mid(apu, CInt(pituus) + 1)
+            paikka = InStr(apu, erotin)
+            apu = Mid(apu, CInt(paikka) + 1)
         Next
-        pituus = InStr(apu, erotin)
-        apu = Left(apu, CInt(pituus - 1))
+        paikka = InStr(apu, erotin)
+        apu = Left(apu, CInt(paikka - 1))
         Return apu
 loppu:
     End Function
@@ -1047,16 +1040,14 @@ loppu:
     Public Function SisainenTrim(ByVal teksti As String) As String
         ' karsitaan välilyönnit
         Dim tunnus As String
-        Dim o As String
         Dim p As String
 
         Dim i As Integer
-        o = teksti
         tunnus = ""
         p = ""
-        If o.Length > 0 Then
-            For i = 0 To o.Length - 1
-                tunnus = o.Substring(i, 1)
+        If teksti.Length > 0 Then
+            For i = 0 To teksti.Length - 1
+                tunnus = teksti.Substring(i, 1)
                 If tunnus <> " " Then
                     p = p & tunnus
                 End If
@@ -1067,16 +1058,14 @@ loppu:
     Public Function SisainenTrim2(ByVal teksti As String) As String
         ' karsitaan välilyönnit
         Dim tunnus As String
-        Dim o As String
         Dim p As String
 
         Dim i As Integer
-        o = teksti
         tunnus = ""
         p = ""
-        If o.Length > 0 Then
-            For i = 0 To o.Length - 1
-                tunnus = o.Substring(i, 1)
+        If teksti.Length > 0 Then
+            For i = 0 To teksti.Length - 1
+                tunnus = teksti.Substring(i, 1)
                 ' Also drops Asc code 160, the no-break space in the usual Windows ANSI code
                 ' page.
                 If tunnus <> " " And Asc(tunnus) <> 160 Then
@@ -1093,17 +1082,15 @@ loppu:
     Public Function ilmanRivinvaihtoja(ByVal teksti As String) As String
         ' karsitaan ylimääräiset rivinvaihdot
         Dim tunnus As String
-        Dim o As String
         Dim p As String
 
         Dim i As Integer
-        o = teksti
         tunnus = ""
         p = ""
-        If Not o Is Nothing Then
-            If o.Length > 0 Then
-                For i = 0 To o.Length - 1
-                    tunnus = o.Substring(i, 1)
+        If Not teksti Is Nothing Then
+            If teksti.Length > 0 Then
+                For i = 0 To teksti.Length - 1
+                    tunnus = teksti.Substring(i, 1)
                     If Asc(tunnus) <> 10 And Asc(tunnus) <> 13 Then
                         p = p & tunnus
                     End If
@@ -1117,14 +1104,14 @@ loppu:
     ''' Returns the 1-based position of the last occurrence, or 0 if there is none. ("1,2,3",
     ''' ",") gives 4.
     ''' </summary>
-    Public Function fe_cposr(ByVal tiedosto As String, ByVal etsittava As String) As Integer
+    Public Function fe_cposr(ByVal teksti As String, ByVal etsittava As String) As Integer
 
         ' palautetaan etsittävän merkkijonon viimeinen esiintymäpaikka
-        viimeinenPaikka = InStr(tiedosto, etsittava)
+        viimeinenPaikka = InStr(teksti, etsittava)
 
         If viimeinenPaikka > 0 Then
-            Do While (InStr(CInt(viimeinenPaikka + 1), tiedosto, etsittava) > 0)
-                viimeinenPaikka = InStr(CInt(viimeinenPaikka + 1), tiedosto, etsittava)
+            Do While (InStr(viimeinenPaikka + 1, teksti, etsittava) > 0)
+                viimeinenPaikka = InStr(viimeinenPaikka + 1, teksti, etsittava)
             Loop
         End If
         Return viimeinenPaikka
@@ -1139,7 +1126,7 @@ loppu:
         ' stringin luvun sinällään muunto euroksi
         Dim alku As String
         Dim paluu As String
-        Dim sana As String
+        Dim merkki As String
         Dim i As Integer
         alku = lahto.Trim
         paluu = ""
@@ -1148,9 +1135,9 @@ loppu:
 
         paluu = "," & paluu
         For i = alku.Length - 4 To 0 Step -1
-            sana = alku.Substring(i, 1)
-            If sana <> "," And sana <> "." And sana <> " " Then
-                paluu = sana & paluu
+            merkki = alku.Substring(i, 1)
+            If merkki <> "," And merkki <> "." And merkki <> " " Then
+                paluu = merkki & paluu
             End If
         Next i
 
@@ -1193,17 +1180,17 @@ loppu:
         ' nollia
 
         On Error GoTo loppu
-        Dim apua As String
-        Dim apuo As Integer
+        Dim nollat As String
+        Dim lkm As Integer
 
 
-        apuo = pituus - teksti.Length
-        If teksti.Length <= pituus Then apua = New String("0", apuo)
+        lkm = pituus - teksti.Length
+        If teksti.Length <= pituus Then nollat = New String("0", lkm)
 
         nollillaTaytetty = ""
 
         If teksti.Length <= pituus Then
-            nollillaTaytetty = apua & teksti
+            nollillaTaytetty = nollat & teksti
         Else
             If pituus > 0 Then
                 nollillaTaytetty = Right(teksti, pituus)
@@ -1256,8 +1243,7 @@ loppu:
         If pituus > 0 Then
             apu = Left(teksti, pituus)
             If apu.Length < pituus Then
-                Dim apu2 = New String(" ", pituus - apu.Length)
-                apu = apu & apu2
+                apu = apu & New String(" ", pituus - apu.Length)
             End If
         End If
         Return apu
