@@ -11,7 +11,7 @@ Partial Public Class frmVerkkotiliote
         Dim pvm As String
         Dim selite As String
         Dim maara As String
-        Dim Kohdenumero As String
+        Dim lahdetili As String
         Dim kohdetili As String
         Dim alku As Integer
         Dim aineistorivi As String
@@ -146,9 +146,9 @@ Partial Public Class frmVerkkotiliote
                 ' counterpart is left as "????" for manual entry.
                 If maara.Contains("-") Then
                     kohdetili = "????"
-                    Kohdenumero = txtTili.Text
+                    lahdetili = txtTili.Text
                 Else
-                    Kohdenumero = "????"
+                    lahdetili = "????"
                     kohdetili = txtTili.Text
                 End If
 
@@ -185,19 +185,19 @@ Partial Public Class frmVerkkotiliote
                         feeStr = fe_etsiSana(s, 2, "€").trim
                         s = fe_etsiSana(s, 1, ":").trim
 
-                        If Kohdenumero = "????" Then
+                        If lahdetili = "????" Then
                             ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, "", kohdetili, "****", maara)
 
                             ' Incoming 100.00 with a 1.50 fee gives a bank row of 100.00, a
                             ' counter row of 101.50 and a fee row of 1.50. Format uses the current
                             ' culture's decimal separator.
                             maara = Format(fe_yleisVal(maara) + fe_yleisVal(feeStr), "0.00")
-                            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, "", "****", Kohdenumero, maara)
+                            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, "", "****", lahdetili, maara)
 
                             ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, s, "", "????", "****", feeStr)
 
                         Else
-                            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, "", "****", Kohdenumero, maara)
+                            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, "", "****", lahdetili, maara)
 
                             ' Outgoing 100.00 with a 1.50 fee gives a bank row of 100.00, a
                             ' counter row of 98.50 and a fee row of 1.50, so counter plus fee
@@ -209,10 +209,10 @@ Partial Public Class frmVerkkotiliote
                         End If
 
                     Else
-                        ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, s, kohdetili, Kohdenumero, maara)
+                        ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, s, kohdetili, lahdetili, maara)
                     End If
                 Else
-                    ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, s, kohdetili, Kohdenumero, maara)
+                    ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, s, kohdetili, lahdetili, maara)
                 End If
             End If
         Next
