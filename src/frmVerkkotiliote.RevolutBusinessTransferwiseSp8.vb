@@ -224,10 +224,10 @@ Partial Public Class frmVerkkotiliote
     ''' searched on the lines above it.
     ''' </summary>
     Public Sub tulk_transferwise()
-        Dim pvm, selite, maara, Kohdenumero, kohdetili, s As String
+        Dim pvm, selite, maara, lahdetili, kohdetili, s As String
         Dim Aineistorivi As String
         Dim aineistorivit() As String
-        Dim desCount As Integer
+        Dim Paikka As Integer
         Dim poimintarivi As Boolean
         Dim n As Integer
 
@@ -252,8 +252,8 @@ Partial Public Class frmVerkkotiliote
             poimintarivi = False
 
             If Len(Aineistorivi) > 16 Then
-                desCount = InStr(Aineistorivi, " EUR ")
-                If desCount > 0 Then
+                Paikka = InStr(Aineistorivi, " EUR ")
+                If Paikka > 0 Then
                     ' An amount line contains " EUR " and also ends in " EUR". Its first word is
                     ' the amount.
                     If Aineistorivi.Substring(Len(Aineistorivi) - 4) = " EUR" Then
@@ -280,16 +280,16 @@ Partial Public Class frmVerkkotiliote
 
                     If Aineistorivi.StartsWith("Received money from") Then
                         selite = Aineistorivi.Substring(19).Trim
-                        desCount = InStr(selite, " with reference")
-                        If desCount > 0 Then
-                            selite = selite.Substring(0, desCount - 1).Trim
+                        Paikka = InStr(selite, " with reference")
+                        If Paikka > 0 Then
+                            selite = selite.Substring(0, Paikka - 1).Trim
                         End If
 
                     End If
 
                     If Aineistorivi.StartsWith("Card transaction of") Then
-                        desCount = InStr(Aineistorivi, " by ")
-                        selite = Aineistorivi.Substring(desCount + 3).Trim
+                        Paikka = InStr(Aineistorivi, " by ")
+                        selite = Aineistorivi.Substring(Paikka + 3).Trim
                     End If
 
                     If Aineistorivi.StartsWith("Sent money to") Then
@@ -302,8 +302,8 @@ Partial Public Class frmVerkkotiliote
 
                     If selite <> "" Then Exit Do
 
-                    desCount = InStr(Aineistorivi, " EUR ")
-                    If desCount > 0 Then
+                    Paikka = InStr(Aineistorivi, " EUR ")
+                    If Paikka > 0 Then
                         If Aineistorivi.Substring(Len(Aineistorivi) - 4) = " EUR" Then
                             selite = aineistorivit(n + 1)
                             ' Another amount line came before any known description. The line just
@@ -319,15 +319,15 @@ Partial Public Class frmVerkkotiliote
 
                 If maara.Contains("-") Then
                     kohdetili = "????"
-                    Kohdenumero = txtTili.Text
+                    lahdetili = txtTili.Text
                     maara = fe_KorvaaMerkki(maara, "-", "")
                 Else
-                    Kohdenumero = "????"
+                    lahdetili = "????"
                     kohdetili = txtTili.Text
                 End If
                 maara = maara.Trim
 
-                ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, s, kohdetili, Kohdenumero, maara)
+                ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite, s, kohdetili, lahdetili, maara)
 
             End If
             n = n - 1
