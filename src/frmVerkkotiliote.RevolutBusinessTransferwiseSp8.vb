@@ -343,10 +343,10 @@ Partial Public Class frmVerkkotiliote
         ' poikkeuksena, että ei tarvitse olla kuudes merkki 0 -> sallitaan kaikki
 
         Dim as1, aineisto() As String
-        Dim as2, as3, pvm, selite, kohdetili, Kohdenumero, summa As String
+        Dim as2, selite1, pvm, selite2, kohdetili, lahdetili, summa As String
         Dim laskuri As Integer
         Dim jatko As Boolean
-        Dim summaL As Double
+        Dim saldo As Double
         Dim tosLaji As String
         Dim kstPaikka, lsNro As String
         Dim Paikka As Integer
@@ -360,12 +360,12 @@ Partial Public Class frmVerkkotiliote
 
         aineisto = as1.Split(vbLf)
 
-        summaL = fe_yleisVal(txtAlkuSaldo.Text)
+        saldo = fe_yleisVal(txtAlkuSaldo.Text)
 
         laskuri = 1
         summa = ""
-        as3 = ""
-        selite = ""
+        selite1 = ""
+        selite2 = ""
         Dim tuloste2 As Boolean
         tuloste2 = False
 
@@ -390,10 +390,10 @@ Partial Public Class frmVerkkotiliote
                     If as2.Substring(0, 5) = pvm.Substring(0, 5) Then
 
                         If Len(as2) > 5 Then
-                            as3 = as2.Substring(5, Len(as2) - 5).Trim
+                            selite1 = as2.Substring(5, Len(as2) - 5).Trim
                         Else
                             ' laskujen tilulta maksuun siirto # 88
-                            as3 = aineisto(n + 1)
+                            selite1 = aineisto(n + 1)
                             ' A line holding only the date takes its description from the next
                             ' line. tuloste2 then makes the description be read again relative to
                             ' the entry number.
@@ -404,18 +404,18 @@ Partial Public Class frmVerkkotiliote
                     Else
                         If InStr(as2, " " + pvm.Substring(0, 5) + " ") <> 0 Then
                             Paikka = InStr(as2, " " + pvm.Substring(0, 5) + " ")
-                            as3 = as2.Substring(Paikka - 1 + 6, Len(as2) - Paikka + 1 - 6).Trim
-                            If as3 = "702 OTTO" Then
+                            selite1 = as2.Substring(Paikka - 1 + 6, Len(as2) - Paikka + 1 - 6).Trim
+                            If selite1 = "702 OTTO" Then
                                 If aineisto(n + 1) = "LÄHTEVÄT MAKSUT 1 KPL" Then tuloste2 = True '...ettei tule tuplarivi paluu
                             End If
 
                         End If
                     End If
-                    If as3 = "" Then
+                    If selite1 = "" Then
                         If as2.StartsWith("720 ") Then
-                            as3 = aineisto(n - 1)
+                            selite1 = aineisto(n - 1)
                         ElseIf as2.StartsWith("710 ") Then
-                            as3 = aineisto(n - 1)
+                            selite1 = aineisto(n - 1)
                         End If
                     End If
 
@@ -443,28 +443,28 @@ Partial Public Class frmVerkkotiliote
                         ' starts with a sign, otherwise one line further on.
                         If (aineisto(n + 1).StartsWith("+") Or aineisto(n + 1).StartsWith("-")) Then
                             summa = aineisto(n + 1)
-                            If tuloste2 = True Then as3 = aineisto(n + 2)
+                            If tuloste2 = True Then selite1 = aineisto(n + 2)
                         Else
                             'Laskuriarvo sarakkeessa 1   kunhan sarakkeet ei ole kulmasulkujen välissä
                             summa = aineisto(n + 2)
-                            If tuloste2 = True Then as3 = aineisto(n + 3)
+                            If tuloste2 = True Then selite1 = aineisto(n + 3)
                         End If
                     Else
                         summa = as2.Substring(Len(Str(laskuri).Trim)).Trim
-                        If tuloste2 = True Then as3 = aineisto(n + 1)
+                        If tuloste2 = True Then selite1 = aineisto(n + 1)
                     End If
                 End If
 
 
                 'ei tarvita ALV tietoa # 457
-                as3 = yhteiset.fe_KorvaaMerkki(as3 + " ", "/J ", "").Trim  ' lisätty yksi merkki haku ja korvaus tapahtuu
+                selite1 = yhteiset.fe_KorvaaMerkki(selite1 + " ", "/J ", "").Trim  ' lisätty yksi merkki haku ja korvaus tapahtuu
                 ' The added space lets a marker at the very end match. Requiring the space after
                 ' the marker keeps "/J " from cutting into "/JE".
-                as3 = yhteiset.fe_KorvaaMerkki(as3 + " ", "/A ", "").Trim
-                as3 = yhteiset.fe_KorvaaMerkki(as3 + " ", "/JE ", "").Trim
+                selite1 = yhteiset.fe_KorvaaMerkki(selite1 + " ", "/A ", "").Trim
+                selite1 = yhteiset.fe_KorvaaMerkki(selite1 + " ", "/JE ", "").Trim
 
-                If as3.EndsWith(" /K") Then
-                    as3 = Mid(as3, 1, Len(as3) - 3).Trim
+                If selite1.EndsWith(" /K") Then
+                    selite1 = Mid(selite1, 1, Len(selite1) - 3).Trim
                 End If
 
                 If chkDebug.Checked Then
@@ -472,20 +472,20 @@ Partial Public Class frmVerkkotiliote
                     ' txtAlkuSaldo rises with incoming amounts and falls with outgoing ones. In
                     ' debug mode the balance replaces the cost centre and the entry number
                     ' replaces the entry type on every row written.
-                    summaL += fe_yleisVal(summa)
-                    kstPaikka = Trim(CStr(summaL))
+                    saldo += fe_yleisVal(summa)
+                    kstPaikka = Trim(CStr(saldo))
                     tosLaji = Str(laskuri).Trim
                 End If
 
                 If summa.StartsWith("-") Then
                     summa = summa.Substring(1)
                     kohdetili = "????"
-                    Kohdenumero = txtTili.Text
+                    lahdetili = txtTili.Text
                 Else
                     ' Both branches drop the first character, so the amount must start with + or
                     ' -. The If above has already read the sign into the account choice.
                     summa = summa.Substring(1)
-                    Kohdenumero = "????"
+                    lahdetili = "????"
                     kohdetili = txtTili.Text
                 End If
 
@@ -494,30 +494,30 @@ Partial Public Class frmVerkkotiliote
                 ' lisäselvitykseksi: 
                 '       korjaa erolukupuoltaisuus ja poista lisäselvitystä vastaava summaselvitys
                 If tuloste2 Then
-                    If as3.StartsWith("PANOT KIRJAUSPÄIVÄN ALUSTA") Then
+                    If selite1.StartsWith("PANOT KIRJAUSPÄIVÄN ALUSTA") Then
                         ' This searches forward for "Tiliöinti EUR" and uses the line after it.
                         ' Without a match the description is kept.
                         For m As Integer = n To UBound(aineisto) - 1
                             ' joskus lopussa
                             'Tiliöinti EUR
                             If aineisto(m) = "Tiliöinti EUR" Then
-                                as3 = aineisto(m + 1)
+                                selite1 = aineisto(m + 1)
                                 Exit For
                             End If
                         Next
                     End If
-                    If as3.EndsWith(" - *") Then
-                        as3 = as3.Substring(0, Len(as3) - 4)
+                    If selite1.EndsWith(" - *") Then
+                        selite1 = selite1.Substring(0, Len(selite1) - 4)
 
                         as2 = yhteiset.fe_mk(summa)
                         as2 = yhteiset.fe_KorvaaMerkki(as2, ",", ".")
                         ' The dotted amount and one separator are cut from the end of the
                         ' description. For amounts over six characters, one more character is cut.
-                        If yhteiset.SisainenTrim(as3).EndsWith(as2) Then
+                        If yhteiset.SisainenTrim(selite1).EndsWith(as2) Then
                             If Len(as2) > 6 Then as2 = as2 & " "
 
                             ' jos vienti negatiivinen ja selkoilmoitus "- 5,00"
-                            as3 = as3.Substring(0, Len(as3) - Len(as2) - 1)
+                            selite1 = selite1.Substring(0, Len(selite1) - Len(as2) - 1)
                         End If
                     End If
                 End If
@@ -525,15 +525,15 @@ Partial Public Class frmVerkkotiliote
                 If tosLaji = "" Then tosLaji = EntryTypeBox.Text
                 If kstPaikka = "" Then kstPaikka = txtKustP.Text
 
-                ResultGrid.Rows.Add(txtTosno.Text, pvm, tosLaji, kstPaikka, lsNro, as3, selite, kohdetili, Kohdenumero, summa)
+                ResultGrid.Rows.Add(txtTosno.Text, pvm, tosLaji, kstPaikka, lsNro, selite1, selite2, kohdetili, lahdetili, summa)
 
 
                 ' Everything is reset per row, including tuloste2, so a flag set while scanning
                 ' applies only to the next row written.
                 laskuri += 1
                 summa = ""
-                as3 = ""
-                selite = ""
+                selite1 = ""
+                selite2 = ""
                 tuloste2 = False
             End If
         Next
