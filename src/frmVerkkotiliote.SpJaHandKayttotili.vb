@@ -7,15 +7,15 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Public Sub tulk_sp()
         Dim rivi As String, rit() As String, a As Long
-        Dim Tosend, apu As String
-        Dim ikS As Long
-        Dim VSLN As String
-        Dim Tekstit, tstms, tstks, summa As String
+        Dim vuosi, apu As String
+        Dim laskuri As Long
+        Dim selite2 As String
+        Dim selite1, debet, kredit, summa As String
 
-        ikS = 1
-        Tosend = ""
-        Tekstit = ""
-        VSLN = ""
+        laskuri = 1
+        vuosi = ""
+        selite1 = ""
+        selite2 = ""
 
         ' Split on CR only. Each later element begins with the LF of a CRLF pair, which the next
         ' loop strips. Element 0 has none, so that loop starts at 1.
@@ -32,17 +32,17 @@ Partial Public Class frmVerkkotiliote
             ' space before positive numbers, hence the Trim. If its second word is a signed amount
             ' with two decimals, the line is replaced by that amount alone so the amount loop
             ' later finds it. A numbered line with no second word only advances the counter.
-            If fe_etsiSana(rit(a), 1, " ") = Str(ikS).Trim Then
+            If fe_etsiSana(rit(a), 1, " ") = Str(laskuri).Trim Then
                 apu = fe_etsiSana(rit(a), 2, " ")
                 If apu = "" Then
-                    ikS = ikS + 1
+                    laskuri = laskuri + 1
                 Else
                     If Len(apu) > 3 Then
                         If apu.Substring(0, 1) = "+" Or apu.Substring(0, 1) = "-" Then
                             If apu.Substring(Len(apu) - 3, 1) = "," Then
                                 rit(a) = apu
 
-                                ikS = ikS + 1
+                                laskuri = laskuri + 1
 
                             End If
                         End If
@@ -60,82 +60,82 @@ Partial Public Class frmVerkkotiliote
 
             ' Dates are completed with the year found so far, so the Nro or Period line must come
             ' before the transactions.
-            If Tosend = "" Then
+            If vuosi = "" Then
                 If rit(a) = "Nro" Then
                     If InStr(rit(a + 1), "/") > 0 Then
-                        Tosend = fe_etsiSana(rit(a + 1), 2, "/")
+                        vuosi = fe_etsiSana(rit(a + 1), 2, "/")
                         ' The year is kept only if passing it through fe_yleisVal and Str gives
                         ' back the same text. Otherwise it is cleared and later lines are searched
                         ' again.
-                        If Tosend <> Str(EuroYht.fe_yleisVal(Tosend)).Trim Then
-                            Tosend = ""
+                        If vuosi <> Str(EuroYht.fe_yleisVal(vuosi)).Trim Then
+                            vuosi = ""
                         End If
                     End If
                 End If
                 If rit(a) = "Period" Then
-                    Tosend = fe_etsiSanaOik(rit(a + 1), 1, ".")
+                    vuosi = fe_etsiSanaOik(rit(a + 1), 1, ".")
                 End If
             End If
 
             If Len(rivi) = 5 Then
                 If rivi.Substring(2, 1) = "." Then
-                    Dim pvm As String = rivi + "." + Tosend
+                    Dim pvm As String = rivi + "." + vuosi
 
                     If fe_isdate(pvm) Then
 
                         ' A second date line directly below replaces the first and is consumed, so
                         ' the row gets the later date.
                         If Len(rit(a + 1)) = 5 Then
-                            If fe_isdate(rit(a + 1) + "." + Tosend) Then
+                            If fe_isdate(rit(a + 1) + "." + vuosi) Then
 
-                                pvm = rit(a + 1) + "." + Tosend
+                                pvm = rit(a + 1) + "." + vuosi
                                 a = a + 1
                             End If
                         End If
                         a = a + 1
 
-                        Tekstit = rit(a)
+                        selite1 = rit(a)
 
                         ' Each suffix is removed at most once, in the order /J, /A, /K. "X/A/J"
                         ' becomes "X", but "X/J/A" keeps "X/J".
-                        If Tekstit.EndsWith("/J") Then
-                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
+                        If selite1.EndsWith("/J") Then
+                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
                         End If
-                        If Tekstit.EndsWith("/A") Then
-                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
+                        If selite1.EndsWith("/A") Then
+                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
                         End If
-                        If Tekstit.EndsWith("/K") Then
-                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
+                        If selite1.EndsWith("/K") Then
+                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
                         End If
 
                         a = a + 1
-                        VSLN = rit(a)
+                        selite2 = rit(a)
 
                         ' After a 706 or 720 code line, the reference is the next line. A 710 line
                         ' gives way to the following line only if that line is longer than 3
                         ' characters. A 710 or 721 code on the next line makes the line after it
                         ' the reference.
-                        If VSLN.StartsWith("706 ") Or VSLN.StartsWith("720 ") Then
+                        If selite2.StartsWith("706 ") Or selite2.StartsWith("720 ") Then
                             a = a + 1
-                            VSLN = rit(a)
+                            selite2 = rit(a)
                         Else
 
                             If rit(a).StartsWith("710 ") Then
                                 If Len(rit(a + 1)) > 3 Then
-                                    VSLN = rit(a + 1)
+                                    selite2 = rit(a + 1)
                                     a = a + 1
                                 Else
-                                    VSLN = rit(a)
+                                    selite2 = rit(a)
                                 End If
                             Else
 
 
                                 If rit(a + 1).StartsWith("710 ") Then
-                                    VSLN = rit(a + 2)
+                                    selite2 = rit(a + 2)
                                     a = a + 2
                                 Else
                                     If rit(a + 1).StartsWith("721 ") Then
-                                        VSLN = rit(a + 2)
+                                        selite2 = rit(a + 2)
                                         a = a + 2
                                     End If
                                 End If
@@ -144,16 +144,16 @@ Partial Public Class frmVerkkotiliote
 
                         ' Takes the following line without advancing a, so the amount search still
                         ' starts from here.
-                        If VSLN = "GIRERING" Then
-                            VSLN = rit(a + 1)
+                        If selite2 = "GIRERING" Then
+                            selite2 = rit(a + 1)
                         End If
 
                         ' Both prefixes are exactly 10 characters long, hence Substring(10).
-                        If VSLN.StartsWith("REFERENS= ") Then
-                            VSLN = VSLN.Substring(10).Trim
+                        If selite2.StartsWith("REFERENS= ") Then
+                            selite2 = selite2.Substring(10).Trim
                         End If
-                        If VSLN.StartsWith("ARK.KOD = ") Then
-                            VSLN = VSLN.Substring(10).Trim
+                        If selite2.StartsWith("ARK.KOD = ") Then
+                            selite2 = selite2.Substring(10).Trim
                         End If
 
                         ' The amount line starts with + or -, has a digit next and a comma third
@@ -171,13 +171,13 @@ Partial Public Class frmVerkkotiliote
                                             summa = SisainenTrim(summa)
                                             If rit(a).StartsWith("-") Then
 
-                                                ' A minus amount puts txtTili in tstks and "????" in
-                                                ' tstms. A plus amount swaps them.
-                                                tstms = "????"
-                                                tstks = txtTili.Text
+                                                ' A minus amount puts txtTili in kredit and "????" in
+                                                ' debet. A plus amount swaps them.
+                                                debet = "????"
+                                                kredit = txtTili.Text
                                             Else
-                                                tstms = txtTili.Text
-                                                tstks = "????"
+                                                debet = txtTili.Text
+                                                kredit = "????"
                                             End If
 
                                             Exit Do
@@ -189,9 +189,9 @@ Partial Public Class frmVerkkotiliote
 
                         Loop
 
-                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
+                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, debet, kredit, summa)
 
-                        ikS = ikS + 1
+                        laskuri = laskuri + 1
 
                     End If
 
