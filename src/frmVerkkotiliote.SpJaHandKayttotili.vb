@@ -211,16 +211,16 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Sub tulk_sp2()
         Dim rivi As String, rit() As String, a As Long
-        Dim Tosend As String
-        Dim VSLN As String
+        Dim vuosi As String
+        Dim selite2 As String
         Dim pvm As String
-        Dim Tekstit, tstms, tstks, summa As String
+        Dim selite1, debet, kredit, summa As String
 
         Dim telkm As Long
 
-        Tosend = ""
-        Tekstit = ""
-        VSLN = ""
+        vuosi = ""
+        selite1 = ""
+        selite2 = ""
         rit = txtLahdeAineisto.Text.Split(Chr(13))
 
         For a = 1 To UBound(rit)
@@ -233,23 +233,23 @@ Partial Public Class frmVerkkotiliote
 
             rivi = rit(a)
 
-            If Tosend = "" Then
+            If vuosi = "" Then
                 If rit(a) = "Nro" Then
                     If InStr(rit(a + 1), "/") > 0 Then
-                        Tosend = fe_etsiSana(rit(a + 1), 2, "/")
-                        If Tosend <> Str(EuroYht.fe_yleisVal(Tosend)).Trim Then
-                            Tosend = ""
+                        vuosi = fe_etsiSana(rit(a + 1), 2, "/")
+                        If vuosi <> Str(EuroYht.fe_yleisVal(vuosi)).Trim Then
+                            vuosi = ""
                         End If
                     End If
                 End If
                 If rit(a) = "Period" Then
-                    Tosend = fe_etsiSanaOik(rit(a + 1), 1, ".")
+                    vuosi = fe_etsiSanaOik(rit(a + 1), 1, ".")
                 End If
                 ' Single-line form, as in the example: the text after "/" is cut at the first
                 ' space, giving "008". No numeric check is applied here.
                 If rivi.StartsWith("Nro ") Then          'Nro 003/008 0150Osuus
-                    Tosend = fe_etsiSana(rivi, 2, "/")
-                    Tosend = fe_etsiSana(Tosend, 1, " ")
+                    vuosi = fe_etsiSana(rivi, 2, "/")
+                    vuosi = fe_etsiSana(vuosi, 1, " ")
                 End If
             End If
 
@@ -257,7 +257,7 @@ Partial Public Class frmVerkkotiliote
             If Len(rivi) < 30 And Len(rivi) > 10 Then
                 If rivi.Substring(2, 1) = "." Then
                     If rivi.Substring(5, 1) = " " Then
-                        pvm = rivi.Substring(0, 5) + "." + Tosend
+                        pvm = rivi.Substring(0, 5) + "." + vuosi
                         If fe_isdate(pvm) Then
                             ' The 17-character filler plus " A " pushes the date to the third
                             ' space-separated word, which the Len(rivi) > 30 block expects. A line
@@ -273,7 +273,7 @@ Partial Public Class frmVerkkotiliote
             If Len(rivi) = 5 Then
                 If rivi.Substring(2, 1) = "." Then
 
-                    pvm = rivi.Substring(0, 5) + "." + Tosend
+                    pvm = rivi.Substring(0, 5) + "." + vuosi
                     If fe_isdate(pvm) Then
                         a = a + 2
                         ' The description comes from two lines below the date, and the line in
@@ -301,7 +301,7 @@ Partial Public Class frmVerkkotiliote
                 End If
 
 
-                If fe_isdate(pvm & "." & Tosend) Then
+                If fe_isdate(pvm & "." & vuosi) Then
 
                     ' This counts only rows with a valid date. The numbered amount lines below are
                     ' matched against it.
@@ -311,65 +311,65 @@ Partial Public Class frmVerkkotiliote
                     ' space after it. In "33333333333333333 A 15.03 MAKSU" the date is found at
                     ' 21, and Substring(26) gives "MAKSU".
                     Dim pssn As Integer = InStr(rivi, pvm)
-                    Tekstit = Trim(rivi.Substring(pssn + 5))
+                    selite1 = Trim(rivi.Substring(pssn + 5))
 
                     ' If the text is only this code, the line above is used as the description.
-                    If Tekstit = "710 TILISIIRTO" Then
-                        Tekstit = rit(a - 1)
+                    If selite1 = "710 TILISIIRTO" Then
+                        selite1 = rit(a - 1)
                     End If
-                    pvm = pvm & "." & Tosend
+                    pvm = pvm & "." & vuosi
 
                     If fe_isdate(pvm) Then
 
                         ' The order here is /A, /K, /J, unlike tulk_sp, so "X/J/A" becomes "X".
-                        If Tekstit.EndsWith("/A") Then
-                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
+                        If selite1.EndsWith("/A") Then
+                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
                         End If
-                        If Tekstit.EndsWith("/K") Then
-                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
+                        If selite1.EndsWith("/K") Then
+                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
                         End If
-                        If Tekstit.EndsWith("/J") Then
-                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
+                        If selite1.EndsWith("/J") Then
+                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
                         End If
                         a = a + 1
-                        VSLN = rit(a)
+                        selite2 = rit(a)
 
-                        If VSLN.StartsWith("706 ") Or VSLN.StartsWith("720 ") Then
+                        If selite2.StartsWith("706 ") Or selite2.StartsWith("720 ") Then
                             a = a + 1
-                            VSLN = rit(a)
+                            selite2 = rit(a)
                         Else
 
                             If rit(a).StartsWith("710 ") Then
                                 If Len(rit(a + 1)) > 3 Then
-                                    VSLN = rit(a + 1)
+                                    selite2 = rit(a + 1)
                                     a = a + 1
                                 Else
-                                    VSLN = rit(a)
+                                    selite2 = rit(a)
                                 End If
                             Else
 
 
                                 If rit(a + 1).StartsWith("710 ") Then
-                                    VSLN = rit(a + 2)
+                                    selite2 = rit(a + 2)
                                     a = a + 2
                                 Else
                                     If rit(a + 1).StartsWith("721 ") Then
-                                        VSLN = rit(a + 2)
+                                        selite2 = rit(a + 2)
                                         a = a + 2
                                     End If
                                 End If
                             End If
                         End If
 
-                        If VSLN = "GIRERING" Then
-                            VSLN = rit(a + 1)
+                        If selite2 = "GIRERING" Then
+                            selite2 = rit(a + 1)
                         End If
 
-                        If VSLN.StartsWith("REFERENS= ") Then
-                            VSLN = VSLN.Substring(10).Trim
+                        If selite2.StartsWith("REFERENS= ") Then
+                            selite2 = selite2.Substring(10).Trim
                         End If
-                        If VSLN.StartsWith("ARK.KOD = ") Then
-                            VSLN = VSLN.Substring(10).Trim
+                        If selite2.StartsWith("ARK.KOD = ") Then
+                            selite2 = selite2.Substring(10).Trim
                         End If
 
                         summa = ""
@@ -383,11 +383,11 @@ Partial Public Class frmVerkkotiliote
                                             summa = SisainenTrim(summa)
                                             If rit(a).StartsWith("-") Then
 
-                                                tstms = "????"
-                                                tstks = txtTili.Text
+                                                debet = "????"
+                                                kredit = txtTili.Text
                                             Else
-                                                tstms = txtTili.Text
-                                                tstks = "????"
+                                                debet = txtTili.Text
+                                                kredit = "????"
                                             End If
                                             Exit Do
                                         End If
@@ -402,11 +402,11 @@ Partial Public Class frmVerkkotiliote
                                     If summa.Substring(Len(summa) - 3, 1) = "," Then
                                         If summa.StartsWith("-") Then
 
-                                            tstms = "????"
-                                            tstks = txtTili.Text
+                                            debet = "????"
+                                            kredit = txtTili.Text
                                         Else
-                                            tstms = txtTili.Text
-                                            tstks = "????"
+                                            debet = txtTili.Text
+                                            kredit = "????"
                                         End If
                                         ' The sign is kept through the comma check so it can pick
                                         ' the side, and is dropped only here.
@@ -422,7 +422,7 @@ Partial Public Class frmVerkkotiliote
 
                         Loop
 
-                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
+                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, debet, kredit, summa)
 
                     End If
 
