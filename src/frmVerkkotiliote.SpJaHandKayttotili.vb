@@ -441,17 +441,17 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Sub tulk_Hand_Kayttotili1024()
         Dim rivi As String, rit() As String, a As Long
-        Dim Tosend As String
-        Dim VSLN As String
+        Dim vuosi As String
+        Dim selite2 As String
         Dim pvm As String
-        Dim Tekstit, tstms, tstks, summa As String
+        Dim selite1, debet, kredit, summa As String
 
-        Dim telkm, ioi As Long
-        Dim AlsaName As String = ""
+        Dim telkm, alku As Long
+        Dim alkusaldo As String = ""
 
-        Tosend = ""
-        Tekstit = ""
-        VSLN = ""
+        vuosi = ""
+        selite1 = ""
+        selite2 = ""
         rit = txtLahdeAineisto.Text.Split(Chr(13))
 
         For a = 1 To UBound(rit)
@@ -465,18 +465,18 @@ Partial Public Class frmVerkkotiliote
             rivi = rit(a)
             ' Keeps the index of the date line before a is advanced, so the reference search can
             ' start there.
-            ioi = a
+            alku = a
             If chkPoimiAlkusaldo.Checked Then
-                If AlsaName = "" Then
+                If alkusaldo = "" Then
                     If rivi.StartsWith("SALDO ") Then
                         If IsDate(fe_etsiSana(rivi, 2, " ")) Then
                             ' The amount is read from the 17th character on (Mid is 1-based), so
                             ' it depends on the column layout. Only the first dated SALDO line is
-                            ' used, because AlsaName is non-empty afterwards.
-                            AlsaName = Mid(rivi, 17).Trim
+                            ' used, because alkusaldo is non-empty afterwards.
+                            alkusaldo = Mid(rivi, 17).Trim
 
-                            AlsaName = fe_mk(EuroYht.fe_yleisVal(AlsaName))
-                            txtAlkuSaldo.Text = AlsaName
+                            alkusaldo = fe_mk(EuroYht.fe_yleisVal(alkusaldo))
+                            txtAlkuSaldo.Text = alkusaldo
 
                         End If
                     End If
@@ -484,21 +484,21 @@ Partial Public Class frmVerkkotiliote
             End If
 
 
-            If Tosend = "" Then
+            If vuosi = "" Then
                 If rit(a) = "Nro" Then
                     If InStr(rit(a + 1), "/") > 0 Then
-                        Tosend = fe_etsiSana(rit(a + 1), 2, "/")
-                        If Tosend <> Str(EuroYht.fe_yleisVal(Tosend)).Trim Then
-                            Tosend = ""
+                        vuosi = fe_etsiSana(rit(a + 1), 2, "/")
+                        If vuosi <> Str(EuroYht.fe_yleisVal(vuosi)).Trim Then
+                            vuosi = ""
                         End If
                     End If
                 End If
                 If rit(a) = "Period" Then
-                    Tosend = fe_etsiSanaOik(rit(a + 1), 1, ".")
+                    vuosi = fe_etsiSanaOik(rit(a + 1), 1, ".")
                 End If
                 If rivi.StartsWith("Nro ") Then          'Nro 003/008 0150Osuus
-                    Tosend = fe_etsiSana(rivi, 2, "/")
-                    Tosend = fe_etsiSana(Tosend, 1, " ")
+                    vuosi = fe_etsiSana(rivi, 2, "/")
+                    vuosi = fe_etsiSana(vuosi, 1, " ")
                 End If
             End If
 
@@ -508,7 +508,7 @@ Partial Public Class frmVerkkotiliote
                     If rivi.Substring(5, 1) = " " Then
                         ' Here pvm only marks a candidate. The date is re-read from the first word
                         ' and checked below.
-                        pvm = rivi.Substring(0, 5) + "." + Tosend
+                        pvm = rivi.Substring(0, 5) + "." + vuosi
                     End If
 
                 End If
@@ -516,7 +516,7 @@ Partial Public Class frmVerkkotiliote
 
             If Len(rivi) = 5 Then
                 If rivi.Substring(2, 1) = "." Then
-                    pvm = rivi.Substring(0, 5) + "." + Tosend
+                    pvm = rivi.Substring(0, 5) + "." + vuosi
 
                     If fe_isdate(pvm) Then
                         ' A date-only line is joined with the next two lines, which are consumed.
@@ -543,7 +543,7 @@ Partial Public Class frmVerkkotiliote
                 End If
 
 
-                If fe_isdate(pvm & "." & Tosend) Then
+                If fe_isdate(pvm & "." & vuosi) Then
 
                     telkm += 1
 
@@ -551,63 +551,63 @@ Partial Public Class frmVerkkotiliote
                     ' pssn is 1 when the line starts with the date, so Substring(11) skips the
                     ' date, one space and the next five characters. For example, "15.03 16.03
                     ' MAKSU" gives "MAKSU".
-                    Tekstit = Trim(rivi.Substring(pssn + 10))
+                    selite1 = Trim(rivi.Substring(pssn + 10))
 
-                    If Tekstit = "710 TILISIIRTO" Then
-                        Tekstit = rit(a - 1)
+                    If selite1 = "710 TILISIIRTO" Then
+                        selite1 = rit(a - 1)
                     End If
-                    pvm = pvm & "." & Tosend
+                    pvm = pvm & "." & vuosi
 
                     If fe_isdate(pvm) Then
 
-                        If Tekstit.EndsWith("/A") Then
-                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
+                        If selite1.EndsWith("/A") Then
+                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
                         End If
-                        If Tekstit.EndsWith("/K") Then
-                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
+                        If selite1.EndsWith("/K") Then
+                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
                         End If
-                        If Tekstit.EndsWith("/J") Then
-                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
+                        If selite1.EndsWith("/J") Then
+                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
                         End If
                         a = a + 1
-                        VSLN = rit(a)
+                        selite2 = rit(a)
 
-                        If VSLN.StartsWith("706 ") Or VSLN.StartsWith("720 ") Then
+                        If selite2.StartsWith("706 ") Or selite2.StartsWith("720 ") Then
                             a = a + 1
-                            VSLN = rit(a)
+                            selite2 = rit(a)
                         Else
 
                             If rit(a).StartsWith("710 ") Then
                                 If Len(rit(a + 1)) > 3 Then
-                                    VSLN = rit(a + 1)
+                                    selite2 = rit(a + 1)
                                     a = a + 1
                                 Else
-                                    VSLN = rit(a)
+                                    selite2 = rit(a)
                                 End If
                             Else
 
 
                                 If rit(a + 1).StartsWith("710 ") Then
-                                    VSLN = rit(a + 2)
+                                    selite2 = rit(a + 2)
                                     a = a + 2
                                 Else
                                     If rit(a + 1).StartsWith("721 ") Then
-                                        VSLN = rit(a + 2)
+                                        selite2 = rit(a + 2)
                                         a = a + 2
                                     End If
                                 End If
                             End If
                         End If
 
-                        If VSLN = "GIRERING" Then
-                            VSLN = rit(a + 1)
+                        If selite2 = "GIRERING" Then
+                            selite2 = rit(a + 1)
                         End If
 
-                        If VSLN.StartsWith("REFERENS= ") Then
-                            VSLN = VSLN.Substring(10).Trim
+                        If selite2.StartsWith("REFERENS= ") Then
+                            selite2 = selite2.Substring(10).Trim
                         End If
-                        If VSLN.StartsWith("ARK.KOD = ") Then
-                            VSLN = VSLN.Substring(10).Trim
+                        If selite2.StartsWith("ARK.KOD = ") Then
+                            selite2 = selite2.Substring(10).Trim
                         End If
 
                         summa = ""
@@ -621,11 +621,11 @@ Partial Public Class frmVerkkotiliote
                                             summa = SisainenTrim(summa)
                                             If rit(a).StartsWith("-") Then
 
-                                                tstms = "????"
-                                                tstks = txtTili.Text
+                                                debet = "????"
+                                                kredit = txtTili.Text
                                             Else
-                                                tstms = txtTili.Text
-                                                tstks = "????"
+                                                debet = txtTili.Text
+                                                kredit = "????"
                                             End If
                                             Exit Do
                                         End If
@@ -638,11 +638,11 @@ Partial Public Class frmVerkkotiliote
                                     If summa.Substring(Len(summa) - 3, 1) = "," Then
                                         If summa.StartsWith("-") Then
 
-                                            tstms = "????"
-                                            tstks = txtTili.Text
+                                            debet = "????"
+                                            kredit = txtTili.Text
                                         Else
-                                            tstms = txtTili.Text
-                                            tstks = "????"
+                                            debet = txtTili.Text
+                                            kredit = "????"
                                         End If
                                         summa = summa.Substring(1)
                                         Exit Do
@@ -656,16 +656,16 @@ Partial Public Class frmVerkkotiliote
 
                         Loop
                         ' Searches from the date line to ten lines below for a reference that
-                        ' overrides VSLN. It takes the text after "VIITE = " (8 characters), or
+                        ' overrides selite2. It takes the text after "VIITE = " (8 characters), or
                         ' the line after one with "FIHH" at characters 5 to 8. The search stops at
                         ' the first amount line, which is line a, signed or numbered.
-                        For i As Long = ioi To Math.Min(ioi + 10, a)
+                        For i As Long = alku To Math.Min(alku + 10, a)
                             If rit(i).StartsWith("VIITE =") Then
-                                VSLN = rit(i).Substring(8)
+                                selite2 = rit(i).Substring(8)
                                 Exit For
                             End If
                             If Mid(rit(i), 5, 4) = "FIHH" Then
-                                VSLN = rit(i + 1)
+                                selite2 = rit(i + 1)
                                 Exit For
                             End If
                             If rit(i).StartsWith("-") Or rit(i).StartsWith("+") Then
@@ -675,7 +675,7 @@ Partial Public Class frmVerkkotiliote
                             End If
                         Next
 
-                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
+                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, debet, kredit, summa)
 
                     End If
 
