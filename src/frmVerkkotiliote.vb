@@ -51,10 +51,4 @@ Partial Public Class frmVerkkotiliote
     ''' Declared As String, so it starts as Nothing, not False.
     ''' </summary>
     Dim mTulkitaankoTITO As String
-    ''' <summary>
-    ''' Private, so only frmVerkkotiliote can reach these. The Friend controls above are reachable
-    ''' from any code in the assembly. Both fields start as Nothing.
-    ''' </summary>
-    Private SecondaryText As String
-    Private TertiaryText As String
 End Class
