@@ -7,8 +7,8 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Sub tulk_pop_henkilo()
         Dim i As Long
-        Dim TRSNO As String, vv As String
-        Dim Merkki As String = "" 'virhehallinta, onko tähän sekoitettu aikaeroista löytynyt avain-välilyönti-tositenumero
+        Dim rivi As String, pvm As String
+        Dim vuosi As String = "" 'virhehallinta, onko tähän sekoitettu aikaeroista löytynyt avain-välilyönti-tositenumero
         Dim LP As String = ""
         Dim KP As String = ""
         Dim aineisto() As String
@@ -25,74 +25,74 @@ Partial Public Class frmVerkkotiliote
         Next i
 
         For i = 0 To UBound(aineisto) - 1
-            TRSNO = aineisto(i)
-            ' Merkki is set only once, from the first match. Every later date gets the same
+            rivi = aineisto(i)
+            ' vuosi is set only once, from the first match. Every later date gets the same
             ' suffix.
-            If Merkki = "" Then
+            If vuosi = "" Then
                 If aineisto(i) = "Nro" Then
                     If InStr(aineisto(i + 1), "/") > 0 Then
-                        Merkki = yhteiset.fe_etsiSana(aineisto(i + 1), 2, "/")
-                        ' Merkki is kept only if it survives a round trip through a number. Str
+                        vuosi = yhteiset.fe_etsiSana(aineisto(i + 1), 2, "/")
+                        ' vuosi is kept only if it survives a round trip through a number. Str
                         ' puts a leading space before non-negative numbers, hence the Trim.
-                        If Merkki <> Str(EuroYht.fe_yleisVal(Merkki)).Trim Then Merkki = "" 'ei ollut luku, joten ei kyseinen merkki
+                        If vuosi <> Str(EuroYht.fe_yleisVal(vuosi)).Trim Then vuosi = "" 'ei ollut luku, joten ei kyseinen vuosi
                     End If
                 End If
 
                 If aineisto(i) = "Period" Then
-                    Merkki = yhteiset.fe_etsiSanaOik(aineisto(i + 1), 1, ".") 'Maksut lopussa kuukausiluku
+                    vuosi = yhteiset.fe_etsiSanaOik(aineisto(i + 1), 1, ".") 'Maksut lopussa kuukausiluku
                 End If
 
-                If TRSNO.StartsWith("Nro ") Then
-                    Merkki = yhteiset.fe_etsiSana(TRSNO, 2, "/")
-                    Merkki = yhteiset.fe_etsiSana(Merkki, 1, " ") 'merkissä numero alusta
+                If rivi.StartsWith("Nro ") Then
+                    vuosi = yhteiset.fe_etsiSana(rivi, 2, "/")
+                    vuosi = yhteiset.fe_etsiSana(vuosi, 1, " ") 'vuodessa numero alusta
                 End If
             End If
 
-            If Len(TRSNO) > 5 Then
-                If TRSNO.Substring(2, 1) = "." Then
-                    If TRSNO.Substring(5, 1) = " " Then
-                        vv = TRSNO.Substring(0, 5) & "." & Merkki
+            If Len(rivi) > 5 Then
+                If rivi.Substring(2, 1) = "." Then
+                    If rivi.Substring(5, 1) = " " Then
+                        pvm = rivi.Substring(0, 5) & "." & vuosi
                     End If
                 End If
             End If
 
             ' A line of exactly five characters holding "dd.mm" has its description split onto the
             ' next two lines. Those lines are joined in and skipped.
-            If Len(TRSNO) = 5 Then
-                If TRSNO.Substring(2, 1) = "." Then
+            If Len(rivi) = 5 Then
+                If rivi.Substring(2, 1) = "." Then
                     '12.3310
-                    vv = TRSNO.Substring(0, 5) & "." & Merkki
-                    If yhteiset.fe_isdate(vv) Then
-                        TRSNO = TRSNO & " " & aineisto(i + 1) & " " & aineisto(i + 2)
+                    pvm = rivi.Substring(0, 5) & "." & vuosi
+                    If yhteiset.fe_isdate(pvm) Then
+                        rivi = rivi & " " & aineisto(i + 1) & " " & aineisto(i + 2)
                         i = i + 2
                     Else
-                        vv = ""
+                        pvm = ""
                     End If
                 End If
             End If
 
-            If vv <> "" Then
-                vv = yhteiset.fe_etsiSana(TRSNO, 1, " ")
-                If Len(vv) = 5 Then
-                    If vv.Substring(2, 1) <> "." Then vv = ""
+            If pvm <> "" Then
+                pvm = yhteiset.fe_etsiSana(rivi, 1, " ")
+                If Len(pvm) = 5 Then
+                    If pvm.Substring(2, 1) <> "." Then pvm = ""
                 Else
-                    vv = "" ' EI ONNISTUTTU TÄYDELTÄ VV: LÖYTYMÄÄN
+                    pvm = "" ' EI ONNISTUTTU TÄYDELTÄ PVM: LÖYTYMÄÄN
                 End If
-                If yhteiset.fe_isdate(vv & "." & Merkki) Then
+                If yhteiset.fe_isdate(pvm & "." & vuosi) Then
                     '14.3
                     ' 53673.01
                     Montako += 1
 
                     ' InStr is 1-based, so Substring(l + 10) starts eleven characters past the
                     ' start of the date: the five date characters and six more.
-                    Dim l As Integer = InStr(TRSNO, vv)
-                    LP = Trim(TRSNO.Substring(l + 10))
+                    Dim l As Integer = InStr(rivi, pvm)
+                    LP = Trim(rivi.Substring(l + 10))
                     ' 13.3710      REISSUMAKSU               POP HENKILÖPANKKI      1 EURO
                     If LP = "710 TILISIIRTO" Then LP = aineisto(i - 1)
 
-                    vv = vv & "." & Merkki 'Lisätään merkki loppuun, niin saadaan varmemmin oikea ko. tapahtuma
+                    pvm = pvm & "." & vuosi 'Lisätään vuosi loppuun, niin saadaan varmemmin oikea ko. tapahtuma
                     '11.305370.01
-                    If yhteiset.fe_isdate(vv) Then
+                    If yhteiset.fe_isdate(pvm) Then
                         '15.4
                         ' 97129.01
                         '33,37
@@ -186,10 +186,10 @@ Partial Public Class frmVerkkotiliote
                         Loop
                         'detail1 - tositelaji - kustannuspaikka - kohde - menoperuste - purkuselite - TA/KREV-selite - Debkoodi - Krekoodi - summa
 
-                        If S <> "" Then ResultGrid.Rows.Add(txtTosno.Text, vv, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, LP, KP, d, k, S)
-                    End If 'If yhteiset.fe_isdate(vv) Then
-                End If 'If yhteiset.fe_isdate(vv & "." & Merkki) Then
-            End If 'If vv <> "" Then
+                        If S <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, LP, KP, d, k, S)
+                    End If 'If yhteiset.fe_isdate(pvm) Then
+                End If 'If yhteiset.fe_isdate(pvm & "." & vuosi) Then
+            End If 'If pvm <> "" Then
         Next
     End Sub
 
