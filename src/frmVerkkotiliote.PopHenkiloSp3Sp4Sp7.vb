@@ -310,7 +310,7 @@ Partial Public Class frmVerkkotiliote
         Dim aineisto As String
         Dim putk() As String
         Dim rivi As String
-        Dim aa As String, lp As String
+        Dim pvm As String, lp As String
         Dim laji As String
         Dim kp As String
         Dim tp As String
@@ -335,7 +335,7 @@ Partial Public Class frmVerkkotiliote
             '3 KIRJAUSPÄIVÄ 02.11.2013        
             rivi = putk(i)
             ' 13 is the length of "KIRJAUSPÄIVÄ " including its space.
-            If rivi.StartsWith("KIRJAUSPÄIVÄ ") Then aa = rivi.Substring(13).Trim
+            If rivi.StartsWith("KIRJAUSPÄIVÄ ") Then pvm = rivi.Substring(13).Trim
             If rivi = Str(sa).Trim Or rivi.StartsWith(Str(sa).Trim & " ") Then
                 lp = ""
                 laji = ""
@@ -446,7 +446,7 @@ Partial Public Class frmVerkkotiliote
                 If laji = "" Then laji = EntryTypeBox.Text
                 If tp = "" Then tp = txtKustP.Text
                 ' In this layout lp goes to the reference column and ta to the description column.
-                ResultGrid.Rows.Add(txtTosno.Text, aa, laji, tp, kp, ta, lp, d, k, sm) ' DETAIL1 - diveko - dkoodi - mak.per. - prg1 - prg2 - prg3 - laskuviite - l-pvm - summa ' tositelaji - kustannuspaikka - kohde - menoperuste - purkuselite - TA/KREV-selite - Debkoodi - Krekoodi - summa
+                ResultGrid.Rows.Add(txtTosno.Text, pvm, laji, tp, kp, ta, lp, d, k, sm) ' DETAIL1 - diveko - dkoodi - mak.per. - prg1 - prg2 - prg3 - laskuviite - l-pvm - summa ' tositelaji - kustannuspaikka - kohde - menoperuste - purkuselite - TA/KREV-selite - Debkoodi - Krekoodi - summa
                 sa = sa + 1
             End If
         Next
