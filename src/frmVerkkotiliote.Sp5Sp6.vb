@@ -18,62 +18,62 @@ Partial Public Class frmVerkkotiliote
         ' Tabs become semicolons so tab-separated cells stay on one line as a single string.
         aineisto = aineisto.Replace(vbTab, ";")
 
-        Dim asetus() As String = aineisto.Split(vbLf)
+        Dim rivit() As String = aineisto.Split(vbLf)
 
         Dim rivi As String
-        Dim tili As String
-        Dim tilinimi As String
+        Dim kredit As String
+        Dim debet As String
         Dim pvm As String
-        Dim tapvm As String
+        Dim saaja As String
         Dim tr As Boolean
         Dim tap As String
-        Dim kate As String
-        Dim kommentti As String
+        Dim laji As String
+        Dim kustp As String
         Dim selite As String
         Dim summa As String
 
-        Dim tosnopv As Integer = 1
+        Dim nro As Integer = 1
         Dim num As Integer
-        Dim tapposk As Integer
+        Dim aposk As Integer
         Dim jposk As Integer
         Dim kposk As Integer
-        Dim tapposkn As Integer
+        Dim j As Integer
 
         Dim laskuri As Integer
 
         tr = False
 
-        For laskuri = 0 To UBound(asetus)
-            rivi = asetus(laskuri)
+        For laskuri = 0 To UBound(rivit)
+            rivi = rivit(laskuri)
             ' The booking date carries over to every later transaction until the next KIRJAUSPÄIVÄ
             ' line. 13 is the length of "KIRJAUSPÄIVÄ ".
             If rivi.StartsWith("KIRJAUSPÄIVÄ ") Then pvm = rivi.Substring(13).Trim()
             tr = False
             summa = ""
-            tapvm = ""
+            saaja = ""
             ' AndAlso binds tighter than Or. The test means (line is only the number AndAlso the
             ' line above, if any, does not end in " J") Or (line starts with the number and a space).
-            If rivi = Str(tosnopv).Trim AndAlso (laskuri = 0 OrElse Not asetus(laskuri - 1).EndsWith(" J")) Or rivi.StartsWith(Str(tosnopv).Trim & " ") Then
+            If rivi = Str(nro).Trim AndAlso (laskuri = 0 OrElse Not rivit(laskuri - 1).EndsWith(" J")) Or rivi.StartsWith(Str(nro).Trim & " ") Then
                 tr = True
             Else
                 ' Single-line form: the number stands between spaces on a line that also carries
                 ' an A, J or K marker. Text before the number is the payee and text after it is
                 ' the amount.
-                If InStr(rivi, " " & Str(tosnopv).Trim & " ") > 0 Then
+                If InStr(rivi, " " & Str(nro).Trim & " ") > 0 Then
                     If InStr(rivi, " A ") > 0 Or InStr(rivi, " J ") > 0 Or InStr(rivi, " K ") > 0 Then
-                        num = InStr(rivi, " " & Str(tosnopv).Trim & " ")
-                        tapvm = rivi.Substring(0, num - 1).Trim()
-                        summa = rivi.Substring(num + Len(Str(tosnopv).Trim)).Trim
+                        num = InStr(rivi, " " & Str(nro).Trim & " ")
+                        saaja = rivi.Substring(0, num - 1).Trim()
+                        summa = rivi.Substring(num + Len(Str(nro).Trim)).Trim
                         ' Only a signed amount makes the line a transaction.
                         If summa.StartsWith("-") Or summa.StartsWith("+") Then
                             tr = True
-                            tapposk = InStr(rivi, " A ")
+                            aposk = InStr(rivi, " A ")
                             jposk = InStr(rivi, " J ")
                             kposk = InStr(rivi, " K ")
                             num = 0
                             ' Picks the earliest of the three markers. The payee starts nine
                             ' characters after that marker's leading space.
-                            If tapposk > 0 Then num = tapposk
+                            If aposk > 0 Then num = aposk
                             If jposk > 0 Then
                                 If num > 0 Then
                                     If jposk < num Then num = jposk
@@ -89,7 +89,7 @@ Partial Public Class frmVerkkotiliote
                                 End If
                             End If
                             If num > 0 Then
-                                tapvm = tapvm.Substring(num + 8).Trim
+                                saaja = saaja.Substring(num + 8).Trim
                             End If
                         End If
                     End If
@@ -98,115 +98,115 @@ Partial Public Class frmVerkkotiliote
 
             If tr = True Then
                 selite = ""
-                kate = ""
-                kommentti = ""
+                laji = ""
+                kustp = ""
                 tap = ""
 
                 ' A non-empty summa means the single-line form already supplied amount and payee.
                 If summa <> "" Then
                 Else
                     ' haetaan summa
-                    If rivi = Str(tosnopv).Trim Then
+                    If rivi = Str(nro).Trim Then
                         ' A bare number line has its amount two lines below.
-                        summa = asetus(laskuri + 2)
+                        summa = rivit(laskuri + 2)
                     Else
-                        summa = rivi.Substring(Len(Str(tosnopv).Trim)).Trim
+                        summa = rivi.Substring(Len(Str(nro).Trim)).Trim
                     End If
 
                     ' haetaan saaja
-                    tapvm = ""
+                    saaja = ""
                     ' Walks back up to 16 lines, not past the first line. The first line with a J,
                     ' A, K or JE marker gives the payee and ends the search.
-                    For tapposkn = laskuri - 1 To Math.Max(laskuri - 16, 0) Step -1
-                        If InStr(asetus(tapposkn), " J ") > 0 Then
-                            num = InStr(asetus(tapposkn), " J ")
-                            If Len(asetus(tapposkn)) > num + 8 Then
-                                tapvm = asetus(tapposkn).Substring(num + 8).Trim
+                    For j = laskuri - 1 To Math.Max(laskuri - 16, 0) Step -1
+                        If InStr(rivit(j), " J ") > 0 Then
+                            num = InStr(rivit(j), " J ")
+                            If Len(rivit(j)) > num + 8 Then
+                                saaja = rivit(j).Substring(num + 8).Trim
                             End If
                             Exit For
                         Else
-                            If InStr(asetus(tapposkn), " A ") > 0 Then
-                                num = InStr(asetus(tapposkn), " A ")
-                                tapvm = asetus(tapposkn).Substring(num + 8).Trim
+                            If InStr(rivit(j), " A ") > 0 Then
+                                num = InStr(rivit(j), " A ")
+                                saaja = rivit(j).Substring(num + 8).Trim
                                 Exit For
                             Else
-                                If InStr(asetus(tapposkn), " K ") > 0 Then
-                                    num = InStr(asetus(tapposkn), " K ")
-                                    tapvm = asetus(tapposkn).Substring(num + 8).Trim
+                                If InStr(rivit(j), " K ") > 0 Then
+                                    num = InStr(rivit(j), " K ")
+                                    saaja = rivit(j).Substring(num + 8).Trim
                                     Exit For
                                 Else
-                                    If InStr(asetus(tapposkn), " JE ") > 0 Then
-                                        num = InStr(asetus(tapposkn), " JE ")
-                                        tapvm = asetus(tapposkn).Substring(num + 9).Trim
+                                    If InStr(rivit(j), " JE ") > 0 Then
+                                        num = InStr(rivit(j), " JE ")
+                                        saaja = rivit(j).Substring(num + 9).Trim
                                         Exit For
                                     Else
                                         ' Reference and NOTPROVIDED lines are passed over so the
                                         ' search continues upward.
-                                        If asetus(tapposkn) = "MAKSAJAN VIITE" Then
-                                        ElseIf asetus(tapposkn) = "NOTPROVIDED" Then
-                                        ElseIf asetus(tapposkn) = "706 MAKSUPALVELU" Then
+                                        If rivit(j) = "MAKSAJAN VIITE" Then
+                                        ElseIf rivit(j) = "NOTPROVIDED" Then
+                                        ElseIf rivit(j) = "706 MAKSUPALVELU" Then
                                             ' Service-code lines set the description from the line
                                             ' below, but the search keeps going for a payee.
-                                            selite = asetus(tapposkn + 1)
-                                        ElseIf asetus(tapposkn) = "760 LAINANHOITO" Then
-                                            selite = asetus(tapposkn)
-                                            tapvm = asetus(tapposkn - 1)
+                                            selite = rivit(j + 1)
+                                        ElseIf rivit(j) = "760 LAINANHOITO" Then
+                                            selite = rivit(j)
+                                            saaja = rivit(j - 1)
                                             ' For 760 the payee is the line above, with a trailing
                                             ' " /J" removed.
-                                            If tapvm.EndsWith(" /J") Then tapvm = tapvm.Substring(0, Len(tapvm) - 3).Trim
+                                            If saaja.EndsWith(" /J") Then saaja = saaja.Substring(0, Len(saaja) - 3).Trim
                                             Exit For
-                                        ElseIf asetus(tapposkn) = "710 SEPA PIKASIIRTO" Then
-                                            selite = asetus(tapposkn + 1)
-                                        ElseIf asetus(tapposkn) = "710 TILISIIRTO" Then
-                                            If asetus(tapposkn + 1) = "MAKSAJAN VIITE" Then
-                                                If asetus(tapposkn + 2) = "NOTPROVIDED" Then
-                                                    selite = asetus(tapposkn + 3)
+                                        ElseIf rivit(j) = "710 SEPA PIKASIIRTO" Then
+                                            selite = rivit(j + 1)
+                                        ElseIf rivit(j) = "710 TILISIIRTO" Then
+                                            If rivit(j + 1) = "MAKSAJAN VIITE" Then
+                                                If rivit(j + 2) = "NOTPROVIDED" Then
+                                                    selite = rivit(j + 3)
                                                 Else
-                                                    selite = asetus(tapposkn + 2)
+                                                    selite = rivit(j + 2)
                                                 End If
                                             Else
-                                                selite = asetus(tapposkn + 1)
+                                                selite = rivit(j + 1)
                                             End If
                                             ' Here the line above is taken only if it starts with
                                             ' a "dd.mm " prefix, and only the text after that
                                             ' prefix is used.
-                                            If Len(asetus(tapposkn - 1)) > 7 Then
-                                                If asetus(tapposkn - 1).Substring(5, 1) = " " Then
-                                                    If asetus(tapposkn - 1).Substring(2, 1) = "." Then
-                                                        tapvm = asetus(tapposkn - 1).Substring(6).Trim
+                                            If Len(rivit(j - 1)) > 7 Then
+                                                If rivit(j - 1).Substring(5, 1) = " " Then
+                                                    If rivit(j - 1).Substring(2, 1) = "." Then
+                                                        saaja = rivit(j - 1).Substring(6).Trim
                                                         Exit For
                                                     End If
                                                 End If
                                             End If
-                                        ElseIf asetus(tapposkn) = "710 VIITESIIRTO" Then
-                                            If asetus(tapposkn + 1) = "MAKSAJAN VIITE" Then
-                                                selite = asetus(tapposkn + 2)
+                                        ElseIf rivit(j) = "710 VIITESIIRTO" Then
+                                            If rivit(j + 1) = "MAKSAJAN VIITE" Then
+                                                selite = rivit(j + 2)
                                             Else
-                                                selite = asetus(tapposkn + 1)
+                                                selite = rivit(j + 1)
                                             End If
                                             ' For 710 VIITESIIRTO the line above is taken whole,
                                             ' but only if it does not look like a "dd.mm " line.
-                                            If Len(asetus(tapposkn - 1)) > 7 Then
-                                                If asetus(tapposkn - 1).Substring(5, 1) <> " " Then
-                                                    If asetus(tapposkn - 1).Substring(2, 1) <> "." Then
-                                                        tapvm = asetus(tapposkn - 1)
+                                            If Len(rivit(j - 1)) > 7 Then
+                                                If rivit(j - 1).Substring(5, 1) <> " " Then
+                                                    If rivit(j - 1).Substring(2, 1) <> "." Then
+                                                        saaja = rivit(j - 1)
                                                         Exit For
                                                     End If
                                                 End If
                                             End If
                                         Else
                                             ' Lines under six characters are ignored.
-                                            If Len(asetus(tapposkn)) < 6 Then
+                                            If Len(rivit(j)) < 6 Then
                                             Else
                                                 ' A line containing " OY" ends the search. Any other
                                                 ' line is only provisional and is replaced by lines
                                                 ' further up.
-                                                If InStr(asetus(tapposkn), " OY") <> 0 Then
-                                                    tapvm = asetus(tapposkn)
+                                                If InStr(rivit(j), " OY") <> 0 Then
+                                                    saaja = rivit(j)
                                                     Exit For
                                                 Else
-                                                    tapvm = asetus(tapposkn)
-                                                    If selite = "720 TILISIIRTO" Then selite = asetus(tapposkn + 1)
+                                                    saaja = rivit(j)
+                                                    If selite = "720 TILISIIRTO" Then selite = rivit(j + 1)
                                                 End If
                                             End If
                                         End If
@@ -218,16 +218,16 @@ Partial Public Class frmVerkkotiliote
 
                     ' The appended space lets a marker at the very end of the text match the same
                     ' pattern as one followed by more text.
-                    tapvm = yhteiset.fe_KorvaaMerkki(tapvm & " ", "/J ", "").Trim
-                    tapvm = yhteiset.fe_KorvaaMerkki(tapvm & " ", "/A ", "").Trim
-                    tapvm = yhteiset.fe_KorvaaMerkki(tapvm & " ", "/JE ", "").Trim
+                    saaja = yhteiset.fe_KorvaaMerkki(saaja & " ", "/J ", "").Trim
+                    saaja = yhteiset.fe_KorvaaMerkki(saaja & " ", "/A ", "").Trim
+                    saaja = yhteiset.fe_KorvaaMerkki(saaja & " ", "/JE ", "").Trim
 
                     ' Removes a leading date, e.g. "03.02 NAME" becomes "NAME". The length check
                     ' keeps Substring(5, 1) in range.
-                    If Len(tapvm) > 6 Then
-                        If tapvm.Substring(2, 1) = "." Then
-                            If tapvm.Substring(5, 1) = " " Then
-                                tapvm = tapvm.Substring(6).Trim
+                    If Len(saaja) > 6 Then
+                        If saaja.Substring(2, 1) = "." Then
+                            If saaja.Substring(5, 1) = " " Then
+                                saaja = saaja.Substring(6).Trim
                             End If
                         End If
                     End If
@@ -238,28 +238,28 @@ Partial Public Class frmVerkkotiliote
                 ' defaults below do not apply.
                 If Me.chkDebug.Checked Then
                     alkusaldo += EuroYht.fe_yleisVal(summa)
-                    kommentti = Trim(CStr(alkusaldo))
-                    kate = Str(tosnopv).Trim()
+                    kustp = Trim(CStr(alkusaldo))
+                    laji = Str(nro).Trim()
                 End If
                 ' The first character, the sign, is dropped in both branches. The account goes to
                 ' the debit or credit side by sign, and the other side gets "????".
                 If summa.StartsWith("-") Then
                     summa = summa.Substring(1)
-                    tilinimi = "????"
-                    tili = txtTili.Text()
+                    debet = "????"
+                    kredit = txtTili.Text()
                 Else
                     summa = summa.Substring(1)
-                    tili = "????"
-                    tilinimi = txtTili.Text
+                    kredit = "????"
+                    debet = txtTili.Text
                 End If
                 summa = yhteiset.Summana(summa)
 
-                If kate = "" Then kate = tositelaji
-                If kommentti = "" Then kommentti = Me.txtKustP.Text
-                ResultGrid.Rows.Add(Me.txtTosno.Text, pvm, kate, kommentti, tap, tapvm, selite, tilinimi, tili, summa)
+                If laji = "" Then laji = tositelaji
+                If kustp = "" Then kustp = Me.txtKustP.Text
+                ResultGrid.Rows.Add(Me.txtTosno.Text, pvm, laji, kustp, tap, saaja, selite, debet, kredit, summa)
                 ' The number advances only when a row is added, so a gap in the numbering stops
                 ' all further matches.
-                tosnopv += 1
+                nro += 1
             End If
         Next
 
