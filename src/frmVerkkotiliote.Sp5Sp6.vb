@@ -278,80 +278,80 @@ Partial Public Class frmVerkkotiliote
         aineisto = aineisto.Replace(vbLf & vbLf, vbLf)
         aineisto = aineisto.Replace(vbTab, ";")
 
-        Dim asetus() As String = aineisto.Split(vbLf)
-        Dim asrivi As Integer
+        Dim rivit() As String = aineisto.Split(vbLf)
+        Dim i As Integer
 
         Dim rivi As String
-        Dim tili As String
-        Dim tilinimi As String
-        Dim tapvm As String
+        Dim kredit As String
+        Dim debet As String
+        Dim saaja As String
         Dim pvm As String = ""
 
-        Dim tosnopv As Integer = 1
+        Dim nro As Integer = 1
         Dim summa As String
 
         Dim tap As String
-        Dim kate As String
-        Dim kommentti As String
+        Dim laji As String
+        Dim kustp As String
         Dim selite As String
 
-        Dim tapposkn As Integer
+        Dim j As Integer
         Dim alkusaldo As Double
 
 
-        For asrivi = 0 To UBound(asetus)
-            rivi = asetus(asrivi)
+        For i = 0 To UBound(rivit)
+            rivi = rivit(i)
             If rivi.StartsWith("KIRJAUSPÄIVÄ ") Then pvm = rivi.Substring(13).Trim()
             ' Nothing is read until a KIRJAUSPÄIVÄ line has set the booking date.
             If pvm <> "" Then
-                If rivi = Str(tosnopv).Trim Then
+                If rivi = Str(nro).Trim Then
                     tap = ""
-                    kate = ""
-                    kommentti = ""
+                    laji = ""
+                    kustp = ""
                     selite = ""
-                    summa = asetus(asrivi + 1)
-                    tapvm = ""
+                    summa = rivit(i + 1)
+                    saaja = ""
                     ' Walks back up to 10 lines, not past the first line. A five-character line equal
                     ' to the booking date's "dd.mm" marks the date line, and the payee is the line
                     ' after it.
-                    For tapposkn = asrivi - 1 To Math.Max(asrivi - 10, 0) Step -1
-                        If Len(asetus(tapposkn)) = 5 Then
-                            If asetus(tapposkn) = pvm.Substring(0, 5) Then
-                                tapvm = asetus(tapposkn + 1)
+                    For j = i - 1 To Math.Max(i - 10, 0) Step -1
+                        If Len(rivit(j)) = 5 Then
+                            If rivit(j) = pvm.Substring(0, 5) Then
+                                saaja = rivit(j + 1)
                                 Exit For
                             End If
                         End If
                         ' Reference-type lines fill tap. Because the walk goes upward, a match
                         ' higher up overwrites a lower one.
-                        If asetus(tapposkn) = "NOTPROVIDED" Then
-                            tap = asetus(tapposkn + 1)
+                        If rivit(j) = "NOTPROVIDED" Then
+                            tap = rivit(j + 1)
                         End If
-                        If asetus(tapposkn) = "MAKSAJAN VIITE" And asetus(tapposkn + 1) <> "NOTPROVIDED" Then
-                            tap = yhteiset.fe_etunollatpois(asetus(tapposkn + 1))
+                        If rivit(j) = "MAKSAJAN VIITE" And rivit(j + 1) <> "NOTPROVIDED" Then
+                            tap = yhteiset.fe_etunollatpois(rivit(j + 1))
                         End If
-                        If asetus(tapposkn) = "721 KORTTIOSTO" Then
-                            tap = asetus(tapposkn + 1)
+                        If rivit(j) = "721 KORTTIOSTO" Then
+                            tap = rivit(j + 1)
                         End If
-                        If asetus(tapposkn) = "720 TILISIIRTO" Then
+                        If rivit(j) = "720 TILISIIRTO" Then
                             ' If the line below is not a reference, the line just above the
                             ' transaction number is used instead.
-                            If yhteiset.fe_onkoviite(asetus(tapposkn + 1)) Then
-                                tap = asetus(tapposkn + 1)
+                            If yhteiset.fe_onkoviite(rivit(j + 1)) Then
+                                tap = rivit(j + 1)
                             Else
-                                tap = asetus(asrivi - 1)
+                                tap = rivit(i - 1)
                             End If
                         End If
                     Next
 
                     ' Fallback: any five-character "dd.mm" line within 10 lines. The year is
                     ' appended only so the line can be checked as a date; a leap year lets 29.02 pass.
-                    If tapvm = "" Then
+                    If saaja = "" Then
 
-                        For tapposkn = asrivi - 1 To Math.Max(asrivi - 10, 0) Step -1
-                            If Len(asetus(tapposkn)) = 5 Then
-                                If asetus(tapposkn).Substring(2, 1) = "." Then
-                                    If yhteiset.fe_isdate(asetus(tapposkn) & ".2024") Then
-                                        tapvm = asetus(tapposkn + 1)
+                        For j = i - 1 To Math.Max(i - 10, 0) Step -1
+                            If Len(rivit(j)) = 5 Then
+                                If rivit(j).Substring(2, 1) = "." Then
+                                    If yhteiset.fe_isdate(rivit(j) & ".2024") Then
+                                        saaja = rivit(j + 1)
                                         Exit For
                                     End If
                                 End If
@@ -362,21 +362,21 @@ Partial Public Class frmVerkkotiliote
 
                     ' Wider fallback over 18 lines, with only lines of three or more characters
                     ' checked for the ".".
-                    If tapvm = "" Then
+                    If saaja = "" Then
 
-                        For tapposkn = asrivi - 1 To Math.Max(asrivi - 18, 0) Step -1
-                            If Len(asetus(tapposkn)) > 2 AndAlso asetus(tapposkn).Substring(2, 1) = "." Then
-                                If yhteiset.fe_isdate(asetus(tapposkn) & ".2024") Then
-                                    tapvm = asetus(tapposkn + 1)
+                        For j = i - 1 To Math.Max(i - 18, 0) Step -1
+                            If Len(rivit(j)) > 2 AndAlso rivit(j).Substring(2, 1) = "." Then
+                                If yhteiset.fe_isdate(rivit(j) & ".2024") Then
+                                    saaja = rivit(j + 1)
                                     Exit For
                                 End If
                             Else
-                                If asetus(tapposkn).StartsWith("PALVELUMAKSUT AJALTA") Then
+                                If rivit(j).StartsWith("PALVELUMAKSUT AJALTA") Then
                                     ' 14 skips "PALVELUMAKSUT ", so tap keeps the period text that
                                     ' starts with "AJALTA". The payee is then the fixed word
                                     ' PALVELUMAKSU.
-                                    tap = asetus(tapposkn).Substring(14).Trim
-                                    tapvm = "PALVELUMAKSU"
+                                    tap = rivit(j).Substring(14).Trim
+                                    saaja = "PALVELUMAKSU"
                                     Exit For
 
                                 End If
@@ -385,32 +385,32 @@ Partial Public Class frmVerkkotiliote
 
                     End If
 
-                    tapvm = yhteiset.fe_KorvaaMerkki(tapvm & " ", "/J ", "").Trim
-                    tapvm = yhteiset.fe_KorvaaMerkki(tapvm & " ", "/A ", "").Trim
-                    tapvm = yhteiset.fe_KorvaaMerkki(tapvm & " ", "/JE ", "").Trim
+                    saaja = yhteiset.fe_KorvaaMerkki(saaja & " ", "/J ", "").Trim
+                    saaja = yhteiset.fe_KorvaaMerkki(saaja & " ", "/A ", "").Trim
+                    saaja = yhteiset.fe_KorvaaMerkki(saaja & " ", "/JE ", "").Trim
 
 
                     If Me.chkDebug.Checked Then
                         alkusaldo += EuroYht.fe_yleisVal(summa)
-                        kommentti = Trim(CStr(alkusaldo))
-                        kate = Str(tosnopv).Trim()
+                        kustp = Trim(CStr(alkusaldo))
+                        laji = Str(nro).Trim()
                     End If
                     If summa.StartsWith("-") Then
                         summa = summa.Substring(1)
-                        tilinimi = "????"
-                        tili = txtTili.Text()
+                        debet = "????"
+                        kredit = txtTili.Text()
                     Else
                         summa = summa.Substring(1)
-                        tili = "????"
-                        tilinimi = txtTili.Text
+                        kredit = "????"
+                        debet = txtTili.Text
                     End If
                     summa = yhteiset.Summana(summa)
 
-                    If kate = "" Then kate = tositelaji
-                    If kommentti = "" Then kommentti = Me.txtKustP.Text
+                    If laji = "" Then laji = tositelaji
+                    If kustp = "" Then kustp = Me.txtKustP.Text
                     ' Unlike tulk_sp6, selite goes in the fifth column and tap in the seventh.
-                    ResultGrid.Rows.Add(Me.txtTosno.Text, pvm, kate, kommentti, selite, tapvm, tap, tilinimi, tili, summa)
-                    tosnopv += 1
+                    ResultGrid.Rows.Add(Me.txtTosno.Text, pvm, laji, kustp, selite, saaja, tap, debet, kredit, summa)
+                    nro += 1
                 End If
             End If
         Next
