@@ -312,8 +312,8 @@ Partial Public Class frmVerkkotiliote
         Dim rivi As String
         Dim pvm As String, lp As String
         Dim laji As String
-        Dim kp As String
         Dim tp As String
+        Dim kp As String
         Dim ta As String
         Dim d As String
         Dim k As String
@@ -339,8 +339,8 @@ Partial Public Class frmVerkkotiliote
             If rivi = Str(sa).Trim Or rivi.StartsWith(Str(sa).Trim & " ") Then
                 lp = ""
                 laji = ""
-                tp = ""
                 kp = ""
+                tp = ""
                 'Summa aina alempana
                 If rivi = Str(sa).Trim Then
                     ' A bare number line has its amount two lines below.
@@ -428,7 +428,7 @@ Partial Public Class frmVerkkotiliote
                 ' entry type column shows the row number.
                 If chkDebug.Checked Then
                     s1 += EuroYht.fe_yleisVal(sm)
-                    tp = Trim(CStr(s1))
+                    kp = Trim(CStr(s1))
                     laji = Str(sa).Trim
                 End If
                 ' Both branches drop the first character, so the amount is expected to start with
@@ -444,9 +444,9 @@ Partial Public Class frmVerkkotiliote
                 End If
                 sm = yhteiset.Summana(sm)
                 If laji = "" Then laji = EntryTypeBox.Text
-                If tp = "" Then tp = txtKustP.Text
+                If kp = "" Then kp = txtKustP.Text
                 ' In this layout lp goes to the reference column and ta to the description column.
-                ResultGrid.Rows.Add(txtTosno.Text, pvm, laji, tp, kp, ta, lp, d, k, sm) ' DETAIL1 - diveko - dkoodi - mak.per. - prg1 - prg2 - prg3 - laskuviite - l-pvm - summa ' tositelaji - kustannuspaikka - kohde - menoperuste - purkuselite - TA/KREV-selite - Debkoodi - Krekoodi - summa
+                ResultGrid.Rows.Add(txtTosno.Text, pvm, laji, kp, tp, ta, lp, d, k, sm) ' DETAIL1 - diveko - dkoodi - mak.per. - prg1 - prg2 - prg3 - laskuviite - l-pvm - summa ' tositelaji - kustannuspaikka - kohde - menoperuste - purkuselite - TA/KREV-selite - Debkoodi - Krekoodi - summa
                 sa = sa + 1
             End If
         Next
@@ -461,8 +461,8 @@ Partial Public Class frmVerkkotiliote
         Dim rivi As String
         Dim paiva As String
         Dim laji As String
-        Dim kp As String
         Dim tp As String
+        Dim kp As String
         Dim ta As String
         Dim d As String
         Dim k As String
@@ -530,8 +530,8 @@ Partial Public Class frmVerkkotiliote
             If rivi = Str(sa).Trim And putk(i - 1) <> "Sivu" Or rivi.StartsWith(Str(sa).Trim & " ") Then Lisaa = True
             If Lisaa Then
                 laji = ""
-                tp = ""
                 kp = ""
+                tp = ""
                 ' sm is empty on every pass, because it is reset after each row. The amount is
                 ' therefore always read from the lines.
                 If sm <> "" Then
@@ -562,7 +562,7 @@ Partial Public Class frmVerkkotiliote
 
                 If chkDebug.Checked Then
                     s1 += EuroYht.fe_yleisVal(sm)
-                    tp = Trim(CStr(s1))
+                    kp = Trim(CStr(s1))
                     laji = Str(sa).Trim
                 End If
                 If sm.StartsWith("-") Then
@@ -576,8 +576,8 @@ Partial Public Class frmVerkkotiliote
                 End If
                 sm = yhteiset.Summana(sm)
                 If laji = "" Then laji = EntryTypeBox.Text
-                If tp = "" Then tp = txtKustP.Text
-                ResultGrid.Rows.Add(txtTosno.Text, paiva, laji, tp, kp, lp, ta, d, k, sm)
+                If kp = "" Then kp = txtKustP.Text
+                ResultGrid.Rows.Add(txtTosno.Text, paiva, laji, kp, tp, lp, ta, d, k, sm)
                 sa = sa + 1
                 ' Cleared so the next transaction does not reuse this one's values.
                 sm = ""
