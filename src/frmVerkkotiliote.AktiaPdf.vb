@@ -15,19 +15,19 @@ Partial Public Class frmVerkkotiliote
         ' and LF input.
         l = l.Replace(vbCr, "")
 
-        Dim paiva, kirjauspaiva, huom, tili2, nimi As String
+        Dim paiva, kirjauspaiva, debet, kredit, nimi As String
 
-        Dim sarakkeita() As String
+        Dim rivit() As String
 
-        Dim lapinakyvyysmaara As Integer = 0
+        Dim lasku As Integer = 0
 
-        Dim m, valuutta As String
+        Dim m, laji As String
 
-        Dim nimimerk As String = ""
-        Dim suuntaviivaaa, suuntaviiva, nimi2, summa As String
+        Dim dk As String = ""
+        Dim seuraavaNro, nro, nimi2, summa As String
 
         m = txtKustP.Text
-        valuutta = EntryTypeBox.Text
+        laji = EntryTypeBox.Text
 
         Dim nykyinen_saldo As Double = 0
 
@@ -35,9 +35,9 @@ Partial Public Class frmVerkkotiliote
         ' balance below replaces it.
         If chkDebug.Checked Then nykyinen_saldo = EuroYht.fe_yleisVal(txtAlkuSaldo.Text)
 
-        Dim summa_tilielaisesta As String
+        Dim alkuSaldoStr As String
 
-        sarakkeita = l.Split(vbLf)
+        rivit = l.Split(vbLf)
 
         Dim i As Integer
         i = 0
@@ -49,14 +49,14 @@ Partial Public Class frmVerkkotiliote
 
         i = 1      ' Ei tunnisteriviä
 
-        For j As Integer = i To sarakkeita.Length - 2
-            If sarakkeita(j).Trim = "SIIRTO" Then
-                If j + 14 <= UBound(sarakkeita) AndAlso sarakkeita(j + 14).Trim.StartsWith("Aktia Pankki Oyj") Then
-                    For k As Integer = j To sarakkeita.Length - 16
-                        sarakkeita(k) = sarakkeita(k + 15)
+        For j As Integer = i To rivit.Length - 2
+            If rivit(j).Trim = "SIIRTO" Then
+                If j + 14 <= UBound(rivit) AndAlso rivit(j + 14).Trim.StartsWith("Aktia Pankki Oyj") Then
+                    For k As Integer = j To rivit.Length - 16
+                        rivit(k) = rivit(k + 15)
                     Next
-                    For k As Integer = sarakkeita.Length - 15 To sarakkeita.Length - 1
-                        sarakkeita(k) = ""
+                    For k As Integer = rivit.Length - 15 To rivit.Length - 1
+                        rivit(k) = ""
                     Next
                 End If
             End If
@@ -66,16 +66,16 @@ Partial Public Class frmVerkkotiliote
         ' the opening balance; a trailing "-" makes it negative. The next loop starts at that
         ' line, or at the top when none is found.
         i = 0
-        summa_tilielaisesta = ""
-        Do While i < sarakkeita.Length - 2
+        alkuSaldoStr = ""
+        Do While i < rivit.Length - 2
 
             If chkPoimiAlkusaldo.Checked Then
-                If summa_tilielaisesta = "" Then
-                    If sarakkeita(i).StartsWith("SALDO ") Then
-                        If IsDate(fe_etsiSana(sarakkeita(i), 2, " ")) Then
-                            summa_tilielaisesta = fe_etsiSana(sarakkeita(i), 3, " ")
-                            nykyinen_saldo = EuroYht.fe_YleisVal(summa_tilielaisesta)
-                            If sarakkeita(i).EndsWith("-") Then nykyinen_saldo = -nykyinen_saldo
+                If alkuSaldoStr = "" Then
+                    If rivit(i).StartsWith("SALDO ") Then
+                        If IsDate(fe_etsiSana(rivit(i), 2, " ")) Then
+                            alkuSaldoStr = fe_etsiSana(rivit(i), 3, " ")
+                            nykyinen_saldo = EuroYht.fe_YleisVal(alkuSaldoStr)
+                            If rivit(i).EndsWith("-") Then nykyinen_saldo = -nykyinen_saldo
                             txtAlkuSaldo.Text = fe_mk(nykyinen_saldo)
                             Exit Do
                         End If
@@ -85,17 +85,17 @@ Partial Public Class frmVerkkotiliote
 
             i = i + 1
         Loop
-        If summa_tilielaisesta = "" Then i = 0
+        If alkuSaldoStr = "" Then i = 0
 
-        Do While i < sarakkeita.Length - 2
+        Do While i < rivit.Length - 2
 
             If chkPoimiAlkusaldo.Checked Then
-                If summa_tilielaisesta = "" Then
-                    If sarakkeita(i).StartsWith("SALDO ") Then
-                        If IsDate(fe_etsiSana(sarakkeita(i), 2, " ")) Then
-                            summa_tilielaisesta = fe_etsiSana(sarakkeita(i), 3, " ")
-                            nykyinen_saldo = EuroYht.fe_YleisVal(summa_tilielaisesta)
-                            If sarakkeita(i).EndsWith("-") Then nykyinen_saldo = -nykyinen_saldo
+                If alkuSaldoStr = "" Then
+                    If rivit(i).StartsWith("SALDO ") Then
+                        If IsDate(fe_etsiSana(rivit(i), 2, " ")) Then
+                            alkuSaldoStr = fe_etsiSana(rivit(i), 3, " ")
+                            nykyinen_saldo = EuroYht.fe_YleisVal(alkuSaldoStr)
+                            If rivit(i).EndsWith("-") Then nykyinen_saldo = -nykyinen_saldo
                             txtAlkuSaldo.Text = fe_mk(nykyinen_saldo)
                         End If
                     End If
@@ -104,37 +104,37 @@ Partial Public Class frmVerkkotiliote
 
             ' Ten trailing spaces keep the fixed-offset Substring calls below inside the string on
             ' short lines.
-            Dim rivi As String = sarakkeita(i) & Space(10)
+            Dim rivi As String = rivit(i) & Space(10)
 
             ' Skips to the next dated line. A "KIRJAUSPÄIVÄ" line passed on the way holds the
             ' posting date in the 8 characters after the 12-letter label and one separator.
-            While (i < sarakkeita.Length - 1 And tapahtumanPaivays(rivi) = "")
+            While (i < rivit.Length - 1 And tapahtumanPaivays(rivi) = "")
 
                 i = i + 1
 
-                If sarakkeita(i).StartsWith("KIRJAUSPÄIVÄ") Then
-                    kirjauspaiva = sarakkeita(i).Substring(13, 8)
+                If rivit(i).StartsWith("KIRJAUSPÄIVÄ") Then
+                    kirjauspaiva = rivit(i).Substring(13, 8)
                 End If
 
-                rivi = sarakkeita(i) & Space(10)
+                rivi = rivit(i) & Space(10)
 
             End While
 
-            Dim seuraavarivintapahtumapaiva As String
+            Dim seuraavaRivi As String
 
             ' When no line remains after the dated one, the whole parse ends here.
-            If Not i < sarakkeita.Length - 1 Then Return
+            If Not i < rivit.Length - 1 Then Return
             ' Finds the next dated line. rivinkorkeus is the number of lines in this transaction,
-            ' e.g. dated lines at 10 and 14 give 4. With no later dated line, C2 stops at the last
+            ' e.g. dated lines at 10 and 14 give 4. With no later dated line, seuraava stops at the last
             ' index.
-            Dim C2 As Integer = i + 1
-            seuraavarivintapahtumapaiva = sarakkeita(C2) & Space(10)
-            While (C2 < sarakkeita.Length - 1 And tapahtumanPaivays(seuraavarivintapahtumapaiva) = "")
-                C2 = C2 + 1
-                seuraavarivintapahtumapaiva = sarakkeita(C2) & Space(10)
+            Dim seuraava As Integer = i + 1
+            seuraavaRivi = rivit(seuraava) & Space(10)
+            While (seuraava < rivit.Length - 1 And tapahtumanPaivays(seuraavaRivi) = "")
+                seuraava = seuraava + 1
+                seuraavaRivi = rivit(seuraava) & Space(10)
             End While
 
-            Dim rivinkorkeus As Long = C2 - i
+            Dim rivinkorkeus As Long = seuraava - i
             cid0 = i
 
             paiva = tapahtumanPaivays(rivi)
@@ -149,53 +149,53 @@ Partial Public Class frmVerkkotiliote
                 kirjauspaiva = ""
             End If
 
-            huom = "????"
-            tili2 = "????"
+            debet = "????"
+            kredit = "????"
 
-            Dim LOta As Integer = -1
+            Dim pistePaikka As Integer = -1
 
             If rivi.Contains(".") Then
-                LOta = fe_cposr(rivi, ".")
-                LOta = LOta - 1
+                pistePaikka = fe_cposr(rivi, ".")
+                pistePaikka = pistePaikka - 1
                 Dim pisteLoytyi As Boolean
                 pisteLoytyi = False
             End If
 
-            ' A "+" four characters after LOta makes the row a debit ("d") with txtTili in the
-            ' huom slot; otherwise it is a credit with txtTili in tili2.
-            If LOta > 0 Then
+            ' A "+" four characters after pistePaikka makes the row a debit ("d") with txtTili in the
+            ' debet slot; otherwise it is a credit with txtTili in kredit.
+            If pistePaikka > 0 Then
 
-                If rivi.Substring(LOta + 4, 1) = "+" Then
-                    nimimerk = "d"
-                    huom = txtTili.Text
-                    tili2 = "????"
+                If rivi.Substring(pistePaikka + 4, 1) = "+" Then
+                    dk = "d"
+                    debet = txtTili.Text
+                    kredit = "????"
                 Else
-                    nimimerk = "k"
-                    tili2 = txtTili.Text
-                    huom = "????"
+                    dk = "k"
+                    kredit = txtTili.Text
+                    debet = "????"
                 End If
 
             End If
 
-            Dim suurisumma As String = rivi.Substring(0, LOta + 3).Trim
+            Dim apu As String = rivi.Substring(0, pistePaikka + 3).Trim
 
             Debug.Print(rivi)
 
-            Dim suurisumma1 As String
+            Dim merkki As String
             summa = ""
 
             ' Scans right to left, keeping digits, "-" and spaces, turning "." into "," and
             ' dropping "+". It stops at the first other character, e.g. "MAKSU 1250.00" gives "
             ' 1250,00".
-            For LOta1 As Integer = suurisumma.Length - 1 To 0 Step -1
+            For paikka As Integer = apu.Length - 1 To 0 Step -1
 
-                suurisumma1 = suurisumma.Substring(LOta1, 1)
+                merkki = apu.Substring(paikka, 1)
 
-                If Val(suurisumma1) <> 0 Or suurisumma1 = "0" Or suurisumma1 = "-" Or suurisumma1 = " " Then
-                    summa = suurisumma1 & summa
-                ElseIf suurisumma1 = "." Then
+                If Val(merkki) <> 0 Or merkki = "0" Or merkki = "-" Or merkki = " " Then
+                    summa = merkki & summa
+                ElseIf merkki = "." Then
                     summa = "," & summa
-                ElseIf suurisumma1 = "+" Then
+                ElseIf merkki = "+" Then
                     summa = summa
                 Else : Exit For
 
@@ -203,10 +203,10 @@ Partial Public Class frmVerkkotiliote
 
             Next
 
-            suuntaviivaaa = " " & Trim(Str(cid + 1)) & " "
+            seuraavaNro = " " & Trim(Str(cid + 1)) & " "
 
-            If summa.StartsWith(suuntaviivaaa) Then
-                summa = summa.Substring(suuntaviivaaa.Length)
+            If summa.StartsWith(seuraavaNro) Then
+                summa = summa.Substring(seuraavaNro.Length)
             End If
 
             summa = summa.Trim
@@ -219,30 +219,30 @@ Partial Public Class frmVerkkotiliote
 
             summa = " " & summa
 
-            suuntaviiva = " " & cid.ToString & " "
-            Dim suuntaviivapaikka As Integer
+            nro = " " & cid.ToString & " "
+            Dim nroPaikka As Integer
 
-            suuntaviivapaikka = InStr(summa, suuntaviiva, CompareMethod.Binary)
+            nroPaikka = InStr(summa, nro, CompareMethod.Binary)
 
-            If suuntaviivapaikka > 0 Then
-                summa = summa.Substring((suuntaviivapaikka + Len(suuntaviiva)) - 1)
+            If nroPaikka > 0 Then
+                summa = summa.Substring((nroPaikka + Len(nro)) - 1)
             End If
 
             summa = SisainenTrim(summa)
 
-            Dim summaaaa As String
-            summaaaa = summa & Space(10)
+            Dim taytettySumma As String
+            taytettySumma = summa & Space(10)
 
-            If summaaaa.Substring(2, 1) = "," And summaaaa.Substring(5, 1) = "," Then
+            If taytettySumma.Substring(2, 1) = "," And taytettySumma.Substring(5, 1) = "," Then
                 summa = summa.Substring(8)
             End If
 
-            summa = fe_etsiSanaOik(suurisumma, 1, " ")
+            summa = fe_etsiSanaOik(apu, 1, " ")
 
-            suurisumma = tapahtumanPaivays(rivi)
+            apu = tapahtumanPaivays(rivi)
 
             Dim paivaPaikka As Integer
-            paivaPaikka = InStr(rivi, " " & suurisumma & " ", CompareMethod.Binary)
+            paivaPaikka = InStr(rivi, " " & apu & " ", CompareMethod.Binary)
 
             nimi2 = ""
 
@@ -260,15 +260,15 @@ Partial Public Class frmVerkkotiliote
 
                 If UBound(nimirivi2) = 0 And nimi2 <> "" Then
 
-                    Dim suuntaviivaaa1 As Integer = nimi2.Length - 1
-                    suurisumma1 = nimi2.Substring(suuntaviivaaa1, 1)
+                    Dim loppu As Integer = nimi2.Length - 1
+                    merkki = nimi2.Substring(loppu, 1)
 
-                    While suuntaviivaaa1 > 0 And (suurisumma1 = "+" Or suurisumma1 = "-" Or suurisumma1 = "." Or suurisumma1 = " " Or suurisumma1 = "0" Or Val(suurisumma1) <> 0)
-                        suuntaviivaaa1 = suuntaviivaaa1 - 1
-                        suurisumma1 = nimi2.Substring(suuntaviivaaa1, 1)
+                    While loppu > 0 And (merkki = "+" Or merkki = "-" Or merkki = "." Or merkki = " " Or merkki = "0" Or Val(merkki) <> 0)
+                        loppu = loppu - 1
+                        merkki = nimi2.Substring(loppu, 1)
                     End While
 
-                    nimi2 = nimi2.Substring(0, suuntaviivaaa1 + 1)
+                    nimi2 = nimi2.Substring(0, loppu + 1)
 
                 End If
 
@@ -277,31 +277,31 @@ Partial Public Class frmVerkkotiliote
             ' Chooses the description line from the transaction's height: the next line when the
             ' dated line has " JE ", none for one or two lines, and the second line below for four
             ' lines.
-            If sarakkeita(i).Contains(" JE ") Then
-                nimi = sarakkeita(i + 1).Trim
+            If rivit(i).Contains(" JE ") Then
+                nimi = rivit(i + 1).Trim
             ElseIf rivinkorkeus = 1 Then
                 nimi = ""
             ElseIf rivinkorkeus = 2 Then
                 nimi = ""
             ElseIf rivinkorkeus = 4 Then
-                nimi = sarakkeita(i + 2).Trim
+                nimi = rivit(i + 2).Trim
             Else
-                nimi = sarakkeita(i + 2).Trim
+                nimi = rivit(i + 2).Trim
                 Dim uusiRivinkorkeus As Integer
                 uusiRivinkorkeus = 2
 
                 If (vainNumerot(nimi) <> nimi And Not nimi.StartsWith("PROVISIO")) Then
-                    nimi = sarakkeita(i + 3).Trim
+                    nimi = rivit(i + 3).Trim
                     uusiRivinkorkeus = 3
 
                     ' A "NOTPROVIDED" placeholder means the wanted text is on the following line.
                     If nimi = "NOTPROVIDED" Then
-                        nimi = sarakkeita(i + 4).Trim
+                        nimi = rivit(i + 4).Trim
                         If fe_onkoviite(nimi) Then nimi = fe_etunollatpois(nimi)
                         uusiRivinkorkeus = 4
                     Else
-                        If Not fe_onkoviite(nimi) AndAlso i + 4 <= UBound(sarakkeita) AndAlso fe_onkoviite(fe_KorvaaMerkki(sarakkeita(i + 4), vbCr, "")) Then
-                            nimi = sarakkeita(i + 4).Trim
+                        If Not fe_onkoviite(nimi) AndAlso i + 4 <= UBound(rivit) AndAlso fe_onkoviite(fe_KorvaaMerkki(rivit(i + 4), vbCr, "")) Then
+                            nimi = rivit(i + 4).Trim
                             If fe_onkoviite(nimi) Then nimi = fe_etunollatpois(nimi)
                             uusiRivinkorkeus = 4
 
@@ -313,44 +313,44 @@ Partial Public Class frmVerkkotiliote
                 ' These markers move the description to line i+4. uusiRivinkorkeus records the
                 ' offset, so "maksajan viite" reads the line after the chosen one.
                 If nimi.ToLower.Contains("fihh") Or nimi.ToLower.Contains("fi22") Or nimi.ToLower.Contains("luottokunta") Or nimi.ToLower.Contains("nets") Then
-                    nimi = sarakkeita(i + 4).Trim
+                    nimi = rivit(i + 4).Trim
                     uusiRivinkorkeus = 4
                 End If
 
-                If nimi.ToLower.Contains("alv-%") Then nimi = sarakkeita(i + 2).Trim
-                If nimi.ToLower.Contains("maksajan viite") Then nimi = sarakkeita(i + uusiRivinkorkeus + 1).Trim
+                If nimi.ToLower.Contains("alv-%") Then nimi = rivit(i + 2).Trim
+                If nimi.ToLower.Contains("maksajan viite") Then nimi = rivit(i + uusiRivinkorkeus + 1).Trim
 
             End If
 
-            Dim C3 As Integer
+            Dim koodi As Integer
 
-            ' C3 is the numeric value of the first three characters of nimi2. For 700–799, the
+            ' koodi is the numeric value of the first three characters of nimi2. For 700–799, the
             ' first four characters (code and separator) are cut off.
             If nimi2.Length < 3 Then
-                C3 = Val(nimi2)
-            Else : C3 = Val(nimi2.Substring(0, 3))
+                koodi = Val(nimi2)
+            Else : koodi = Val(nimi2.Substring(0, 3))
             End If
 
-            If C3 = 720 Then
-                nimi = sarakkeita(i + 2)
+            If koodi = 720 Then
+                nimi = rivit(i + 2)
             End If
 
-            If C3 = 710 Then
+            If koodi = 710 Then
                 nimi = ""
             End If
 
-            If C3 >= 700 And C3 <= 799 Then
+            If koodi >= 700 And koodi <= 799 Then
                 nimi2 = nimi2.Substring(4)
             End If
 
-            If C3 = 702 Then
-                If sarakkeita(i + 1).Trim.StartsWith("LÄHTEVÄT") Then
-                    nimi2 = sarakkeita(i + 1)
-                    nimi = sarakkeita(i + 2)
+            If koodi = 702 Then
+                If rivit(i + 1).Trim.StartsWith("LÄHTEVÄT") Then
+                    nimi2 = rivit(i + 1)
+                    nimi = rivit(i + 2)
                 End If
             End If
 
-            If sarakkeita(i + 1).Contains("760 ") Then
+            If rivit(i + 1).Contains("760 ") Then
                 nimi = "PANKKITAKAUSPROVISIO"
             End If
 
@@ -362,20 +362,20 @@ Partial Public Class frmVerkkotiliote
             ' decides which lines supply nimi2 and nimi.
             If Len(nimi2) < 2 Then
 
-                If sarakkeita(i + 1).StartsWith("209 Korttiosto") Then
-                    nimi2 = sarakkeita(i + 2).Trim
-                    nimi = sarakkeita(i + 1).Trim
-                ElseIf sarakkeita(i + 1).StartsWith("205 Autom") Then
-                    nimi2 = sarakkeita(i + 2).Trim
-                    nimi = sarakkeita(i + 1).Trim
-                ElseIf sarakkeita(i + 1).StartsWith("236 Palvelumaksu") Then
-                    If sarakkeita(i + 2).Trim = "HELSFIHHXXX" Then
+                If rivit(i + 1).StartsWith("209 Korttiosto") Then
+                    nimi2 = rivit(i + 2).Trim
+                    nimi = rivit(i + 1).Trim
+                ElseIf rivit(i + 1).StartsWith("205 Autom") Then
+                    nimi2 = rivit(i + 2).Trim
+                    nimi = rivit(i + 1).Trim
+                ElseIf rivit(i + 1).StartsWith("236 Palvelumaksu") Then
+                    If rivit(i + 2).Trim = "HELSFIHHXXX" Then
                         nimi2 = "Aktia"
                     End If
-                ElseIf sarakkeita(i + 1).StartsWith("226 Lähtevät maksut") Then
+                ElseIf rivit(i + 1).StartsWith("226 Lähtevät maksut") Then
 
-                    If InStr(sarakkeita(i + 2), " KPL", CompareMethod.Binary) > 0 Then
-                        nimi2 = sarakkeita(i + 2)
+                    If InStr(rivit(i + 2), " KPL", CompareMethod.Binary) > 0 Then
+                        nimi2 = rivit(i + 2)
                     Else
                         nimi2 = "Lähtevät maksut"
                     End If
@@ -388,21 +388,21 @@ Partial Public Class frmVerkkotiliote
             ' are subtracted.
             If chkDebug.Checked Then
 
-                lapinakyvyysmaara = lapinakyvyysmaara + 1
+                lasku = lasku + 1
 
-                If nimimerk = "d" Then
+                If dk = "d" Then
                     nykyinen_saldo = nykyinen_saldo + EuroYht.fe_YleisVal(summa)
                 Else : nykyinen_saldo = nykyinen_saldo - EuroYht.fe_YleisVal(summa)
                 End If
                 m = fe_mk(nykyinen_saldo)
-                valuutta = Str(lapinakyvyysmaara).Trim
+                laji = Str(lasku).Trim
             Else
                 m = txtKustP.Text
-                valuutta = EntryTypeBox.Text
+                laji = EntryTypeBox.Text
             End If
 
             ' The argument order must match the grid's column order.
-            ResultGrid.Rows.Add(txtTosno.Text, paiva, valuutta, m, txtLsno.Text, nimi2, nimi, huom, tili2, summa)
+            ResultGrid.Rows.Add(txtTosno.Text, paiva, laji, m, txtLsno.Text, nimi2, nimi, debet, kredit, summa)
 
             ' cid counts the rows added; the amount cleanup uses it to strip a row number from the
             ' amount text.
@@ -423,34 +423,34 @@ Partial Public Class frmVerkkotiliote
 
         l = l.Replace(vbCr, "")
 
-        Dim paiva, kirjauspaiva, huom, tili2, nimi As String
+        Dim paiva, kirjauspaiva, debet, kredit, nimi As String
 
-        Dim sarakkeita() As String
+        Dim rivit() As String
 
-        sarakkeita = l.Split(vbLf)
+        rivit = l.Split(vbLf)
 
         Dim i, j As System.Int32
         i = 0
         Dim ps As Boolean = False
 
-        Dim LOO() As String = {}
+        Dim siivotut() As String = {}
 
         ' Marks everything from a "TILIOTE N:o" line through the bank footer line, including both,
         ' with a marker line. If the footer never appears, every later line is marked.
-        While i < sarakkeita.Length - 1
+        While i < rivit.Length - 1
 
-            huom = sarakkeita(i).Trim
-            If sarakkeita(i).Contains("TILIOTE N:o") Then
+            debet = rivit(i).Trim
+            If rivit(i).Contains("TILIOTE N:o") Then
                 ps = True
             End If
 
             If ps = True Then
-                sarakkeita(i) = "*********************"
+                rivit(i) = "*********************"
             End If
 
             i = i + 1
 
-            If huom = "Aktia Pankki Oyj, Mannerheimintie 14, 00101 Helsinki, Y-tunnus 2181702-8" Then
+            If debet = "Aktia Pankki Oyj, Mannerheimintie 14, 00101 Helsinki, Y-tunnus 2181702-8" Then
                 ps = False
             End If
         End While
@@ -460,12 +460,12 @@ Partial Public Class frmVerkkotiliote
         j = 0
         ' Copies the unmarked lines into a new array, so page headers no longer split
         ' transactions.
-        While i < sarakkeita.Length - 1
+        While i < rivit.Length - 1
 
-            If sarakkeita(i) <> "*********************" Then
+            If rivit(i) <> "*********************" Then
 
-                ReDim Preserve LOO(j)
-                LOO(j) = sarakkeita(i)
+                ReDim Preserve siivotut(j)
+                siivotut(j) = rivit(i)
                 j = j + 1
 
             End If
@@ -473,7 +473,7 @@ Partial Public Class frmVerkkotiliote
             i = i + 1
 
         End While
-        sarakkeita = LOO
+        rivit = siivotut
 
         i = 0
         Dim cid As Integer = 1
@@ -482,39 +482,39 @@ Partial Public Class frmVerkkotiliote
 
         Dim rivinkorkeus As Long
 
-        While i < sarakkeita.Length - 2
+        While i < rivit.Length - 2
 
-            Dim rivi As String = sarakkeita(i) & Space(10)
+            Dim rivi As String = rivit(i) & Space(10)
 
-            While (i < sarakkeita.Length - 1 And tapahtumanPaivays(rivi) = "")
+            While (i < rivit.Length - 1 And tapahtumanPaivays(rivi) = "")
 
                 i = i + 1
 
                 ' "REGISTR.DAG" has 11 characters, so the date starts at 12; only characters 0–1
                 ' and 3–4 are used below.
-                If sarakkeita(i).StartsWith("REGISTR.DAG") Then
-                    kirjauspaiva = sarakkeita(i).Substring(12, 10)
+                If rivit(i).StartsWith("REGISTR.DAG") Then
+                    kirjauspaiva = rivit(i).Substring(12, 10)
                 End If
 
-                If sarakkeita(i).StartsWith("KIRJAUSPÄIVÄ") Then
-                    kirjauspaiva = sarakkeita(i).Substring(13, 10)
+                If rivit(i).StartsWith("KIRJAUSPÄIVÄ") Then
+                    kirjauspaiva = rivit(i).Substring(13, 10)
                 End If
 
-                rivi = sarakkeita(i) & Space(10)
+                rivi = rivit(i) & Space(10)
 
             End While
 
-            Dim seuraavarivintapahtumapaiva As String
+            Dim seuraavaRivi As String
 
-            If Not i < sarakkeita.Length - 1 Then Return
-            Dim C2 As System.Int32 = i + 1
-            seuraavarivintapahtumapaiva = sarakkeita(C2) & Space(10)
-            While (C2 < sarakkeita.Length - 1 And tapahtumanPaivays(seuraavarivintapahtumapaiva) = "")
-                C2 = C2 + 1
-                seuraavarivintapahtumapaiva = sarakkeita(C2) & Space(10)
+            If Not i < rivit.Length - 1 Then Return
+            Dim seuraava As System.Int32 = i + 1
+            seuraavaRivi = rivit(seuraava) & Space(10)
+            While (seuraava < rivit.Length - 1 And tapahtumanPaivays(seuraavaRivi) = "")
+                seuraava = seuraava + 1
+                seuraavaRivi = rivit(seuraava) & Space(10)
             End While
 
-            rivinkorkeus = C2 - i
+            rivinkorkeus = seuraava - i
             cid0 = i
 
             paiva = tapahtumanPaivays(rivi)
@@ -526,44 +526,44 @@ Partial Public Class frmVerkkotiliote
                 kirjauspaiva = ""
             End If
 
-            huom = "????"
-            tili2 = "????"
+            debet = "????"
+            kredit = "????"
 
-            Dim LOta As Integer = -1
+            Dim pistePaikka As Integer = -1
 
             If rivi.Contains(".") Then
-                LOta = fe_cposr(rivi, ".")
-                LOta = LOta - 1
+                pistePaikka = fe_cposr(rivi, ".")
+                pistePaikka = pistePaikka - 1
                 Dim pisteLoytyi As Boolean
                 pisteLoytyi = False
             End If
 
-            If LOta > 0 Then
+            If pistePaikka > 0 Then
 
-                If rivi.Substring(LOta + 4, 1) = "+" Then
-                    huom = txtTili.Text
-                    tili2 = "????"
+                If rivi.Substring(pistePaikka + 4, 1) = "+" Then
+                    debet = txtTili.Text
+                    kredit = "????"
 
                 Else
-                    tili2 = txtTili.Text
-                    huom = "????"
+                    kredit = txtTili.Text
+                    debet = "????"
                 End If
 
             End If
 
-            Dim suurisumma As String
-            suurisumma = rivi.Substring(0, LOta + 3).Trim
-            Dim suurisumma1 As String
+            Dim apu As String
+            apu = rivi.Substring(0, pistePaikka + 3).Trim
+            Dim merkki As String
             Dim summa As String = ""
-            For LOta1 As Integer = suurisumma.Length - 1 To 0 Step -1
+            For paikka As Integer = apu.Length - 1 To 0 Step -1
 
-                suurisumma1 = suurisumma.Substring(LOta1, 1)
+                merkki = apu.Substring(paikka, 1)
 
-                If Val(suurisumma1) <> 0 Or suurisumma1 = "0" Or suurisumma1 = "-" Or suurisumma1 = " " Then
-                    summa = suurisumma1 & summa
-                ElseIf suurisumma1 = "." Then
+                If Val(merkki) <> 0 Or merkki = "0" Or merkki = "-" Or merkki = " " Then
+                    summa = merkki & summa
+                ElseIf merkki = "." Then
                     summa = "," & summa
-                ElseIf suurisumma1 = "+" Then
+                ElseIf merkki = "+" Then
                     summa = summa
                 Else : Exit For
 
@@ -571,13 +571,13 @@ Partial Public Class frmVerkkotiliote
 
             Next
 
-            Dim suuntaviivaaa As String
+            Dim seuraavaNro As String
             ' Strips a leading " n " token, where n is the next row number, e.g. " 4 " when cid is
             ' 3.
-            suuntaviivaaa = " " & Trim(Str(cid + 1)) & " "
+            seuraavaNro = " " & Trim(Str(cid + 1)) & " "
 
-            If summa.StartsWith(suuntaviivaaa) Then
-                summa = summa.Substring(suuntaviivaaa.Length)
+            If summa.StartsWith(seuraavaNro) Then
+                summa = summa.Substring(seuraavaNro.Length)
             End If
 
             summa = summa.Trim
@@ -590,32 +590,32 @@ Partial Public Class frmVerkkotiliote
 
             summa = " " & summa
 
-            Dim suuntaviiva As String
+            Dim nro As String
             ' Drops everything up to and including the current row number token.
-            suuntaviiva = " " & cid.ToString & " "
-            Dim suuntaviivapaikka As Integer
+            nro = " " & cid.ToString & " "
+            Dim nroPaikka As Integer
 
-            suuntaviivapaikka = InStr(summa, suuntaviiva, CompareMethod.Binary)
+            nroPaikka = InStr(summa, nro, CompareMethod.Binary)
 
-            If suuntaviivapaikka > 0 Then
-                summa = summa.Substring((suuntaviivapaikka + Len(suuntaviiva)) - 1)
+            If nroPaikka > 0 Then
+                summa = summa.Substring((nroPaikka + Len(nro)) - 1)
             End If
 
             summa = SisainenTrim(summa)
 
-            Dim summaaaa As String
-            summaaaa = summa & Space(10)
+            Dim taytettySumma As String
+            taytettySumma = summa & Space(10)
 
             ' A value with commas at positions 2 and 5, such as "12,03,...", loses its first 8
             ' characters.
-            If summaaaa.Substring(2, 1) = "," And summaaaa.Substring(5, 1) = "," Then
+            If taytettySumma.Substring(2, 1) = "," And taytettySumma.Substring(5, 1) = "," Then
                 summa = summa.Substring(8)
             End If
 
-            suurisumma = tapahtumanPaivays(rivi)
+            apu = tapahtumanPaivays(rivi)
 
             Dim paivaPaikka As Integer
-            paivaPaikka = InStr(rivi, " " & suurisumma & " ", CompareMethod.Binary)
+            paivaPaikka = InStr(rivi, " " & apu & " ", CompareMethod.Binary)
 
             Dim nimi2 As String = ""
 
@@ -628,92 +628,92 @@ Partial Public Class frmVerkkotiliote
 
                 If UBound(nimirivi2) = 0 And nimi2 <> "" Then
 
-                    Dim suuntaviivaaa1 As Integer = nimi2.Length - 1
-                    suurisumma1 = nimi2.Substring(suuntaviivaaa1, 1)
+                    Dim loppu As Integer = nimi2.Length - 1
+                    merkki = nimi2.Substring(loppu, 1)
 
-                    While suuntaviivaaa1 > 0 And (suurisumma1 = "+" Or suurisumma1 = "-" Or suurisumma1 = "." Or suurisumma1 = " " Or suurisumma1 = "0" Or Val(suurisumma1) <> 0)
-                        suuntaviivaaa1 = suuntaviivaaa1 - 1
-                        suurisumma1 = nimi2.Substring(suuntaviivaaa1, 1)
+                    While loppu > 0 And (merkki = "+" Or merkki = "-" Or merkki = "." Or merkki = " " Or merkki = "0" Or Val(merkki) <> 0)
+                        loppu = loppu - 1
+                        merkki = nimi2.Substring(loppu, 1)
                     End While
 
-                    nimi2 = nimi2.Substring(0, suuntaviivaaa1 + 1)
+                    nimi2 = nimi2.Substring(0, loppu + 1)
 
                 End If
 
             End If
 
-            If sarakkeita(i).Contains(" JE ") Then
-                nimi = sarakkeita(i + 1).Trim
+            If rivit(i).Contains(" JE ") Then
+                nimi = rivit(i + 1).Trim
             ElseIf rivinkorkeus = 1 Then
                 nimi = ""
             ElseIf rivinkorkeus = 2 Then
                 nimi = ""
             ElseIf rivinkorkeus = 4 Then
 
-                nimi = sarakkeita(i + 2).Trim
+                nimi = rivit(i + 2).Trim
             Else
 
-                nimi = sarakkeita(i + 2).Trim
+                nimi = rivit(i + 2).Trim
 
                 Dim uusiRivinkorkeus As System.Int32
                 uusiRivinkorkeus = 2
 
                 If nimi.ToLower.Contains("fihh") Or nimi.ToLower.Contains("fi22") Or nimi.ToLower.Contains("luottokunta") Or nimi.ToLower.Contains("nets") Then
-                    nimi = sarakkeita(i + 4).Trim
+                    nimi = rivit(i + 4).Trim
                     uusiRivinkorkeus = 4
                 End If
 
                 ' "moms-%" and "alv-%" lines fall back to the second line below.
-                If nimi.ToLower.Contains("moms-%") Then nimi = sarakkeita(i + 2).Trim
+                If nimi.ToLower.Contains("moms-%") Then nimi = rivit(i + 2).Trim
 
-                If nimi.ToLower.Contains("alv-%") Then nimi = sarakkeita(i + 2).Trim
-                If nimi.ToLower.Contains("transaktionens identifikation") Then nimi = sarakkeita(i + uusiRivinkorkeus + 1).Trim
+                If nimi.ToLower.Contains("alv-%") Then nimi = rivit(i + 2).Trim
+                If nimi.ToLower.Contains("transaktionens identifikation") Then nimi = rivit(i + uusiRivinkorkeus + 1).Trim
                 If nimi.ToLower.Contains("maksajan viite") Then
-                    nimi = sarakkeita(i + uusiRivinkorkeus + 1).Trim
+                    nimi = rivit(i + uusiRivinkorkeus + 1).Trim
 
                 End If
             End If
 
             ' With no text after the date, the whole next line becomes nimi2.
             If nimi2.Length < 2 Then
-                nimi2 = sarakkeita(i + 1)
+                nimi2 = rivit(i + 1)
             End If
 
-            Dim C3 As System.Int32
+            Dim koodi As System.Int32
             If nimi2.Length < 3 Then
-                C3 = Val(nimi2)
-            Else : C3 = Val(nimi2.Substring(0, 3))
+                koodi = Val(nimi2)
+            Else : koodi = Val(nimi2.Substring(0, 3))
             End If
 
 
-            If C3 = 720 Then
-                nimi = sarakkeita(i + 2)
+            If koodi = 720 Then
+                nimi = rivit(i + 2)
             End If
 
-            If C3 = 710 Then
+            If koodi = 710 Then
                 nimi = ""
             End If
 
-            If C3 >= 700 And C3 <= 799 Then
+            If koodi >= 700 And koodi <= 799 Then
                 nimi2 = nimi2.Substring(4)
             End If
 
-            If C3 = 702 Then
-                If sarakkeita(i + 1).Trim.StartsWith("LÄHTEVÄT") Then
-                    nimi2 = sarakkeita(i + 1)
-                    nimi = sarakkeita(i + 2)
+            If koodi = 702 Then
+                If rivit(i + 1).Trim.StartsWith("LÄHTEVÄT") Then
+                    nimi2 = rivit(i + 1)
+                    nimi = rivit(i + 2)
                 End If
             End If
 
 
-            If sarakkeita(i + 1).Contains("760 ") Then
+            If rivit(i + 1).Contains("760 ") Then
 
                 nimi = "PANKKITAKAUSPROVISIO"
 
             End If
 
             If nimi.StartsWith("NOTPROVIDED") Then
-                nimi = ilmanEtunollia(sarakkeita(i + 4))
+                nimi = ilmanEtunollia(rivit(i + 4))
             End If
 
             ' For code 209 the code text goes to nimi and the description goes to nimi2.
@@ -727,7 +727,7 @@ Partial Public Class frmVerkkotiliote
             summa = SisainenTrim(summa)
 
             ' Always uses the text box values; this routine keeps no running balance.
-            ResultGrid.Rows.Add(txtTosno.Text, paiva, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, nimi2, nimi, huom, tili2, summa)
+            ResultGrid.Rows.Add(txtTosno.Text, paiva, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, nimi2, nimi, debet, kredit, summa)
 
             cid = cid + 1
 
