@@ -12,8 +12,8 @@ Partial Public Class frmVerkkotiliote
         Dim mr As String
         Dim maksaja As String
         Dim saaja As String
-        Dim tililinro As String
-        Dim hillintakohde As String
+        Dim kredit As String
+        Dim debet As String
         Dim ww As Integer
 
         rr = txtLahdeAineisto.Text.Split(Chr(10))
@@ -54,20 +54,20 @@ Partial Public Class frmVerkkotiliote
 
             ' Poimitaan rahamäärä rivin lopusta, desimaalipiste muutetaan pilkuksi
             Dim mr2 As String
-            Dim sasdd As Integer
-            Dim ralk As String
+            Dim paikka As Integer
+            Dim merkki As String
             mr2 = ""
             ' The amount is read right to left. Digits, minus and spaces are kept, a dot becomes a
             ' comma, a plus is dropped, and any other character stops the scan. Example: "x 1
             ' 234.50-" gives "1 234,50-".
-            For sasdd = mr.Length - 1 To 0 Step -1
-                ralk = mr.Substring(sasdd, 1)
+            For paikka = mr.Length - 1 To 0 Step -1
+                merkki = mr.Substring(paikka, 1)
                 ' Val is nonzero only for 1 to 9, so zero is checked on its own.
-                If Not Val(ralk) = 0 Or ralk = "0" Or ralk = "-" Or ralk = " " Then
-                    mr2 = ralk + mr2
-                ElseIf ralk = "." Then
+                If Not Val(merkki) = 0 Or merkki = "0" Or merkki = "-" Or merkki = " " Then
+                    mr2 = merkki + mr2
+                ElseIf merkki = "." Then
                     mr2 = "," + mr2
-                ElseIf ralk = "+" Then
+                ElseIf merkki = "+" Then
                     mr2 = mr2
                 Else
                     Exit For
@@ -91,17 +91,17 @@ Partial Public Class frmVerkkotiliote
             ' The statement account goes on one side and "????" on the other; the minus sign picks
             ' which side.
             If mr.Contains("-") Then
-                tililinro = txtTili.Text
-                hillintakohde = "????"
+                kredit = txtTili.Text
+                debet = "????"
             Else
-                hillintakohde = txtTili.Text
-                tililinro = "????"
+                debet = txtTili.Text
+                kredit = "????"
             End If
             mr = mr.Replace("-", "")
             mr = mr.Replace(" ", "")
 
             ResultGrid.Rows.Add(txtTosno.Text, s_, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, maksaja,
-            saaja, hillintakohde, tililinro, mr)
+            saaja, debet, kredit, mr)
 
             ww += 1
         Loop
@@ -117,9 +117,9 @@ Partial Public Class frmVerkkotiliote
         Dim maksaja As String
         Dim saaja As String
         Dim s() As String
-        Dim bInputBackColor As Boolean
-        Dim tililinro As String
-        Dim hillintakohde As String
+        Dim sarkainRivi As Boolean
+        Dim kredit As String
+        Dim debet As String
         Dim mr As String
         Dim qq As String
 
@@ -134,15 +134,15 @@ Partial Public Class frmVerkkotiliote
                 ' The date is two lines below the row, with spaces, tabs and "E" removed; it must
                 ' keep at least 10 characters.
                 paiva = rr(ii + 2).Replace(" ", "").Replace(vbTab, "").Replace("E", "").Substring(0, 10)
-                Dim arvo As String
-                arvo = rr(ii)
+                Dim rivi As String
+                rivi = rr(ii)
                 If rr(ii).Contains("J" & vbTab) Or rr(ii).Contains("A" & vbTab) Then
-                    bInputBackColor = True
+                    sarkainRivi = True
                 Else
-                    bInputBackColor = False
+                    sarkainRivi = False
                 End If
-                If bInputBackColor = True Then
-                    s = arvo.Split(vbTab)
+                If sarkainRivi = True Then
+                    s = rivi.Split(vbTab)
                     ' With three tab fields, the payer is the first. With two, the payer is taken
                     ' from four lines below, minus its first four characters.
                     If UBound(s) = 2 Then
@@ -156,14 +156,14 @@ Partial Public Class frmVerkkotiliote
                     Dim k1 As Integer
                     Dim k2 As Integer
                     Dim k3 As Integer
-                    k1 = fe_cposr(arvo, " J ")
-                    k2 = fe_cposr(arvo, " A ")
+                    k1 = fe_cposr(rivi, " J ")
+                    k2 = fe_cposr(rivi, " A ")
                     ' The later of the two code positions splits the payer from the amount. If
                     ' neither is found, the amount is 0,00.
                     If k1 > k2 Then k3 = k1 Else k3 = k2
                     If k3 > 0 Then
-                        maksaja = arvo.Substring(0, k3 - 1).Trim
-                        mr = arvo.Substring(k3 + 1)
+                        maksaja = rivi.Substring(0, k3 - 1).Trim
+                        mr = rivi.Substring(k3 + 1)
                     Else
                         maksaja = ""
                         mr = "0,00"
@@ -174,11 +174,11 @@ Partial Public Class frmVerkkotiliote
                 End If
                 saaja = ""
                 If mr.Contains("-") Then
-                    tililinro = txtTili.Text
-                    hillintakohde = "????"
+                    kredit = txtTili.Text
+                    debet = "????"
                 Else
-                    hillintakohde = txtTili.Text
-                    tililinro = "????"
+                    debet = txtTili.Text
+                    kredit = "????"
                 End If
 
                 ' Signs are removed only after they have set the side. Dots are dropped as
@@ -188,7 +188,7 @@ Partial Public Class frmVerkkotiliote
                 mr = fe_KorvaaMerkki(mr, ".", "")
                 mr = mr.Trim()
 
-                ResultGrid.Rows.Add(txtTosno.Text, paiva, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, maksaja, saaja, hillintakohde, tililinro, mr)
+                ResultGrid.Rows.Add(txtTosno.Text, paiva, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, maksaja, saaja, debet, kredit, mr)
 
             End If
         Next
@@ -197,15 +197,15 @@ Partial Public Class frmVerkkotiliote
     Public Sub tulk_pop_yr_html2()
         ' Yritystilin html-tiliotteen tulkinta, numeroidut tapahtumarivit
 
-        Dim tosno As String
+        Dim laji As String
         Dim paiva As String
         Dim rr() As String
         Dim ii As Integer
-        Dim saaja As String
+        Dim lsno As String
         Dim msg As String
         Dim Selite As String
-        Dim tililinro As String
-        Dim hillintakohde As String
+        Dim debet As String
+        Dim kredit As String
         Dim saldo As String
         Dim mr As String
         Dim qq As String
@@ -213,8 +213,8 @@ Partial Public Class frmVerkkotiliote
         Dim alkuSaldo As Double
         Dim alkuSaldoStr As String = ""
         Dim op2 As Integer
-        Dim iLaskuriDebug As Integer
-        Dim pvm2 As String = ""
+        Dim juoksevaNro As Integer
+        Dim vuosi As String = ""
 
         ' Poistetaan tyhjät rivit
         qq = txtLahdeAineisto.Text
@@ -223,7 +223,7 @@ Partial Public Class frmVerkkotiliote
         qq = qq.Replace(Chr(10) & Chr(10), Chr(10))
         rr = qq.Split(Chr(10))
 
-        iLaskuriDebug = 1
+        juoksevaNro = 1
         For ii = 0 To UBound(rr)
 
             mr = rr(ii)
@@ -240,12 +240,12 @@ Partial Public Class frmVerkkotiliote
                 End If
             End If
 
-            If pvm2 = "" Then
+            If vuosi = "" Then
                 ' The year is taken once, from the first four characters of the third
                 ' dot-separated part of the line after the label.
                 If rr(ii) = "Päivämäärä" Then
-                    pvm2 = fe_etsiSana(rr(ii + 1), 3, ".")
-                    pvm2 = pvm2.Substring(0, 4)
+                    vuosi = fe_etsiSana(rr(ii + 1), 3, ".")
+                    vuosi = vuosi.Substring(0, 4)
                 End If
             End If
             If rr(ii).StartsWith("Kirjauspäivä ") Then
@@ -253,17 +253,17 @@ Partial Public Class frmVerkkotiliote
                 paiva = fe_etsiSana(paiva, 1, vbTab)
                 ' This day and month carry over to every numbered row that follows until the next
                 ' booking-day line.
-                paiva = paiva & pvm2
+                paiva = paiva & vuosi
             End If
 
             ' A row counts only if it starts with the expected running number and a tab, so rows
             ' must come as 1, 2, 3 in order; once a number is skipped, no later row matches.
-            If rr(ii).StartsWith(Str(iLaskuriDebug).Trim + vbTab) Then
-                If pvm2 = "" Then pvm2 = txtVuosi.Text
+            If rr(ii).StartsWith(Str(juoksevaNro).Trim + vbTab) Then
+                If vuosi = "" Then vuosi = txtVuosi.Text
                 msg = ""
-                tosno = ""
+                laji = ""
                 saldo = ""
-                saaja = ""
+                lsno = ""
                 mr = fe_etsiSana(rr(ii), 2, vbTab)
                 ' A trailing "+" marks an incoming amount. Otherwise the last character is dropped
                 ' and a minus is put in front: "12,50-" gives "-12,50".
@@ -329,25 +329,25 @@ Partial Public Class frmVerkkotiliote
                 If chkDebug.Checked Then
                     alkuSaldo = alkuSaldo + fe_yleisVal(mr)
                     saldo = Trim(alkuSaldo)
-                    tosno = Str(iLaskuriDebug).Trim
+                    laji = Str(juoksevaNro).Trim
                 End If
 
                 If mr.StartsWith("-") Then
                     mr = mr.Substring(1)
-                    tililinro = "????"
-                    hillintakohde = txtTili.Text
+                    debet = "????"
+                    kredit = txtTili.Text
                 Else
-                    hillintakohde = "????"
-                    tililinro = txtTili.Text
+                    kredit = "????"
+                    debet = txtTili.Text
                 End If
                 mr = Summana(mr)
-                If tosno = "" Then tosno = EntryTypeBox.Text
+                If laji = "" Then laji = EntryTypeBox.Text
                 If saldo = "" Then saldo = txtKustP.Text
-                ' Columns go in as tililinro, hillintakohde, the reverse of the other parsers, so
+                ' Columns go in as debet, kredit, as in the other parsers, so
                 ' a negative amount still ends with "????" in the eighth column and the account in
                 ' the ninth.
-                ResultGrid.Rows.Add(txtTosno.Text, paiva, tosno, saldo, saaja, Selite, msg, tililinro, hillintakohde, mr)
-                iLaskuriDebug = iLaskuriDebug + 1
+                ResultGrid.Rows.Add(txtTosno.Text, paiva, laji, saldo, lsno, Selite, msg, debet, kredit, mr)
+                juoksevaNro = juoksevaNro + 1
             End If
         Next
 
@@ -558,11 +558,10 @@ Partial Public Class frmVerkkotiliote
         Dim alkuSaldo As Double
         Dim n_ As Integer
         Dim n2 As Integer
-        Dim za As String
-        Dim minuskohde As String
+        Dim rahamaara As String
         Dim summa As String
-        Dim tililinro As String
-        Dim hillintakohde As String
+        Dim kredit As String
+        Dim debet As String
         Dim i As Integer
         Dim i2 As Integer
 
@@ -642,21 +641,20 @@ Partial Public Class frmVerkkotiliote
                     t_ = t_.Substring(0, n_ - 1).Trim
                     ' etsitään rahamäärän alku
                     n_ = fe_cposr(t_, ",")
-                    za = t_.Substring(0, n_ + 2).Trim
-                    minuskohde = za
+                    rahamaara = t_.Substring(0, n_ + 2).Trim
                     ' Walking left from the decimal comma, the first character that is not a
                     ' digit, space or sign ends the amount. A minus also ends it, so the sign
                     ' stays with the amount, and the text to its left becomes mk.
                     For n2 = n_ - 1 To 1 Step -1
-                        If InStr("0123456789 -+", minuskohde.Substring(n2 - 1, 1)) = 0 Then
-                            minuskohde = minuskohde.Substring(n2).Trim
+                        If InStr("0123456789 -+", rahamaara.Substring(n2 - 1, 1)) = 0 Then
+                            rahamaara = rahamaara.Substring(n2).Trim
                             mk = t_.Substring(0, n2).Trim
                             t_ = ""
 
                             Exit For
                         Else
-                            If Not InStr("-", minuskohde.Substring(n2, 1)) = 0 Then
-                                minuskohde = minuskohde.Substring(n2).Trim
+                            If Not InStr("-", rahamaara.Substring(n2, 1)) = 0 Then
+                                rahamaara = rahamaara.Substring(n2).Trim
                                 mk = t_.Substring(0, n2).Trim
                                 t_ = ""
 
@@ -671,7 +669,7 @@ Partial Public Class frmVerkkotiliote
                     mk = rr(i + 2)
                     If mk.StartsWith("-") Then mk = mk.Substring(1).Trim
                     t_ = rr(i + 1)
-                    minuskohde = "-" + rr(i + 4)
+                    rahamaara = "-" + rr(i + 4)
                     If t_ = "Maksa IBANille - Lähetetty Viva Walletilta" Then
                         n_ = InStr(mk, "-")
                         If n_ > 1 Then
@@ -706,7 +704,7 @@ Partial Public Class frmVerkkotiliote
                         t_ = fe_etsiSana(t_, 1, "-").trim
                     End If
                 End If
-                summa = SisainenTrim(minuskohde)
+                summa = SisainenTrim(rahamaara)
 
                 If chkDebug.Checked Then
                     alkuSaldo = alkuSaldo + fe_yleisVal(summa)
@@ -715,16 +713,16 @@ Partial Public Class frmVerkkotiliote
                 End If
                 If summa.StartsWith("-") Then
                     summa = summa.Substring(1)
-                    hillintakohde = "????"
-                    tililinro = txtTili.Text
+                    debet = "????"
+                    kredit = txtTili.Text
                 Else
-                    tililinro = "????"
-                    hillintakohde = txtTili.Text
+                    kredit = "????"
+                    debet = txtTili.Text
                 End If
                 summa = Summana(summa)
                 If laji = "" Then laji = EntryTypeBox.Text
                 If r0 = "" Then r0 = txtKustP.Text
-                ResultGrid.Rows.Add(txtTosno.Text, b_, laji, r0, uu, mk, t_, hillintakohde, tililinro, summa)
+                ResultGrid.Rows.Add(txtTosno.Text, b_, laji, r0, uu, mk, t_, debet, kredit, summa)
 
                 lasku = lasku + 1
             End If
@@ -743,8 +741,8 @@ Partial Public Class frmVerkkotiliote
         Dim rw As String
         Dim pvm As String
         Dim saaja As String
-        Dim taulp As String
-        Dim tilir As String
+        Dim debet As String
+        Dim kredit As String
         Dim mm As String = ""
 
         rr = txtLahdeAineisto.Text.Split(Chr(10))
@@ -806,16 +804,16 @@ Partial Public Class frmVerkkotiliote
             If saaja.ToLower.StartsWith("viesti:") Then saaja = saaja.Substring(7).Trim
 
             mm = rr(i).Substring(lskno.Length + 1)
-            ' A plus anywhere in the amount puts the account in the taulp column.
+            ' A plus anywhere in the amount puts the account in the debet column.
             If mm.Contains("+") Then
-                taulp = txtTili.Text
-                tilir = "????"
+                debet = txtTili.Text
+                kredit = "????"
             Else
-                tilir = txtTili.Text
-                taulp = "????"
+                kredit = txtTili.Text
+                debet = "????"
             End If
             mm = mm.Substring(0, mm.Length - 2).Trim
-            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, msg, saaja, taulp, tilir, mm)
+            ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, msg, saaja, debet, kredit, mm)
             i = i + 1
         Loop
 
