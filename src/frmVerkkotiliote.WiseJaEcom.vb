@@ -6,109 +6,109 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Public Sub tulk_wise()
         gTulkinnanTyyppi = ""
-        Dim tasamrk As String = txtLahdeAineisto.Text
-        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        Dim lahde As String = txtLahdeAineisto.Text
+        lahde = lahde.Replace(vbCr, vbLf)
         ' A CR LF pair has become two LF characters and is collapsed here to one, so Windows and
         ' Unix line ends both give one entry per line. Only one pass is made, so a run of blank
         ' lines can still leave empty entries, which the row tests below pass over.
-        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        lahde = lahde.Replace(vbLf & vbLf, vbLf)
         ' Tab-separated cells pasted from a spreadsheet become ";"-separated fields for the Split
         ' calls below.
-        tasamrk = tasamrk.Replace(vbTab, ";")
-        Dim rivit() As String = tasamrk.Split(vbLf)
+        lahde = lahde.Replace(vbTab, ";")
+        Dim rivit() As String = lahde.Split(vbLf)
         Dim rivi As String
-        Dim indeksi As Object
-        Dim selite, tekstijono, eraIdsnrolumnt, maara, viitetoinen As String
-        Dim viiteaihe As String = ""
-        Dim filtteri As Object
-        Dim otsikkorivilkm As String = 0
+        Dim kuukausi As Object
+        Dim selite, selite2, debet, kredit, lsno As String
+        Dim pvm As String = ""
+        Dim vuosi As Object
+        Dim rivilkm As String = 0
 
-        Dim vapaakanava As String
+        Dim laji As String
         Dim ssum As Double
         ssum = fe_yleisVal(txtAlkuSaldo.Text)
-        Dim saldo, saldo2 As String
-        Dim debctrl As Boolean
-        Dim rivpit As Integer
+        Dim summa, kustp As String
+        Dim tapahtumarivi As Boolean
+        Dim kohta As Integer
 
 
         For ind = 0 To UBound(rivit)
-            debctrl = False
+            tapahtumarivi = False
             rivi = rivit(ind)
 
-            viiteaihe = ""
-            indeksi = fe_etsiSana(rivi, 2, " ")
-            If (indeksi = "Jan" Or indeksi = "January") Then
-                viiteaihe = ".1."
-            ElseIf (indeksi = "Feb" Or indeksi = "February") Then
-                viiteaihe = ".2."
-            ElseIf (indeksi = "Mar" Or indeksi = "March") Then
-                viiteaihe = ".3."
-            ElseIf (indeksi = "Apr" Or indeksi = "April") Then
-                viiteaihe = ".4."
-            ElseIf indeksi = "May" Then
-                viiteaihe = ".5."
-            ElseIf (indeksi = "Jun" Or indeksi = "June") Then
-                viiteaihe = ".6."
-            ElseIf (indeksi = "Jul" Or indeksi = "July") Then
-                viiteaihe = ".7."
-            ElseIf (indeksi = "Aug" Or indeksi = "August") Then
-                viiteaihe = ".8."
-            ElseIf (indeksi = "Sep" Or indeksi = "September") Then
-                viiteaihe = ".9."
-            ElseIf (indeksi = "Oct" Or indeksi = "October") Then
-                viiteaihe = ".10."
-            ElseIf (indeksi = "Nov" Or indeksi = "November") Then
-                viiteaihe = ".11."
-            ElseIf (indeksi = "Dec" Or indeksi = "December") Then
-                viiteaihe = ".12."
+            pvm = ""
+            kuukausi = fe_etsiSana(rivi, 2, " ")
+            If (kuukausi = "Jan" Or kuukausi = "January") Then
+                pvm = ".1."
+            ElseIf (kuukausi = "Feb" Or kuukausi = "February") Then
+                pvm = ".2."
+            ElseIf (kuukausi = "Mar" Or kuukausi = "March") Then
+                pvm = ".3."
+            ElseIf (kuukausi = "Apr" Or kuukausi = "April") Then
+                pvm = ".4."
+            ElseIf kuukausi = "May" Then
+                pvm = ".5."
+            ElseIf (kuukausi = "Jun" Or kuukausi = "June") Then
+                pvm = ".6."
+            ElseIf (kuukausi = "Jul" Or kuukausi = "July") Then
+                pvm = ".7."
+            ElseIf (kuukausi = "Aug" Or kuukausi = "August") Then
+                pvm = ".8."
+            ElseIf (kuukausi = "Sep" Or kuukausi = "September") Then
+                pvm = ".9."
+            ElseIf (kuukausi = "Oct" Or kuukausi = "October") Then
+                pvm = ".10."
+            ElseIf (kuukausi = "Nov" Or kuukausi = "November") Then
+                pvm = ".11."
+            ElseIf (kuukausi = "Dec" Or kuukausi = "December") Then
+                pvm = ".12."
             End If
 
-            If viiteaihe <> "" Then
-                filtteri = fe_etsiSana(rivi, 3, " ")
-                If filtteri = "2024" Or filtteri = "2025" Or filtteri = "2026" Or filtteri = "2027" Or filtteri = "2028" Or filtteri = "2029" Or filtteri = "2030" Or filtteri = "2031" Or filtteri = "2032" Or filtteri = "2033" Or filtteri = "2034" Then
-                    viiteaihe &= fe_etsiSana(rivi, 3, " ")
+            If pvm <> "" Then
+                vuosi = fe_etsiSana(rivi, 3, " ")
+                If vuosi = "2024" Or vuosi = "2025" Or vuosi = "2026" Or vuosi = "2027" Or vuosi = "2028" Or vuosi = "2029" Or vuosi = "2030" Or vuosi = "2031" Or vuosi = "2032" Or vuosi = "2033" Or vuosi = "2034" Then
+                    pvm &= fe_etsiSana(rivi, 3, " ")
                     ' Builds the date as day.month.year from the first three words, so the month
                     ' word becomes its number between points. Only the years listed count, which
                     ' keeps other lines that contain a month name from being read as entries.
-                    viiteaihe = fe_etsiSana(rivi, 1, " ") & viiteaihe
-                    debctrl = True
+                    pvm = fe_etsiSana(rivi, 1, " ") & pvm
+                    tapahtumarivi = True
                 End If
             End If
 
-            If debctrl Then
+            If tapahtumarivi Then
                 ' The date line that follows the "EUR statement" heading is not an entry, nor is a
                 ' date line with no amount line after it.
-                If ind = UBound(rivit) OrElse (ind > 0 AndAlso rivit(ind - 1) = "EUR statement") Then debctrl = False
+                If ind = UBound(rivit) OrElse (ind > 0 AndAlso rivit(ind - 1) = "EUR statement") Then tapahtumarivi = False
             End If
 
-            If debctrl Then
-                otsikkorivilkm += 1
+            If tapahtumarivi Then
+                rivilkm += 1
 
                 ' The amount is the first word of the line after the date, with thousands commas
                 ' removed: "1,234.50" becomes "1234.50".
-                saldo = fe_etsiSana(rivit(ind + 1), 1, " ")
-                saldo = fe_KorvaaMerkki(saldo, ",", "").Trim
+                summa = fe_etsiSana(rivit(ind + 1), 1, " ")
+                summa = fe_KorvaaMerkki(summa, ",", "").Trim
                 ' Money in puts the bank account on the debit side and leaves the counter account
                 ' as "????". Money out does the reverse and drops the leading minus sign from the
                 ' amount.
-                If fe_yleisVal(saldo) > 0 Then
-                    eraIdsnrolumnt = txtTili.Text
-                    maara = "????"
+                If fe_yleisVal(summa) > 0 Then
+                    debet = txtTili.Text
+                    kredit = "????"
                     ' In debug mode the voucher-type and cost-centre columns show the running
                     ' balance from the start balance and the count of entries read so far.
                     If chkDebug.Checked Then
-                        ssum += fe_yleisVal(saldo)
-                        saldo2 = Trim(ssum)
-                        vapaakanava = Str(otsikkorivilkm).Trim
+                        ssum += fe_yleisVal(summa)
+                        kustp = Trim(ssum)
+                        laji = Str(rivilkm).Trim
                     End If
                 Else
-                    eraIdsnrolumnt = "????"
-                    maara = txtTili.Text
-                    saldo = saldo.Substring(1)
+                    debet = "????"
+                    kredit = txtTili.Text
+                    summa = summa.Substring(1)
                     If chkDebug.Checked Then
-                        ssum -= fe_yleisVal(saldo)
-                        saldo2 = Trim(ssum)
-                        vapaakanava = Str(otsikkorivilkm).Trim
+                        ssum -= fe_yleisVal(summa)
+                        kustp = Trim(ssum)
+                        laji = Str(rivilkm).Trim
                     End If
                 End If
 
@@ -119,20 +119,20 @@ Partial Public Class frmVerkkotiliote
                 If selite.StartsWith("Received money from Stripe Technology Europe Ltd with reference ") Then selite = selite.Substring(Len("Received money from Stripe Technology Europe Ltd with reference "))
                 If selite.StartsWith("Card transaction of USD issued by ") Then selite = selite.Substring(Len("Card transaction of USD issued by "))
 
-                tekstijono = rivi
+                selite2 = rivi
 
-                rivpit = InStr(tekstijono, "Transaction", vbBinaryCompare)
+                kohta = InStr(selite2, "Transaction", vbBinaryCompare)
                 ' InStr is 1-based, so the cut skips the 11 letters of "Transaction" and the two
                 ' characters after it: "...Transaction: ABC" keeps "ABC".
-                If rivpit > 2 Then tekstijono = tekstijono.Substring(rivpit + 12).Trim
+                If kohta > 2 Then selite2 = selite2.Substring(kohta + 12).Trim
 
-                ' vapaakanava and saldo2 are not reset per line, so once filled they carry over to
+                ' laji and kustp are not reset per line, so once filled they carry over to
                 ' the following entries.
-                If vapaakanava = "" Then vapaakanava = EntryTypeBox.Text
-                If saldo2 = "" Then saldo2 = txtKustP.Text
+                If laji = "" Then laji = EntryTypeBox.Text
+                If kustp = "" Then kustp = txtKustP.Text
                 ' Each entry is inserted at the top, so the grid shows entries in reverse order of
                 ' the pasted text.
-                ResultGrid.Rows.Insert(0, New Object() {txtTosno.Text, viiteaihe, vapaakanava, saldo2, viitetoinen, selite, tekstijono, eraIdsnrolumnt, maara, saldo})
+                ResultGrid.Rows.Insert(0, New Object() {txtTosno.Text, pvm, laji, kustp, lsno, selite, selite2, debet, kredit, summa})
 
             End If
 
