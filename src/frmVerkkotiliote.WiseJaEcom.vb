@@ -143,26 +143,26 @@ Partial Public Class frmVerkkotiliote
     ''' Muuttaa tiliotteen asteritiedoston muotoon 26.7.2023
     ''' </summary>
     Public Sub tulk_ecom_osto0726()
-        Dim tasamrk As String = txtLahdeAineisto.Text
-        tasamrk = tasamrk.Replace(vbCr, vbLf)
-        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
-        tasamrk = tasamrk.Replace(vbTab, ";")
-        Dim rivit() As String = tasamrk.Split(vbLf)
+        Dim lahde As String = txtLahdeAineisto.Text
+        lahde = lahde.Replace(vbCr, vbLf)
+        lahde = lahde.Replace(vbLf & vbLf, vbLf)
+        lahde = lahde.Replace(vbTab, ";")
+        Dim rivit() As String = lahde.Split(vbLf)
         gTulkinnanTyyppi = "osto"
         Dim rivi As String
         Dim erotettu() As String
         Dim tosno As String = txtTosno.Text
-        Dim iid As String
-        Dim selite2 As String
-        Dim tekstijono As String
-        Dim code3 As String
         Dim pvm As String
+        Dim laji As String
+        Dim kustp As String
+        Dim lsno As String
+        Dim selite1 As String
         Dim maara As Double
+        Dim selite2 As String
+        Dim tili As String
+        Dim debet As String
+        Dim kredit As String
         Dim summa As String
-        Dim code2 As String
-        Dim tilinumnt As String
-        Dim tilinimi As String
-        Dim summa2 As String
 
         For ind = 0 To UBound(rivit)
             rivi = rivit(ind)
@@ -173,32 +173,32 @@ Partial Public Class frmVerkkotiliote
 
             If Not fe_isdate(erotettu(1)) Or Not fe_isdate(erotettu(1)) Then Continue For
 
-            iid = erotettu(0)
-            selite2 = ""
-            tekstijono = ""
-            code3 = ""
-            pvm = erotettu(3)
-            summa = erotettu(2)
+            pvm = erotettu(0)
+            laji = ""
+            kustp = ""
+            lsno = ""
+            selite1 = erotettu(3)
+            selite2 = erotettu(2)
             maara = fe_yleisVal(erotettu(4))
-            code2 = erotettu(5)
+            tili = erotettu(5)
             ' Only the account number before ":" is kept, e.g. "4000: Ostot" gives "4000".
-            code2 = Trim(fe_etsiSana(code2, 1, ":"))
+            tili = Trim(fe_etsiSana(tili, 1, ":"))
 
             ' A negative amount swaps the columns of the account and the payables account. The
             ' amount is always written positive with two decimals, e.g. -12.5 gives "12.50" before
             ' Summana.
             If maara < 0 Then
-                tilinimi = code2
-                tilinumnt = txtOstovelkatili.Text
+                kredit = tili
+                debet = txtOstovelkatili.Text
             Else
-                tilinimi = txtOstovelkatili.Text
-                tilinumnt = code2
+                kredit = txtOstovelkatili.Text
+                debet = tili
             End If
 
-            summa2 = (Math.Abs(maara)).ToString("###########0.00")
-            summa2 = Summana(summa2)
+            summa = (Math.Abs(maara)).ToString("###########0.00")
+            summa = Summana(summa)
 
-            ResultGrid.Rows.Add(New Object() {tosno, iid, selite2, tekstijono, code3, pvm, summa, tilinumnt, tilinimi, summa2})
+            ResultGrid.Rows.Add(New Object() {tosno, pvm, laji, kustp, lsno, selite1, selite2, debet, kredit, summa})
 
         Next
     End Sub
