@@ -206,26 +206,26 @@ Partial Public Class frmVerkkotiliote
     ''' Muuntaa laskutuspvk xlsx 12.25 tiliotteen taldania-tiedostomuotoon
     ''' </summary>
     Public Sub tulk_ecom_laskutuspvkxlsx1225()
-        Dim tasamrk As String = txtLahdeAineisto.Text
-        tasamrk = tasamrk.Replace(vbCr, vbLf)
-        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
-        tasamrk = tasamrk.Replace(vbTab, ";")
-        Dim rivit() As String = tasamrk.Split(vbLf)
+        Dim lahde As String = txtLahdeAineisto.Text
+        lahde = lahde.Replace(vbCr, vbLf)
+        lahde = lahde.Replace(vbLf & vbLf, vbLf)
+        lahde = lahde.Replace(vbTab, ";")
+        Dim rivit() As String = lahde.Split(vbLf)
         gTulkinnanTyyppi = "myynti"
         Dim rivi As String
         Dim erotettu() As String
         Dim tosno As String
-        Dim iid As String
-        Dim selite2 As String
-        Dim tekstijono As String
-        Dim code3 As String
         Dim pvm As String
+        Dim laji As String
+        Dim kustp As String
+        Dim lsno As String
+        Dim selite1 As String
         Dim maara As Double
+        Dim selite2 As String
+        Dim tili As String
+        Dim debet As String
+        Dim kredit As String
         Dim summa As String
-        Dim code2 As String
-        Dim tilinumnt As String
-        Dim tilinimi As String
-        Dim summa2 As String
 
         For ind = 0 To UBound(rivit)
             rivi = rivit(ind)
@@ -238,30 +238,30 @@ Partial Public Class frmVerkkotiliote
 
 
             tosno = ""
-            iid = erotettu(1)
+            pvm = erotettu(1)
+            laji = ""
+            kustp = ""
+            lsno = erotettu(0)
+            selite1 = erotettu(3)
             selite2 = ""
-            tekstijono = ""
-            code3 = erotettu(0)
-            pvm = erotettu(3)
-            summa = ""
             maara = fe_yleisVal(erotettu(6))
-            If ind < UBound(rivit) Then code2 = fe_etsiSana(rivit(ind + 1), 4, ";") Else code2 = "" ' Tilinro talteen seuraavalta riviltä
-            code2 = Trim(fe_etsiSana(code2, 1, ":"))
+            If ind < UBound(rivit) Then tili = fe_etsiSana(rivit(ind + 1), 4, ";") Else tili = "" ' Tilinro talteen seuraavalta riviltä
+            tili = Trim(fe_etsiSana(tili, 1, ":"))
 
             ' Sales mirror purchases: a negative amount puts the account in the first column and
             ' receivables in the second.
             If maara < 0 Then
-                tilinumnt = code2
-                tilinimi = txtMyyntisaamistili.Text
+                debet = tili
+                kredit = txtMyyntisaamistili.Text
             Else
-                tilinumnt = txtMyyntisaamistili.Text
-                tilinimi = code2
+                debet = txtMyyntisaamistili.Text
+                kredit = tili
             End If
 
-            summa2 = (Math.Abs(maara)).ToString("###########0.00")
-            summa2 = Summana(summa2)
+            summa = (Math.Abs(maara)).ToString("###########0.00")
+            summa = Summana(summa)
 
-            ResultGrid.Rows.Add(New Object() {tosno, iid, selite2, tekstijono, code3, pvm, summa, tilinumnt, tilinimi, summa2})
+            ResultGrid.Rows.Add(New Object() {tosno, pvm, laji, kustp, lsno, selite1, selite2, debet, kredit, summa})
 
         Next
 
