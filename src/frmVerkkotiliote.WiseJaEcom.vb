@@ -273,21 +273,21 @@ Partial Public Class frmVerkkotiliote
         Dim rivi As String
         gTulkinnanTyyppi = "dk"
 
-        Dim tasamrk As String = txtLahdeAineisto.Text
-        tasamrk = tasamrk.Replace(vbCr, vbLf)
-        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
-        tasamrk = tasamrk.Replace(vbTab, ";")
-        Dim rivit() As String = tasamrk.Split(vbLf)
+        Dim lahde As String = txtLahdeAineisto.Text
+        lahde = lahde.Replace(vbCr, vbLf)
+        lahde = lahde.Replace(vbLf & vbLf, vbLf)
+        lahde = lahde.Replace(vbTab, ";")
+        Dim rivit() As String = lahde.Split(vbLf)
 
         Dim tosno As String
-        Dim iid As String
-        Dim selite2 As String
-        Dim tekstijono As String
-        Dim code3 As String
         Dim pvm As String
+        Dim kustp As String
+        Dim laji As String
+        Dim selite2 As String
+        Dim kredit As String
+        Dim selite1 As String
         Dim summa As String
-        Dim nd As String
-        Dim tilinumnt As String
+        Dim debet As String
 
         For ind = 0 To UBound(rivit)
             rivi = rivit(ind)
@@ -295,58 +295,58 @@ Partial Public Class frmVerkkotiliote
             If rivi.Substring(4, 1) <> " " Or Len(Trim(rivi.Substring(0, 4))) <> 4 Then Continue For ' Tositeid pelkkää aaaa
 
             tosno = rivi.Substring(0, 4)
-            iid = fe_etsiSana(rivi, 2, " ")
+            pvm = fe_etsiSana(rivi, 2, " ")
 
             Dim rpit As Integer = InStr(rivi, ":", vbBinaryCompare)
 
             ' rpit is the 1-based position of the first ":", so the text starts after the colon
             ' and the character following it.
-            summa = rivi.Substring(rpit + 1).Trim
+            selite1 = rivi.Substring(rpit + 1).Trim
             ' A line ending in " e" carries its amounts, which are stripped. Otherwise the text
             ' continues on the next line and is joined.
-            If summa.EndsWith(" e") Then
-                summa = ecom3summaapois2(summa)
+            If selite1.EndsWith(" e") Then
+                selite1 = ecom3summaapois2(selite1)
             ElseIf ind < UBound(rivit) Then
-                summa = (summa & " " & rivit(ind + 1)).Trim ' toinen rivi mukaan tähän
+                selite1 = (selite1 & " " & rivit(ind + 1)).Trim ' toinen rivi mukaan tähän
             End If
 
-            nd = ""
-            If rivi.EndsWith(" e") Then nd = fe_etsiSanaOik(rivi, 2, " ")
+            summa = ""
+            If rivi.EndsWith(" e") Then summa = fe_etsiSanaOik(rivi, 2, " ")
 
             ' Moves the outer loop index forward through the lines of this entry until a line
             ' whose first word ends in ":". The text before that colon is the account and is kept
-            ' in pvm. Lines passed here are not read again by the For loop. The walk ends at the last
-            ' line, and pvm stays empty when no such line follows.
-            pvm = ""
+            ' in kredit. Lines passed here are not read again by the For loop. The walk ends at the last
+            ' line, and kredit stays empty when no such line follows.
+            kredit = ""
             Do While ind < UBound(rivit)
 
                 ind += 1
-                If nd = "" Then
-                    If rivi.EndsWith(" e") Then nd = fe_etsiSanaOik(rivi, 2, " ")
+                If summa = "" Then
+                    If rivi.EndsWith(" e") Then summa = fe_etsiSanaOik(rivi, 2, " ")
                 End If
                 rivi = rivit(ind)
 
                 If fe_etsiSana(rivi, 1, " ").endswith(":") Then
-                    pvm = fe_etsiSana(rivi, 1, ":")
+                    kredit = fe_etsiSana(rivi, 1, ":")
                     Exit Do
                 End If
             Loop
 
             ' A negative amount moves the account to the first account column, leaves "****" in
             ' the second and makes the amount positive. A positive amount is left as written.
-            If fe_yleisVal(nd) < 0 Then
-                tilinumnt = pvm
-                pvm = "****"
-                nd = (Math.Abs(fe_yleisVal(nd))).ToString("###########0.00")
+            If fe_yleisVal(summa) < 0 Then
+                debet = kredit
+                kredit = "****"
+                summa = (Math.Abs(fe_yleisVal(summa))).ToString("###########0.00")
             Else
-                tilinumnt = "****"
+                debet = "****"
             End If
 
-            If tekstijono = "" Then tekstijono = EntryTypeBox.Text
-            If selite2 = "" Then selite2 = txtKustP.Text
+            If laji = "" Then laji = EntryTypeBox.Text
+            If kustp = "" Then kustp = txtKustP.Text
 
 
-            ResultGrid.Rows.Add(New Object() {txtTosno.Text, iid, tekstijono, selite2, tosno, summa, code3, tilinumnt, pvm, nd})
+            ResultGrid.Rows.Add(New Object() {txtTosno.Text, pvm, laji, kustp, tosno, selite1, selite2, debet, kredit, summa})
 
         Next
 
