@@ -354,22 +354,22 @@ Partial Public Class frmVerkkotiliote
     End Sub
 
     Public Sub tulk_ecom_laskutuspaivakirjantilierittely()
-        Dim tasamrk As String = txtLahdeAineisto.Text
-        tasamrk = tasamrk.Replace(vbCr, vbLf)
-        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
-        tasamrk = tasamrk.Replace(vbTab, ";")
-        Dim rivit() As String = tasamrk.Split(vbLf)
+        Dim lahde As String = txtLahdeAineisto.Text
+        lahde = lahde.Replace(vbCr, vbLf)
+        lahde = lahde.Replace(vbLf & vbLf, vbLf)
+        lahde = lahde.Replace(vbTab, ";")
+        Dim rivit() As String = lahde.Split(vbLf)
 
         Dim rivi As String
-        Dim tosno As String
-        Dim iid As String
+        Dim kredit As String
+        Dim selite1 As String
+        Dim lsno As String
+        Dim laji As String
         Dim selite2 As String
-        Dim tekstijono As String
-        Dim code3 As String
         Dim pvm As String
         Dim summa As String
-        Dim nd As String
-        Dim code2 As String
+        Dim kustp As String
+        Dim debet As String
         Dim rpit As Integer
 
         For ind = 0 To UBound(rivit)
@@ -386,19 +386,19 @@ Partial Public Class frmVerkkotiliote
             ' The first four characters must read back unchanged as a number: "3000" passes, but
             ' "0300" does not, because it comes back as "300".
             If Trim(Str(fe_yleisVal(rivi.Substring(0, 4)))) <> rivi.Substring(0, 4) Then Continue For ' Tositeid pelkkää aaaa
-            tosno = rivi.Substring(0, 4)
-            iid = rivi.Substring(4)
+            kredit = rivi.Substring(0, 4)
+            selite1 = rivi.Substring(4)
 
             ' The name is cut after the first "%" or, failing that, the first ")", with that
             ' character kept.
-            If InStr(iid, "%", vbBinaryCompare) > 0 Then
-                rpit = InStr(iid, "%", vbBinaryCompare)
-            ElseIf InStr(iid, ")", vbBinaryCompare) > 0 Then
-                rpit = InStr(iid, ")", vbBinaryCompare)
-            Else : rpit = Len(iid)
+            If InStr(selite1, "%", vbBinaryCompare) > 0 Then
+                rpit = InStr(selite1, "%", vbBinaryCompare)
+            ElseIf InStr(selite1, ")", vbBinaryCompare) > 0 Then
+                rpit = InStr(selite1, ")", vbBinaryCompare)
+            Else : rpit = Len(selite1)
             End If
 
-            iid = iid.Substring(0, rpit)
+            selite1 = selite1.Substring(0, rpit)
 
             ' The last character is dropped, and the amount is the text after the last "e".
             summa = rivi.Substring(0, Len(rivi) - 1)
@@ -406,26 +406,26 @@ Partial Public Class frmVerkkotiliote
             summa = summa.Substring(rpit + 1)
             summa = Summana(summa)
 
-            ' A negative amount moves the four-digit code into code2 and puts receivables, or
+            ' A negative amount moves the four-digit code into debet and puts receivables, or
             ' "****" if that box is blank, into the other column. The amount is made positive.
             If fe_yleisVal(summa) < 0 Then
-                code2 = tosno
+                debet = kredit
                 If txtMyyntisaamistili.Text <> "" Then
-                    tosno = txtMyyntisaamistili.Text
-                Else : tosno = "****"
+                    kredit = txtMyyntisaamistili.Text
+                Else : kredit = "****"
                 End If
                 summa = (Math.Abs(fe_yleisVal(summa))).ToString("###########0.00")
             Else
                 If txtMyyntisaamistili.Text <> "" Then
-                    code2 = txtMyyntisaamistili.Text
-                Else : code2 = "****"
+                    debet = txtMyyntisaamistili.Text
+                Else : debet = "****"
                 End If
             End If
 
-            If tekstijono = "" Then tekstijono = EntryTypeBox.Text
-            If nd = "" Then nd = txtKustP.Text
+            If laji = "" Then laji = EntryTypeBox.Text
+            If kustp = "" Then kustp = txtKustP.Text
 
-            ResultGrid.Rows.Add(New Object() {txtTosno.Text, pvm, tekstijono, nd, selite2, iid, code3, code2, tosno, summa})
+            ResultGrid.Rows.Add(New Object() {txtTosno.Text, pvm, laji, kustp, lsno, selite1, selite2, debet, kredit, summa})
 
         Next
 
