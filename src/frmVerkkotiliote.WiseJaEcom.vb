@@ -432,21 +432,21 @@ Partial Public Class frmVerkkotiliote
     End Sub
 
     Public Sub tulk_ecom_ostopaivakirja()
-        Dim tasamrk As String = txtLahdeAineisto.Text
-        tasamrk = tasamrk.Replace(vbCr, vbLf)
-        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
-        tasamrk = tasamrk.Replace(vbTab, ";")
-        Dim rivit() As String = tasamrk.Split(vbLf)
+        Dim lahde As String = txtLahdeAineisto.Text
+        lahde = lahde.Replace(vbCr, vbLf)
+        lahde = lahde.Replace(vbLf & vbLf, vbLf)
+        lahde = lahde.Replace(vbTab, ";")
+        Dim rivit() As String = lahde.Split(vbLf)
 
         Dim rivi As String
-        Dim tekstijono As String
-        Dim nd As String
+        Dim laji As String
+        Dim kustp As String
         Dim tosno As String
+        Dim selite1 As String
+        Dim summateksti As String
         Dim pvm As String
-        Dim tiliotepvmtodist As String
-        Dim selite2 As String
-        Dim tilinimi As String
-        Dim tilinumnt As String
+        Dim debet As String
+        Dim kredit As String
         Dim debetsumma As String
         Dim rpit As Integer
 
@@ -458,48 +458,48 @@ Partial Public Class frmVerkkotiliote
             tosno = rivi.Substring(0, 4)
             ' Fixed positions: voucher in characters 0 to 3, then a space, then a date within the
             ' next ten characters, cut four characters after its last point to keep the year.
-            selite2 = rivi.Substring(5, 10)
-            rpit = fe_cposr(selite2, ".")
-            selite2 = selite2.Substring(0, rpit + 4)
-            pvm = rivi.Substring(rpit + 5 + 4, Len(rivi) - rpit - 5 - 4)
+            pvm = rivi.Substring(5, 10)
+            rpit = fe_cposr(pvm, ".")
+            pvm = pvm.Substring(0, rpit + 4)
+            selite1 = rivi.Substring(rpit + 5 + 4, Len(rivi) - rpit - 5 - 4)
 
             rpit = fe_cposr(rivi, ")")
             ' The amount is everything after the last ")". Its last two characters, " e", are
             ' dropped below and inner spaces removed, so "1 234,50 e" gives "1234,50".
-            tiliotepvmtodist = rivi.Substring(rpit + 1, Len(rivi) - rpit - 1)
+            summateksti = rivi.Substring(rpit + 1, Len(rivi) - rpit - 1)
 
-            rpit = InStr(pvm, tiliotepvmtodist, vbBinaryCompare)
+            rpit = InStr(selite1, summateksti, vbBinaryCompare)
             ' The account is the first four non-blank characters after the amount's position in
             ' the text following the date.
-            tilinimi = pvm.Substring(rpit + Len(tiliotepvmtodist) - 1, 6)
-            tilinimi = Trim(tilinimi)
-            tilinimi = tilinimi.Substring(0, 4)
-            pvm = pvm.Substring(0, rpit - 1)
+            debet = selite1.Substring(rpit + Len(summateksti) - 1, 6)
+            debet = Trim(debet)
+            debet = debet.Substring(0, 4)
+            selite1 = selite1.Substring(0, rpit - 1)
 
-            debetsumma = tiliotepvmtodist.Substring(0, Len(tiliotepvmtodist) - 2)
+            debetsumma = summateksti.Substring(0, Len(summateksti) - 2)
             debetsumma = SisainenTrim(debetsumma)
 
-            tiliotepvmtodist = ""
+            summateksti = ""
 
             If fe_yleisVal(debetsumma) < 0 Then
-                tilinumnt = tilinimi
+                kredit = debet
                 If txtOstovelkatili.Text <> "" Then
-                    tilinimi = txtOstovelkatili.Text
-                Else : tilinimi = "****"
+                    debet = txtOstovelkatili.Text
+                Else : debet = "****"
                 End If
                 debetsumma = (Math.Abs(fe_yleisVal(debetsumma))).ToString("###########0.00")
             Else
                 If txtOstovelkatili.Text <> "" Then
-                    tilinumnt = txtOstovelkatili.Text
-                Else : tilinumnt = "****"
+                    kredit = txtOstovelkatili.Text
+                Else : kredit = "****"
                 End If
             End If
 
 
-            If tekstijono = "" Then tekstijono = EntryTypeBox.Text
-            If nd = "" Then nd = txtKustP.Text
+            If laji = "" Then laji = EntryTypeBox.Text
+            If kustp = "" Then kustp = txtKustP.Text
 
-            ResultGrid.Rows.Add(New Object() {txtTosno.Text, selite2, tekstijono, nd, tosno, pvm, tiliotepvmtodist, tilinimi, tilinumnt, debetsumma})
+            ResultGrid.Rows.Add(New Object() {txtTosno.Text, pvm, laji, kustp, tosno, selite1, summateksti, debet, kredit, debetsumma})
 
         Next
 
