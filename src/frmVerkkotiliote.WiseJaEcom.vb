@@ -506,92 +506,92 @@ Partial Public Class frmVerkkotiliote
     End Sub
 
     Public Sub tulk_ecom_laskutuspvk()
-        Dim tasamrk As String = txtLahdeAineisto.Text
-        tasamrk = tasamrk.Replace(vbCr, vbLf)
-        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
-        tasamrk = tasamrk.Replace(vbTab, ";")
-        Dim rivit() As String = tasamrk.Split(vbLf)
+        Dim lahde As String = txtLahdeAineisto.Text
+        lahde = lahde.Replace(vbCr, vbLf)
+        lahde = lahde.Replace(vbLf & vbLf, vbLf)
+        lahde = lahde.Replace(vbTab, ";")
+        Dim rivit() As String = lahde.Split(vbLf)
 
         Dim rivi As String
 
-        Dim iid As String
-        Dim selite2 As String
-        Dim tekstijono As String
-        Dim code3 As String
+        Dim lsno As String
         Dim pvm As String
-        Dim summa As String
+        Dim laji As String
+        Dim selite2 As String
+        Dim kredit As String
+        Dim selite1 As String
         Dim nd As String
-        Dim code2 As String
-        Dim tilinumnt As String
-        Dim tilinimi As String
+        Dim kustp As String
+        Dim summa As String
+        Dim debet As String
         Dim rpit As Integer
         Dim tilinro As String
-        Dim laskurin As Boolean
-        Dim summasum2 As Double = 0
+        Dim tapahtumarivi As Boolean
+        Dim yhteensa As Double = 0
 
         For ind = 0 To UBound(rivit)
             rivi = rivit(ind)
-            laskurin = True
+            tapahtumarivi = True
             tilinro = ""
 
-            iid = fe_etsiSana(rivi, 1, " ")
-            selite2 = fe_etsiSana(rivi, 2, " ")
+            lsno = fe_etsiSana(rivi, 1, " ")
+            pvm = fe_etsiSana(rivi, 2, " ")
             ' A second word longer than eleven characters has the account number joined to the
             ' date. Both are split at the last point.
-            If Len(selite2) > 11 Then
-                rpit = fe_cposr(selite2, ".")
-                tilinro = selite2.Substring(rpit + 3, Len(selite2) - rpit - 4)
-                If rpit > 0 Then selite2 = selite2.Substring(0, rpit + 4)
+            If Len(pvm) > 11 Then
+                rpit = fe_cposr(pvm, ".")
+                tilinro = pvm.Substring(rpit + 3, Len(pvm) - rpit - 4)
+                If rpit > 0 Then pvm = pvm.Substring(0, rpit + 4)
             End If
 
             ' A line is an entry only if its second word is a date and the line ends in " e".
-            If InStr(selite2, ".", vbBinaryCompare) = 0 Then laskurin = False
-            If Not onkoPaivamaaraMuotoa(selite2) Then laskurin = False
+            If InStr(pvm, ".", vbBinaryCompare) = 0 Then tapahtumarivi = False
+            If Not onkoPaivamaaraMuotoa(pvm) Then tapahtumarivi = False
 
             If Len(rivi) > 10 Then
-                If rivi.Substring(Len(rivi) - 2, 2) <> " e" Then laskurin = False
+                If rivi.Substring(Len(rivi) - 2, 2) <> " e" Then tapahtumarivi = False
             Else
-                laskurin = False
+                tapahtumarivi = False
             End If
 
-            If laskurin Then
+            If tapahtumarivi Then
 
-                summa = rivi
-                rpit = InStr(summa, " ", vbBinaryCompare)
-                summa = Trim(summa.Substring(rpit))
-                rpit = InStr(summa, " ", vbBinaryCompare)
-                summa = Trim(summa.Substring(rpit))
-                summa = ecom3summaapois(summa)
+                selite1 = rivi
+                rpit = InStr(selite1, " ", vbBinaryCompare)
+                selite1 = Trim(selite1.Substring(rpit))
+                rpit = InStr(selite1, " ", vbBinaryCompare)
+                selite1 = Trim(selite1.Substring(rpit))
+                selite1 = ecom3summaapois(selite1)
 
                 ' The account is the first word of the next line, or of the fourth line down when
                 ' that word is not four characters long.
-                If ind < UBound(rivit) Then pvm = fe_etsiSana(rivit(ind + 1), 1, " ") Else pvm = ""
-                If Len(pvm) <> 4 And ind + 4 <= UBound(rivit) Then pvm = fe_etsiSana(rivit(ind + 4), 1, " ")
+                If ind < UBound(rivit) Then kredit = fe_etsiSana(rivit(ind + 1), 1, " ") Else kredit = ""
+                If Len(kredit) <> 4 And ind + 4 <= UBound(rivit) Then kredit = fe_etsiSana(rivit(ind + 4), 1, " ")
 
                 ' The amount is the second piece from the right when the line is split at "e". It
                 ' fills the last column and adds to the running total.
                 nd = fe_etsiSanaOik(rivi, 2, "e")
                 nd = Trim(nd)
-                tilinumnt = fe_yleisVal(nd)
-                summasum2 += tilinumnt
+                summa = fe_yleisVal(nd)
+                yhteensa += summa
 
                 If Trim(txtMyyntisaamistili.Text) <> "" Then
-                    tilinimi = txtMyyntisaamistili.Text
-                Else : tilinimi = "****"
+                    debet = txtMyyntisaamistili.Text
+                Else : debet = "****"
                 End If
 
 
-                If tekstijono = "" Then tekstijono = EntryTypeBox.Text
-                If code2 = "" Then code2 = txtKustP.Text
+                If laji = "" Then laji = EntryTypeBox.Text
+                If kustp = "" Then kustp = txtKustP.Text
 
-                ResultGrid.Rows.Add(New Object() {txtTosno.Text, selite2, tekstijono, code2, iid, summa, code3, tilinimi, pvm, tilinumnt})
+                ResultGrid.Rows.Add(New Object() {txtTosno.Text, pvm, laji, kustp, lsno, selite1, selite2, debet, kredit, summa})
 
             End If
 
         Next
         ' Digits are grouped by three with spaces: 1234567.5 shows as "1 234 567.50", with the
         ' decimal mark following the current culture.
-        lblPanotYht.Text = "Verollinen yhteensä     " & summasum2.ToString("### ### ##0.00") & " e"
+        lblPanotYht.Text = "Verollinen yhteensä     " & yhteensa.ToString("### ### ##0.00") & " e"
 
     End Sub
 
