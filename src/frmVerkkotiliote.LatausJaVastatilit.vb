@@ -155,29 +155,29 @@ vastaus2:
         lblRivejaKpl.Text = ""
 
         ' Each array has 10 elements, one per ResultGrid column set below.
-        Dim jahti(9) As String
-        Dim arvopennin(9) As String
+        Dim rivi0(9) As String
+        Dim rivi1(9) As String
         Dim rivi2(9) As String
         Dim rivi3(9) As String
         Dim rivi4(9) As String
         Dim rivi5(9) As String
-        Dim riveja As Integer
+        Dim sarakenro As Integer
 
-        For janumero As Integer = 0 To 9
+        For sarake As Integer = 0 To 9
 
-            ' riveja runs from 1 to 10, so the cell labels number columns from 1.
-            riveja = riveja + 1
+            ' sarakenro runs from 1 to 10, so the cell labels number columns from 1.
+            sarakenro = sarakenro + 1
 
-            If janumero = 0 Then
-                jahti(janumero) = Now.ToString
+            If sarake = 0 Then
+                rivi0(sarake) = Now.ToString
             Else
-                jahti(janumero) = "rivi0, sara " & riveja
+                rivi0(sarake) = "rivi0, sara " & sarakenro
             End If
-            arvopennin(janumero) = "rivi1, sara " & riveja
-            rivi2(janumero) = "rivi2, sara " & riveja
-            rivi3(janumero) = "rivi3, sara " & riveja
-            rivi4(janumero) = "rivi4, sara " & riveja
-            rivi5(janumero) = "rivi5, sara " & riveja
+            rivi1(sarake) = "rivi1, sara " & sarakenro
+            rivi2(sarake) = "rivi2, sara " & sarakenro
+            rivi3(sarake) = "rivi3, sara " & sarakenro
+            rivi4(sarake) = "rivi4, sara " & sarakenro
+            rivi5(sarake) = "rivi5, sara " & sarakenro
 
         Next
 
@@ -196,8 +196,8 @@ vastaus2:
         ResultGrid.Columns(9).HeaderText = "Summa"
 
         With ResultGrid
-            .Rows.Add(jahti)
-            .Rows.Add(arvopennin)
+            .Rows.Add(rivi0)
+            .Rows.Add(rivi1)
             .Rows.Add(rivi2)
             .Rows.Add(rivi3)
             .Rows.Add(rivi4)
