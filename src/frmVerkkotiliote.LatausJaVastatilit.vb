@@ -53,9 +53,8 @@ Partial Public Class frmVerkkotiliote
         End If
 
         Dim kaikkitiedostotsaveVas As New SaveFileDialog()
-        Dim initialPolkuVas = gJuurenPolku
 
-        kaikkitiedostotsaveVas.InitialDirectory = initialPolkuVas
+        kaikkitiedostotsaveVas.InitialDirectory = gJuurenPolku
         kaikkitiedostotsaveVas.Filter = "Vastatilimääritykset (*.vas)|*.vas|Kaikki tiedostot (*.*)|*.*"
         kaikkitiedostotsaveVas.FilterIndex = 1
         kaikkitiedostotsaveVas.RestoreDirectory = True
@@ -133,9 +132,8 @@ vastaus2:
     Private Sub cmdVastatilitTallenna_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdVastatilitTallenna.Click
 
         Dim kaikkitiedostotsaveVas As New SaveFileDialog()
-        Dim initialPolkuVas = gJuurenPolku
 
-        kaikkitiedostotsaveVas.InitialDirectory = initialPolkuVas
+        kaikkitiedostotsaveVas.InitialDirectory = gJuurenPolku
         kaikkitiedostotsaveVas.Filter = "Vastatilimääritykset (*.vas)|*.vas|Kaikki tiedostot (*.*)|*.*"
         kaikkitiedostotsaveVas.FilterIndex = 1
         kaikkitiedostotsaveVas.RestoreDirectory = True
