@@ -145,7 +145,7 @@ vastaus2:
 
     End Sub
 
-    Private Sub cmdTulkitse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         ResultGrid.Rows.Clear()
         lblPanotYht.Text = ""
@@ -205,7 +205,7 @@ vastaus2:
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLeikepoydalle.Click
+    Private Sub cmdLeikepoydalle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLeikepoydalle.Click
 
         ' Form settings are saved before copying, so the chosen options persist even if the copy
         ' fails.

@@ -427,7 +427,7 @@ Partial Public Class frmVerkkotiliote
         End If
     End Sub
 
-    Private Sub Button1_Click_2(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim avaa As New OpenFileDialog()
         avaa.Filter = "Kaikki tiedostot (*.*)|*.*"
         If avaa.ShowDialog() = DialogResult.OK Then

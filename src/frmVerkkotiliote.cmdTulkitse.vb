@@ -7,7 +7,7 @@ Partial Public Class frmVerkkotiliote
     ''' counter-accounts, reshape dates, number vouchers, split rows and sum totals. Each step reads
     ''' the result of the one before, so the order matters.
     ''' </summary>
-    Private Sub Button1_Click_1(sender As System.Object, e As System.EventArgs) Handles cmdTulkitse.Click
+    Private Sub cmdTulkitse_Click(sender As System.Object, e As System.EventArgs) Handles cmdTulkitse.Click
         ' The copy button is enabled on every click, even when one of the checks below ends the
         ' handler.
         If cmdLeikepoydalle.Enabled = False Then cmdLeikepoydalle.Enabled = True
