@@ -209,7 +209,6 @@ Alku:
         ' Only this stage opens a child form; any other gTyovaihe value leaves the main window
         ' empty.
         If gTyovaihe = "verkkotiliote" Then
-            Dim huusa As Boolean = False
 
             ' This uses the default instance of frmVerkkotiliote, the same instance that the row
             ' menu handlers and the save on exit work on.
