@@ -5,11 +5,11 @@ Partial Public Class frmVerkkotiliote
         ' tapa 0=talletukset, 1=nostot, 2=kaikki
         ' tapa 3=talletukset, 4=nostot, 5=kaikki, mutta aineiston kopioinen plain textiksi ja maksupäivän jäljet poistettu
         Dim kopio As Boolean = False
-        Dim rivi As String, rivit() As String, alku As String, päivä As String, selite As String, kohde As String
+        Dim rivi As String, rivit() As String, alku As String, laji As String, kustp As String, kohde As String
         Dim viite As String, kpäivä As String, kohdetili As String, lahdetili As String, nro As String, ta As String
         Dim euro As String, osa As String, alku_pvm As String
 
-        Dim pv_maara As Integer
+        Dim laskuri As Integer
         Dim j As Integer, kohta As Integer, v As Integer, p As Integer, r As Integer
         Dim tal As Boolean
 
@@ -27,7 +27,7 @@ Partial Public Class frmVerkkotiliote
         alku = alku.Replace(vbTab, ";")
         rivit = alku.Split(vbLf)
 
-        pv_maara = 1
+        laskuri = 1
 
         alku_pvm = ""
         tal = False
@@ -66,23 +66,21 @@ Partial Public Class frmVerkkotiliote
 
         If tapa > 2 And tapa < 6 Then
             tapa = tapa - 3
-            Dim di As String
             For i As Integer = 0 To UBound(rivit)
                 ' In the plain-text variants, each signed row holding the next sequence number
                 ' gets "A " after its first word, so the later marker search finds it. The counter
                 ' advances only on a match and is reset to 1 afterwards.
-                di = " " & Str(pv_maara).Trim & " "
-                If InStr(rivit(i), di) > 0 Then
+                If InStr(rivit(i), " " & Str(laskuri).Trim & " ") > 0 Then
                     If rivit(i).EndsWith("+") Or rivit(i).EndsWith("-") Then
                         kohta = InStr(rivit(i), " ")
                         ' lisää "A "
                         rivit(i) = rivit(i).Substring(0, kohta) + "A " + rivit(i).Substring(kohta)
-                        pv_maara = pv_maara + 1
+                        laskuri = laskuri + 1
                     End If
                 End If
             Next
             ta = ""
-            pv_maara = 1
+            laskuri = 1
 
         End If
 
@@ -111,7 +109,7 @@ Partial Public Class frmVerkkotiliote
             ' Str leaves a leading blank for positive numbers, so it is trimmed before being
             ' wrapped in spaces. A row counts only if it holds the expected number as a separate
             ' word and ends with a sign.
-            If InStr(rivi, " " & Str(pv_maara).Trim & " ") <= 0 Then tal = False
+            If InStr(rivi, " " & Str(laskuri).Trim & " ") <= 0 Then tal = False
             If rivi.EndsWith("-") = False And rivi.EndsWith("+") = False Then tal = False
 
             ' tarkista vielä päivämäärä
@@ -130,7 +128,7 @@ Partial Public Class frmVerkkotiliote
             End If
 
             If tal Then
-                viite = "" : päivä = "" : selite = "" : nro = ""
+                viite = "" : laji = "" : kustp = "" : nro = ""
                 kohde = ""
                 If Not (InStr(rivi, " A ") > 0 Or InStr(rivi, " J ") > 0 Or InStr(rivi, " K ") > 0) Then
                     ' This flag is never cleared. After one row without a marker, every later row
@@ -167,8 +165,8 @@ Partial Public Class frmVerkkotiliote
                     alku_pvm = kpäivä
                 End If
 
-                r = InStr(viite, " " & Str(pv_maara).Trim & " ")
-                euro = viite.Substring(r + Len(Str(pv_maara).Trim) + 1)
+                r = InStr(viite, " " & Str(laskuri).Trim & " ")
+                euro = viite.Substring(r + Len(Str(laskuri).Trim) + 1)
                 ta = viite.Substring(0, r)
                 If chkDebug.Checked = False Then viite = ""
 
@@ -300,14 +298,12 @@ Partial Public Class frmVerkkotiliote
 
                 For j = i + 1 To Math.Min(i + 4, UBound(rivit))
                     ' tarkasta, onko seuraavaa taulukkoa varten
-                    If InStr(rivit(j), " " & Str(pv_maara + 1).Trim & " ") > 0 Then Exit For
+                    If InStr(rivit(j), " " & Str(laskuri + 1).Trim & " ") > 0 Then Exit For
 
                     If InStr(rivit(j), " 721 ") > 0 Then
                         If ta.Trim = "" Then
-                            Dim kk As Integer
                             ' Offset 4 lands on the first character after " 721 ".
-                            kk = InStr(rivit(j), " 721 ") + 4
-                            ta = rivit(j).Substring(kk).Trim
+                            ta = rivit(j).Substring(InStr(rivit(j), " 721 ") + 4).Trim
                         End If
                     End If
                     ' These branches stop the scan once they fill an empty explanation. The
@@ -315,19 +311,15 @@ Partial Public Class frmVerkkotiliote
                     ' already present.
                     If InStr(rivit(j), " 710 ATM") > 0 Then
                         If ta.Trim = "" Then
-                            Dim ka As Integer
-                            ka = InStr(rivit(j), " 710 ATM ") + 10
-                            ta = rivit(j).Substring(ka).Trim
+                            ta = rivit(j).Substring(InStr(rivit(j), " 710 ATM ") + 10).Trim
                             Exit For
                         End If
                     End If
 
                     If InStr(rivit(j), " 720 ") > 0 Then
                         If ta.Trim = "" Then
-                            Dim ka As Integer
                             ' Offset 4 lands on the first character after " 720 ".
-                            ka = InStr(rivit(j), " 720 ") + 4
-                            ta = rivit(j).Substring(ka).Trim
+                            ta = rivit(j).Substring(InStr(rivit(j), " 720 ") + 4).Trim
                             Exit For
                         End If
                     End If
@@ -391,13 +383,13 @@ Partial Public Class frmVerkkotiliote
                 ' sequence number into the entry type column, in place of the form defaults.
                 If chkDebug.Checked Then
                     alkusaldo = alkusaldo + EuroYht.fe_yleisVal(euro)
-                    selite = Trim(CStr(alkusaldo))
-                    päivä = Str(pv_maara).Trim
+                    kustp = Trim(CStr(alkusaldo))
+                    laji = Str(laskuri).Trim
                 End If
 
                 alku_pvm = alku_pvm.Trim
-                päivä = päivä.Trim
-                selite = selite.Trim
+                laji = laji.Trim
+                kustp = kustp.Trim
                 nro = nro.Trim
                 ta = ta.Trim
                 viite = viite.Trim
@@ -415,14 +407,14 @@ Partial Public Class frmVerkkotiliote
                 If LCase(ta).EndsWith(" /j") Or LCase(ta).EndsWith(" /k") Or LCase(ta).EndsWith(" /a") Then
                     ta = ta.Substring(0, Len(ta) - 3).Trim
                 End If
-                If päivä = "" Then päivä = EntryTypeBox.Text
-                If selite = "" Then selite = txtKustP.Text
-                ResultGrid.Rows.Add(txtTosno.Text, alku_pvm, päivä, selite, nro, ta, viite, kohdetili, lahdetili, euro)
+                If laji = "" Then laji = EntryTypeBox.Text
+                If kustp = "" Then kustp = txtKustP.Text
+                ResultGrid.Rows.Add(txtTosno.Text, alku_pvm, laji, kustp, nro, ta, viite, kohdetili, lahdetili, euro)
 
                 ' The expected sequence number advances only when a row is added. Rows must
                 ' therefore appear numbered 1, 2, 3…, and a skipped number stops all later
                 ' matches.
-                pv_maara = pv_maara + 1
+                laskuri = laskuri + 1
             End If
         Next
 
