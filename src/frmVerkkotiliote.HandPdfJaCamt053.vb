@@ -5,35 +5,35 @@ Partial Public Class frmVerkkotiliote
 
     Public Sub tulk_hand_yr_pdf_verkkotiliote_maal()
         'pdf-tiedoston lukeminen
-        Dim alkuera() As String = txtLahdeAineisto.Text.Split(ControlChars.Lf)
+        Dim rivit() As String = txtLahdeAineisto.Text.Split(ControlChars.Lf)
         Dim i As Integer = 0
         Dim osa As String
 
         Dim laskuri As Integer = 1
         Dim p As Integer
 
-        Dim KLaskuri As Integer
-        Dim sLaji, sKarhulaji, sKlaji, seliste As String
+        Dim kohta As Integer
+        Dim summaMerkki, seliteMerkki, alkuosa As String
         Dim apu As String
-        Dim tilino, tilinkre, tosite, selisteSeur As String
+        Dim tilino, tilinkre, selite1, selite2 As String
 
         Dim kirjausPvm As String = ""
 
-        Dim hylatty As String
+        Dim summa As String
         Dim arvopPaiva As String
 
-        While i < UBound(alkuera) - 1
+        While i < UBound(rivit) - 1
             ' Ten spaces of padding keep the fixed-offset Substring calls below in range at the
             ' end of a line.
-            osa = alkuera(i) & "          "
-            Do While i < UBound(alkuera) And tapahtumanPaivays(osa) = ""
+            osa = rivit(i) & "          "
+            Do While i < UBound(rivit) And tapahtumanPaivays(osa) = ""
                 i += 1
-                If alkuera(i).StartsWith("KIRJAUSPÄIVÄ") Then
-                    kirjausPvm = alkuera(i).Substring(13, 8)
+                If rivit(i).StartsWith("KIRJAUSPÄIVÄ") Then
+                    kirjausPvm = rivit(i).Substring(13, 8)
                 End If
-                osa = alkuera(i) & "          "
+                osa = rivit(i) & "          "
             Loop
-            If Not i < UBound(alkuera) Then
+            If Not i < UBound(rivit) Then
                 Exit While
             End If
             arvopPaiva = tapahtumanPaivays(osa)
@@ -73,88 +73,87 @@ Partial Public Class frmVerkkotiliote
                     tilino = "????"
                 End If
             End If
-            seliste = osa.Substring(0, kohtaOsuu + 3).Trim
-            hylatty = ""
+            alkuosa = osa.Substring(0, kohtaOsuu + 3).Trim
+            summa = ""
             'määrän voi päätellä, koska se on viimeinen, jossa erottimena on piste
             'varmaan kannattaa edetä takaperin
-            For p = seliste.Length - 1 To 0 Step -1
-                sLaji = seliste.Substring(p, 1)
-                If (Val(sLaji) <> 0 Or sLaji = "0") Or sLaji = "-" Or sLaji = " " Then
-                    hylatty = sLaji & hylatty
-                ElseIf sLaji = "." Then
-                    hylatty = "," & hylatty
-                ElseIf sLaji = "+" Then
-                    hylatty = hylatty
+            For p = alkuosa.Length - 1 To 0 Step -1
+                summaMerkki = alkuosa.Substring(p, 1)
+                If (Val(summaMerkki) <> 0 Or summaMerkki = "0") Or summaMerkki = "-" Or summaMerkki = " " Then
+                    summa = summaMerkki & summa
+                ElseIf summaMerkki = "." Then
+                    summa = "," & summa
+                ElseIf summaMerkki = "+" Then
+                    summa = summa
                 Else
                     Exit For
                 End If
             Next
-            hylatty = hylatty.Trim
-            If hylatty.StartsWith(", ") Then
-                hylatty = hylatty.Substring(2)
+            summa = summa.Trim
+            If summa.StartsWith(", ") Then
+                summa = summa.Substring(2)
             End If
-            hylatty = hylatty.Trim
+            summa = summa.Trim
             'jotta hyödynnetään instr
-            hylatty = " " & hylatty
+            summa = " " & summa
             Dim m As Integer
             Dim cht, chl As String
 
             ' Everything up to and including the row number is dropped, so for row 3 " 3 12,50"
             ' becomes "12,50".
             cht = " " & laskuri.ToString & " "
-            m = InStr(hylatty, cht)
+            m = InStr(summa, cht)
             If m > 0 Then
                 m += Len(cht)
-                hylatty = hylatty.Substring(m - 1)
+                summa = summa.Substring(m - 1)
 
             End If
 
             chl = " " & Trim(laskuri + 1) & " "
 
-            If hylatty.StartsWith(chl) Then
-                hylatty = hylatty.Substring(chl.Length())
+            If summa.StartsWith(chl) Then
+                summa = summa.Substring(chl.Length())
             End If
 
-            hylatty = SisainenTrim(hylatty)
+            summa = SisainenTrim(summa)
 
-            Dim vertaajatooLyh As String = hylatty & "          "
+            Dim summaTaytetty As String = summa & "          "
             ' The dot-to-comma step above turns a dd.mm.-shaped prefix into "dd,mm,", and its
             ' first eight characters are dropped. The padding keeps Substring in range for short
             ' text.
-            If vertaajatooLyh.Substring(2, 1) = "," And vertaajatooLyh.Substring(5, 1) = "," Then
-                hylatty = hylatty.Substring(8)
+            If summaTaytetty.Substring(2, 1) = "," And summaTaytetty.Substring(5, 1) = "," Then
+                summa = summa.Substring(8)
             End If
 
-            sKlaji = tapahtumanPaivays(osa)
-            KLaskuri = InStr(osa, " " & sKlaji & " ")
-            tosite = ""
-            If KLaskuri > 0 Then
+            kohta = InStr(osa, " " & tapahtumanPaivays(osa) & " ")
+            selite1 = ""
+            If kohta > 0 Then
                 ' InStr is 1-based, hence the -1 below; the 6 skips the space-delimited date
                 ' token.
-                KLaskuri += 6
-                tosite = osa.Substring(KLaskuri - 1)
-                Dim tosiapu() As String = tosite.Split("/"c)
-                tosite = tosiapu(0).Trim
-                ' Without a "/", trailing amount characters are stripped from the voucher text,
+                kohta += 6
+                selite1 = osa.Substring(kohta - 1)
+                Dim seliteOsat() As String = selite1.Split("/"c)
+                selite1 = seliteOsat(0).Trim
+                ' Without a "/", trailing amount characters are stripped from the description text,
                 ' and p > 0 always keeps the first character.
-                If UBound(tosiapu) = 0 Then
-                    p = tosite.Length - 1
-                    sKarhulaji = tosite.Substring(p, 1)
-                    Do While p > 0 And (sKarhulaji = "+" Or sKarhulaji = "-" Or sKarhulaji = "." Or sKarhulaji = " " Or sKarhulaji = "0" Or Val(sKarhulaji) <> 0)
+                If UBound(seliteOsat) = 0 Then
+                    p = selite1.Length - 1
+                    seliteMerkki = selite1.Substring(p, 1)
+                    Do While p > 0 And (seliteMerkki = "+" Or seliteMerkki = "-" Or seliteMerkki = "." Or seliteMerkki = " " Or seliteMerkki = "0" Or Val(seliteMerkki) <> 0)
                         p -= 1
-                        sKarhulaji = tosite.Substring(p, 1)
+                        seliteMerkki = selite1.Substring(p, 1)
                     Loop
-                    tosite = tosite.Substring(0, p + 1)
+                    selite1 = selite1.Substring(0, p + 1)
                 End If
             End If
 
             ' The description is taken from the second line after the transaction line, and is
             ' left empty when the text ends before it.
-            If i + 2 <= UBound(alkuera) Then selisteSeur = alkuera(i + 2) Else selisteSeur = ""
-            hylatty = SisainenTrim(hylatty)
+            If i + 2 <= UBound(rivit) Then selite2 = rivit(i + 2) Else selite2 = ""
+            summa = SisainenTrim(summa)
             With ResultGrid
                 'viennin tiedot
-                .Rows.Add(txtTosno.Text, arvopPaiva, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, tosite, selisteSeur, tilino, tilinkre, hylatty)
+                .Rows.Add(txtTosno.Text, arvopPaiva, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, tilino, tilinkre, summa)
             End With
             laskuri += 1
             i += 1
@@ -185,23 +184,23 @@ Partial Public Class frmVerkkotiliote
         Dim eurtapahtuma As XElement
         Dim vi As Integer
         'tapahtumat ovat elementeissä Ntry
-        Dim numeroVertaaja As String = "urn:iso:std:iso:20022:tech:xsd:camt.053.001.02"
-        Dim tapahtumat As IEnumerable(Of XElement) = doc.Descendants(XName.Get("Ntry", numeroVertaaja)).Select(Function(tapahtuma) tapahtuma)
+        Dim ns As String = "urn:iso:std:iso:20022:tech:xsd:camt.053.001.02"
+        Dim tapahtumat As IEnumerable(Of XElement) = doc.Descendants(XName.Get("Ntry", ns)).Select(Function(tapahtuma) tapahtuma)
         ' Files without the camt.053.001.02 namespace are read with unqualified names instead.
         If tapahtumat.Count = 0 Then
-            numeroVertaaja = ""
-            tapahtumat = doc.Descendants(XName.Get("Ntry", numeroVertaaja)).Select(Function(tapahtuma) tapahtuma)
+            ns = ""
+            tapahtumat = doc.Descendants(XName.Get("Ntry", ns)).Select(Function(tapahtuma) tapahtuma)
         End If
-        Dim paiva, selite1, tili2 As String
+        Dim paiva, viite, tili2 As String
         For Each tapahtuma As XElement In tapahtumat
-            vi = CInt(Val(tapahtuma.Descendants(XName.Get("NtryDtls", numeroVertaaja)).Descendants(XName.Get("Btch", numeroVertaaja)).Descendants(XName.Get("NbOfTxs", numeroVertaaja)).Value))
-            Dim osat As IEnumerable(Of XElement) = tapahtuma.Descendants(XName.Get("NtryDtls", numeroVertaaja)).Descendants(XName.Get("TxDtls", numeroVertaaja)).Select(Function(osanen) osanen)
+            vi = CInt(Val(tapahtuma.Descendants(XName.Get("NtryDtls", ns)).Descendants(XName.Get("Btch", ns)).Descendants(XName.Get("NbOfTxs", ns)).Value))
+            Dim osat As IEnumerable(Of XElement) = tapahtuma.Descendants(XName.Get("NtryDtls", ns)).Descendants(XName.Get("TxDtls", ns)).Select(Function(osanen) osanen)
             ' The switch to the empty namespace is made only when the entry has unqualified
             ' details; an entry without details keeps the file's namespace. The switch is never
             ' undone, so every later entry is also read without a namespace.
             If osat.Count = 0 AndAlso tapahtuma.Descendants(XName.Get("NtryDtls", "")).Descendants(XName.Get("TxDtls", "")).Any() Then
-                numeroVertaaja = ""
-                osat = tapahtuma.Descendants(XName.Get("NtryDtls", numeroVertaaja)).Descendants(XName.Get("TxDtls", numeroVertaaja)).Select(Function(osanen) osanen)
+                ns = ""
+                osat = tapahtuma.Descendants(XName.Get("NtryDtls", ns)).Descendants(XName.Get("TxDtls", ns)).Select(Function(osanen) osanen)
             End If
 
 
@@ -211,86 +210,86 @@ Partial Public Class frmVerkkotiliote
             If osat.Count > 1 Then
 
                 ''aluksi koko pitkä tapahtuma
-                paiva = tapahtuma.Elements(XName.Get("BookgDt", numeroVertaaja)).Elements(XName.Get("Dt", numeroVertaaja)).Value
+                paiva = tapahtuma.Elements(XName.Get("BookgDt", ns)).Elements(XName.Get("Dt", ns)).Value
                 dt = paiva.Substring(8, 2) & "." & paiva.Substring(5, 2) & "." & paiva.Substring(0, 4)
-                selite1 = ""
+                viite = ""
 
-                If tapahtuma.Elements(XName.Get("CdtDbtInd", numeroVertaaja)).Value = "DBIT" Then
-                    tslaji = tapahtuma.Elements(XName.Get("BkTxCd", numeroVertaaja)).Elements(XName.Get("Prtry", numeroVertaaja)).Elements(XName.Get("Cd", numeroVertaaja)).Value
+                If tapahtuma.Elements(XName.Get("CdtDbtInd", ns)).Value = "DBIT" Then
+                    tslaji = tapahtuma.Elements(XName.Get("BkTxCd", ns)).Elements(XName.Get("Prtry", ns)).Elements(XName.Get("Cd", ns)).Value
                     tili2 = txtTili.Text
                     tili = "****"
                 Else
-                    tslaji = tapahtuma.Elements(XName.Get("BkTxCd", numeroVertaaja)).Elements(XName.Get("Prtry", numeroVertaaja)).Elements(XName.Get("Cd", numeroVertaaja)).Value
+                    tslaji = tapahtuma.Elements(XName.Get("BkTxCd", ns)).Elements(XName.Get("Prtry", ns)).Elements(XName.Get("Cd", ns)).Value
                     tili = txtTili.Text
                     tili2 = "****"
                 End If
-                sarvo = tapahtuma.Elements(XName.Get("Amt", numeroVertaaja)).Value
+                sarvo = tapahtuma.Elements(XName.Get("Amt", ns)).Value
 
                 ResultGrid.Rows.Add(txtTosno.Text, dt, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text _
-                             , tslaji, selite1, tili, tili2, sarvo)
+                             , tslaji, viite, tili, tili2, sarvo)
 
                 For Each eurtapahtuma In osat
                     ' Every detail row takes the booking date of its parent entry.
-                    paiva = tapahtuma.Elements(XName.Get("BookgDt", numeroVertaaja)).Elements(XName.Get("Dt", numeroVertaaja)).Value
+                    paiva = tapahtuma.Elements(XName.Get("BookgDt", ns)).Elements(XName.Get("Dt", ns)).Value
                     dt = paiva.Substring(8, 2) & "." & paiva.Substring(5, 2) & "." & paiva.Substring(0, 4)
-                    selite1 = ""
+                    viite = ""
 
-                    selite1 = eurtapahtuma.Elements(XName.Get("RmtInf", numeroVertaaja)).Elements(XName.Get("Strd", numeroVertaaja)).Elements(XName.Get("CdtrRefInf", numeroVertaaja)).Elements(XName.Get("Ref", numeroVertaaja)).Value
+                    viite = eurtapahtuma.Elements(XName.Get("RmtInf", ns)).Elements(XName.Get("Strd", ns)).Elements(XName.Get("CdtrRefInf", ns)).Elements(XName.Get("Ref", ns)).Value
 
-                    If Not (IsNothing(selite1)) Then
-                        If Not (IsDBNull(selite1)) Then
-                            If selite1.Length > 0 Then
-                                selite1 = ilmanEtunollia(selite1)
+                    If Not (IsNothing(viite)) Then
+                        If Not (IsDBNull(viite)) Then
+                            If viite.Length > 0 Then
+                                viite = ilmanEtunollia(viite)
                             End If
                         End If
                     End If
 
-                    If selite1 = "" Then selite1 = eurtapahtuma.Elements(XName.Get("RmtInf", numeroVertaaja)).Elements(XName.Get("Ustrd", numeroVertaaja)).Value
+                    If viite = "" Then viite = eurtapahtuma.Elements(XName.Get("RmtInf", ns)).Elements(XName.Get("Ustrd", ns)).Value
                     Dim edellinen As String = ""
                     ' VB compares Nothing equal to "", so when the lookups found nothing this loop
                     ' never runs and Replace is never called on Nothing. One Replace pass only
                     ' halves a run of spaces, so it repeats until nothing changes: four spaces
                     ' become two, then one.
-                    Do While edellinen <> selite1
-                        edellinen = selite1
-                        selite1 = selite1.Replace("  ", " ")
+                    Do While edellinen <> viite
+                        edellinen = viite
+                        viite = viite.Replace("  ", " ")
                     Loop
 
-                    If tapahtuma.Elements(XName.Get("CdtDbtInd", numeroVertaaja)).Value = "DBIT" Then
-                        tslaji = eurtapahtuma.Elements(XName.Get("RltdPties", numeroVertaaja)).Elements(XName.Get("Cdtr", numeroVertaaja)).Elements(XName.Get("Nm", numeroVertaaja)).Value
+                    If tapahtuma.Elements(XName.Get("CdtDbtInd", ns)).Value = "DBIT" Then
+                        tslaji = eurtapahtuma.Elements(XName.Get("RltdPties", ns)).Elements(XName.Get("Cdtr", ns)).Elements(XName.Get("Nm", ns)).Value
                         tili2 = "****"
                         tili = "????"
                     Else
-                        tslaji = eurtapahtuma.Elements(XName.Get("RltdPties", numeroVertaaja)).Elements(XName.Get("Dbtr", numeroVertaaja)).Elements(XName.Get("Nm", numeroVertaaja)).Value
+                        tslaji = eurtapahtuma.Elements(XName.Get("RltdPties", ns)).Elements(XName.Get("Dbtr", ns)).Elements(XName.Get("Nm", ns)).Value
                         tili = "****"
                         tili2 = "????"
                     End If
 
 
-                    sarvo = eurtapahtuma.Elements(XName.Get("AmtDtls", numeroVertaaja)).Elements(XName.Get("TxAmt", numeroVertaaja)).Elements(XName.Get("Amt", numeroVertaaja)).Value
+                    sarvo = eurtapahtuma.Elements(XName.Get("AmtDtls", ns)).Elements(XName.Get("TxAmt", ns)).Elements(XName.Get("Amt", ns)).Value
                     ResultGrid.Rows.Add(txtTosno.Text, dt, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text _
-                                 , tslaji, selite1, tili, tili2, sarvo)
+                                 , tslaji, viite, tili, tili2, sarvo)
                 Next
 
             Else
                 ' yksi vienti kustakin arvosarjasta
-                paiva = tapahtuma.Elements(XName.Get("BookgDt", numeroVertaaja)).Elements(XName.Get("Dt", numeroVertaaja)).Value
+                paiva = tapahtuma.Elements(XName.Get("BookgDt", ns)).Elements(XName.Get("Dt", ns)).Value
                 dt = paiva.Substring(8, 2) & "." & paiva.Substring(5, 2) & "." & paiva.Substring(0, 4)
-                selite1 = ""
+                viite = ""
 
-                selite1 = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("TxDtls", numeroVertaaja)).Elements(XName.Get("RmtInf", numeroVertaaja)).Elements(XName.Get("Strd", numeroVertaaja)).Elements(XName.Get("CdtrRefInf", numeroVertaaja)).Elements(XName.Get("Ref", numeroVertaaja)).Value
+                viite = tapahtuma.Elements(XName.Get("NtryDtls", ns)).Elements(XName.Get("TxDtls", ns)).Elements(XName.Get("RmtInf", ns)).Elements(XName.Get("Strd", ns)).Elements(XName.Get("CdtrRefInf", ns)).Elements(XName.Get("Ref", ns)).Value
                 ' Only references whose start parses as a positive number go through
                 ' ilmanEtunollia; ones starting with letters are kept as they are.
-                If Val(selite1) > 0 Then
-                    selite1 = ilmanEtunollia(selite1)
+                If Val(viite) > 0 Then
+                    viite = ilmanEtunollia(viite)
                 End If
 
-                If selite1 = "" Then
-                    selite1 = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("TxDtls", numeroVertaaja)).Elements(XName.Get("Refs", numeroVertaaja)).Elements(XName.Get("PmtInfId", numeroVertaaja)).Value
-                    If Not (IsNothing(selite1)) Then
-                        If Not (IsDBNull(selite1)) Then
-                            If selite1.Length > 0 Then
-                                selite1 = ilmanEtunollia(selite1)
+                If viite = "" Then
+                    viite = tapahtuma.Elements(XName.Get("NtryDtls", ns)).Elements(XName.Get("TxDtls", ns)).Elements(XName.Get("Refs", ns)).Elements(XName.Get("PmtInfId", ns)).Value
+                    If Not (IsNothing(viite)) Then
+                        If Not (IsDBNull(viite)) Then
+                            If viite.Length > 0 Then
+                                viite = ilmanEtunollia(viite)
                             End If
                         End If
                     End If
@@ -298,34 +297,34 @@ Partial Public Class frmVerkkotiliote
 
                 ' The description falls back in this order: batch PmtInfId, unstructured
                 ' remittance text, then the bank transaction code.
-                If selite1 = "" Then selite1 = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("Btch", numeroVertaaja)).Elements(XName.Get("PmtInfId", numeroVertaaja)).Value
-                If selite1 = "" Then selite1 = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("TxDtls", numeroVertaaja)).Elements(XName.Get("RmtInf", numeroVertaaja)).Elements(XName.Get("Ustrd", numeroVertaaja)).Value
-                If selite1 = "" Then selite1 = tapahtuma.Elements(XName.Get("BkTxCd", numeroVertaaja)).Elements(XName.Get("Prtry", numeroVertaaja)).Elements(XName.Get("Cd", numeroVertaaja)).Value
+                If viite = "" Then viite = tapahtuma.Elements(XName.Get("NtryDtls", ns)).Elements(XName.Get("Btch", ns)).Elements(XName.Get("PmtInfId", ns)).Value
+                If viite = "" Then viite = tapahtuma.Elements(XName.Get("NtryDtls", ns)).Elements(XName.Get("TxDtls", ns)).Elements(XName.Get("RmtInf", ns)).Elements(XName.Get("Ustrd", ns)).Value
+                If viite = "" Then viite = tapahtuma.Elements(XName.Get("BkTxCd", ns)).Elements(XName.Get("Prtry", ns)).Elements(XName.Get("Cd", ns)).Value
 
                 Dim edellinen As String = ""
-                Do While edellinen <> selite1
-                    edellinen = selite1
-                    selite1 = selite1.Replace("  ", " ")
+                Do While edellinen <> viite
+                    edellinen = viite
+                    viite = viite.Replace("  ", " ")
                 Loop
 
                 ' A debit names the creditor and puts the bank account on the credit side; a
                 ' credit names the debtor and puts it on the debit side.
-                If tapahtuma.Elements(XName.Get("CdtDbtInd", numeroVertaaja)).Value = "DBIT" Then
-                    tslaji = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("TxDtls", numeroVertaaja)).Elements(XName.Get("RltdPties", numeroVertaaja)).Elements(XName.Get("Cdtr", numeroVertaaja)).Elements(XName.Get("Nm", numeroVertaaja)).Value
+                If tapahtuma.Elements(XName.Get("CdtDbtInd", ns)).Value = "DBIT" Then
+                    tslaji = tapahtuma.Elements(XName.Get("NtryDtls", ns)).Elements(XName.Get("TxDtls", ns)).Elements(XName.Get("RltdPties", ns)).Elements(XName.Get("Cdtr", ns)).Elements(XName.Get("Nm", ns)).Value
                     tili2 = txtTili.Text
                     tili = "????"
                 Else
-                    tslaji = tapahtuma.Elements(XName.Get("NtryDtls", numeroVertaaja)).Elements(XName.Get("TxDtls", numeroVertaaja)).Elements(XName.Get("RltdPties", numeroVertaaja)).Elements(XName.Get("Dbtr", numeroVertaaja)).Elements(XName.Get("Nm", numeroVertaaja)).Value
+                    tslaji = tapahtuma.Elements(XName.Get("NtryDtls", ns)).Elements(XName.Get("TxDtls", ns)).Elements(XName.Get("RltdPties", ns)).Elements(XName.Get("Dbtr", ns)).Elements(XName.Get("Nm", ns)).Value
 
                     tili = txtTili.Text
                     tili2 = "????"
                 End If
                 ' The amount stays as the XML text with a dot decimal separator, unlike the comma
                 ' the PDF routine produces.
-                sarvo = tapahtuma.Elements(XName.Get("Amt", numeroVertaaja)).Value
+                sarvo = tapahtuma.Elements(XName.Get("Amt", ns)).Value
 
                 ResultGrid.Rows.Add(txtTosno.Text, dt, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text _
-                             , tslaji, selite1, tili, tili2, sarvo)
+                             , tslaji, viite, tili, tili2, sarvo)
 
             End If
         Next
