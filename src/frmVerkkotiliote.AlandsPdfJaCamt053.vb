@@ -30,36 +30,36 @@ Partial Public Class frmVerkkotiliote
             ' and Substring throws.
             pvm = pvm.Substring(8, 2) & "." & pvm.Substring(5, 2) & "." & pvm.Substring(0, 4)
             Dim maksaja As String
-            Dim kpv1 As String
-            kpv1 = ""
+            Dim viite As String
+            viite = ""
             ' Reference sources in order are TxDtls/Refs/PmtInfId, Btch/PmtInfId, Ustrd remittance
             ' text, then the bank transaction code. Only the first has leading zeros removed.
-            kpv1 = (tapahtuma.Elements(XName.Get(ns & "NtryDtls")).Elements(XName.Get(ns & "TxDtls")).Elements(XName.Get(ns & "Refs")).Elements(XName.Get(ns & "PmtInfId")).Value)
-            If Not IsNothing(kpv1) Then
-                If Not IsDBNull(kpv1) Then
-                    If kpv1.Length > 0 Then
-                        kpv1 = ilmanEtunollia(kpv1)
+            viite = (tapahtuma.Elements(XName.Get(ns & "NtryDtls")).Elements(XName.Get(ns & "TxDtls")).Elements(XName.Get(ns & "Refs")).Elements(XName.Get(ns & "PmtInfId")).Value)
+            If Not IsNothing(viite) Then
+                If Not IsDBNull(viite) Then
+                    If viite.Length > 0 Then
+                        viite = ilmanEtunollia(viite)
                     End If
                 End If
             End If
-            If kpv1 = "" Then
-                kpv1 = (tapahtuma.Elements(XName.Get(ns & "NtryDtls")).Elements(XName.Get(ns & "Btch")).Elements(XName.Get(ns & "PmtInfId")).Value)
+            If viite = "" Then
+                viite = (tapahtuma.Elements(XName.Get(ns & "NtryDtls")).Elements(XName.Get(ns & "Btch")).Elements(XName.Get(ns & "PmtInfId")).Value)
             End If
-            If kpv1 = "" Then
-                kpv1 = (tapahtuma.Elements(XName.Get(ns & "NtryDtls")).Elements(XName.Get(ns & "TxDtls")).Elements(XName.Get(ns & "RmtInf")).Elements(XName.Get(ns & "Ustrd")).Value)
+            If viite = "" Then
+                viite = (tapahtuma.Elements(XName.Get(ns & "NtryDtls")).Elements(XName.Get(ns & "TxDtls")).Elements(XName.Get(ns & "RmtInf")).Elements(XName.Get(ns & "Ustrd")).Value)
             End If
-            If kpv1 = "" Then
-                kpv1 = (tapahtuma.Elements(XName.Get(ns & "BkTxCd")).Elements(XName.Get(ns & "Prtry")).Elements(XName.Get(ns & "Cd")).Value)
+            If viite = "" Then
+                viite = (tapahtuma.Elements(XName.Get(ns & "BkTxCd")).Elements(XName.Get(ns & "Prtry")).Elements(XName.Get(ns & "Cd")).Value)
             End If
             Dim tilinro As String
             Dim vastatili As String
             Dim summa As String
             Dim edellinen As String = ""
-            ' When none of the four sources exists, kpv1 is Nothing. VB compares Nothing equal to
+            ' When none of the four sources exists, viite is Nothing. VB compares Nothing equal to
             ' "", so this loop never runs and Replace is never called on Nothing.
-            Do Until edellinen = kpv1
-                edellinen = kpv1
-                kpv1 = kpv1.Replace("  ", " ")
+            Do Until edellinen = viite
+                edellinen = viite
+                viite = viite.Replace("  ", " ")
             Loop
             ' Direction comes only from CdtDbtInd, since the camt amount carries no sign, and
             ' anything but DBIT counts as incoming. The row lists vastatili before tilinro, so an
@@ -78,7 +78,7 @@ Partial Public Class frmVerkkotiliote
             ' The amount is taken as written in the XML, without the Summana conversion the text
             ' parsers use.
             summa = (tapahtuma.Elements(XName.Get(ns & "Amt")).Value)
-            ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, pvm, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, maksaja, kpv1, vastatili, tilinro, summa})
+            ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, pvm, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, maksaja, viite, vastatili, tilinro, summa})
         Next tapahtuma
 
     End Sub
@@ -87,7 +87,7 @@ Partial Public Class frmVerkkotiliote
         Dim taulu() As String
         taulu = Me.txtLahdeAineisto.Text.Split(vbLf)
         Dim teksti2 As String
-        Dim arvopv As String
+        Dim viite As String
         Dim summa As String
         Dim i As Integer = 0
         Dim rivi As String
@@ -127,20 +127,20 @@ Partial Public Class frmVerkkotiliote
                 teksti3 = teksti3.Substring(0, jj + 1)
             End If
             Dim kuvaus1 As String = ""
-            Dim kuvaus2 As String = ""
-            Dim kasitelty As Integer = -1
+            Dim summaosa As String = ""
+            Dim nroKohta As Integer = -1
             kirjausnumero = kirjausnumero + 1
             ' Splits at the running transaction count, e.g. with count 3, "ABC 3 12,50" gives
             ' description "ABC" and amount "12,50". If the count is absent, both stay empty.
             If teksti3.Contains(" " & kirjausnumero & " ") Then
-                kasitelty = InStr(teksti3, " " & kirjausnumero & " ")
-                If kasitelty > 0 Then
-                    kuvaus1 = teksti3.Substring(0, kasitelty - 1)
-                    kuvaus2 = teksti3.Substring(kasitelty - 1 + Len(" " & kirjausnumero & " "))
+                nroKohta = InStr(teksti3, " " & kirjausnumero & " ")
+                If nroKohta > 0 Then
+                    kuvaus1 = teksti3.Substring(0, nroKohta - 1)
+                    summaosa = teksti3.Substring(nroKohta - 1 + Len(" " & kirjausnumero & " "))
                 End If
             End If
             teksti3 = kuvaus1
-            summa = kuvaus2
+            summa = summaosa
             Dim vastatili As String
             Dim tilinro As String
             ' Direction is read before the sign is stripped below.
@@ -160,9 +160,9 @@ Partial Public Class frmVerkkotiliote
             summa = Summana(summa)
             ' The line two below the dated line fills the reference column, without leading zeros,
             ' and the column stays empty when the text ends before that line.
-            If i + 2 <= UBound(taulu) Then arvopv = taulu(i + 2) Else arvopv = ""
-            arvopv = ilmanEtunollia(arvopv)
-            Me.ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, apaiv, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, kuvaus1, arvopv, tilinro, vastatili, summa})
+            If i + 2 <= UBound(taulu) Then viite = taulu(i + 2) Else viite = ""
+            viite = ilmanEtunollia(viite)
+            Me.ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, apaiv, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, kuvaus1, viite, tilinro, vastatili, summa})
         Next
 
     End Sub
@@ -176,16 +176,15 @@ Partial Public Class frmVerkkotiliote
         Dim maksaja As String
         Dim maksajaTilinumero As String
         Dim summa As String
-        Dim lasku As Double
-        Dim pit As Integer
+        Dim saldo As Double
         Dim viiteNumero As String
-        Dim tiliSaldo As String
+        Dim lajitteluAvain As String
         Dim kausivuosi As String
         Dim tRivi As Integer = 9999
         Dim tilinro As String
         Dim vastatili As String
         Dim numerojuuri As String
-        Dim kuvaajuuri As String
+        Dim saldoTeksti As String
 
         rivi0 = Me.txtLahdeAineisto.Text
         rivi0 = rivi0.Replace(vbCr, vbLf)
@@ -196,7 +195,7 @@ Partial Public Class frmVerkkotiliote
         ' laske alkusaldolle
         kausivuosi = Me.txtVuosi.Text
         Dim aTosnro As String = 0
-        lasku = fe_yleisVal(Me.txtAlkuSaldo.Text)
+        saldo = fe_yleisVal(Me.txtAlkuSaldo.Text)
 
         Dim kk As Integer
         Dim saldoRivi As String = ""
@@ -204,14 +203,13 @@ Partial Public Class frmVerkkotiliote
             Dim taytaSaldoNyt As Boolean = True
             If InStr(taulu(kk), " Saldo ") > 0 Then
                 If taulu(kk).StartsWith("Kirjauspäivä ") Then
-                    pit = InStr(taulu(kk), "Saldo ")
-                    saldoRivi = taulu(kk).Substring(pit).Trim
+                    saldoRivi = taulu(kk).Substring(InStr(taulu(kk), "Saldo ")).Trim
                     saldoRivi = saldoRivi.Substring(17)
                 End If
             End If
             If saldoRivi <> "" Then
-                lasku = fe_yleisVal(saldoRivi)
-                Me.txtAlkuSaldo.Text = fe_mk(lasku)
+                saldo = fe_yleisVal(saldoRivi)
+                Me.txtAlkuSaldo.Text = fe_mk(saldo)
             End If
             If tapa = 2 Then
                 Continue For
@@ -293,7 +291,7 @@ Partial Public Class frmVerkkotiliote
                             ' drops by one at each entry numbered 1, so a later block with
                             ' restarted numbering sorts before an earlier one.
                             viiteNumero = Str(tRivi).Trim & viiteNumero
-                            tiliSaldo = viiteNumero
+                            lajitteluAvain = viiteNumero
                             Exit For
                         End If
                     Next
@@ -307,16 +305,16 @@ Partial Public Class frmVerkkotiliote
                     If chkDebug.Checked Then
                         ' Adds the signed amount to the running balance, which starts from the
                         ' opening balance.
-                        lasku = lasku + fe_yleisVal(summa)
-                        kuvaajuuri = Trim(CStr(lasku))
+                        saldo = saldo + fe_yleisVal(summa)
+                        saldoTeksti = Trim(CStr(saldo))
                         numerojuuri = Str(aTosnro).Trim
                     End If
                 Else
                     tilinro = Me.txtTili.Text
                     vastatili = "????"
                     If chkDebug.Checked Then
-                        lasku = lasku + fe_yleisVal(summa)
-                        kuvaajuuri = Trim(CStr(lasku))
+                        saldo = saldo + fe_yleisVal(summa)
+                        saldoTeksti = Trim(CStr(saldo))
                         numerojuuri = Str(aTosnro).Trim
                     End If
                 End If
@@ -324,7 +322,7 @@ Partial Public Class frmVerkkotiliote
                 ' Columns 2 and 3 get the running balance and voucher root only when chkDebug is
                 ' checked, and column 4 gets the sort key only when tapa is 2. Otherwise these
                 ' variables stay Nothing or keep an earlier row's value.
-                ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, pvm, numerojuuri, kuvaajuuri, tiliSaldo, maksaja, maksajaTilinumero, tilinro, vastatili, summa})
+                ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, pvm, numerojuuri, saldoTeksti, lajitteluAvain, maksaja, maksajaTilinumero, tilinro, vastatili, summa})
                 jj = jj + 3
             End If
         Next
@@ -343,36 +341,34 @@ Partial Public Class frmVerkkotiliote
     Public Sub tulk_alands_yr_pdf_verkkotiliote_maal2()
 
         Dim paiva As String
-        Dim virhe As Long
+        Dim rivinro As Long
         Dim rivi As String
-        Dim arvopv As String
-        Dim taul As String
+        Dim viite As String
         Dim x As String
         Dim taula() As String
         Dim i As Integer
         Dim kuvaus1 As String
         Dim paivays0 As String = "0000"
-        taul = Me.txtLahdeAineisto.Text
-        taula = taul.Split(vbLf)
-        virhe = 0
-        Do While virhe < UBound(taula)
-            If Len(taula(virhe)) > 20 Then
+        taula = Me.txtLahdeAineisto.Text.Split(vbLf)
+        rivinro = 0
+        Do While rivinro < UBound(taula)
+            If Len(taula(rivinro)) > 20 Then
                 ' Reads fixed positions, so "KIRJAUSPÄIVÄ dd.mm.yyyy" gives "ddmm". The length
                 ' check keeps Substring in range.
-                If taula(virhe).Substring(0, 13) = "KIRJAUSPÄIVÄ " Then
-                    paivays0 = taula(virhe).Substring(13, 2) & taula(virhe).Substring(16, 2)
+                If taula(rivinro).Substring(0, 13) = "KIRJAUSPÄIVÄ " Then
+                    paivays0 = taula(rivinro).Substring(13, 2) & taula(rivinro).Substring(16, 2)
 
                 End If
             End If
-            If Len(taula(virhe)) > 28 Then
-                If taula(virhe).Substring(0, 26) = "JE VIITESUORITUSPALV.,PANO" Then
+            If Len(taula(rivinro)) > 28 Then
+                If taula(rivinro).Substring(0, 26) = "JE VIITESUORITUSPALV.,PANO" Then
                     ' Gives the dateless line the current booking date so it fits the "JE ddmm"
                     ' pattern of the second branch below. Substring(27) skips the 26-character
                     ' prefix and the character after it.
-                    taula(virhe) = "JE " & paivays0 & " VIITESUORITUSPALV.,PANO " & taula(virhe).Substring(27)
+                    taula(rivinro) = "JE " & paivays0 & " VIITESUORITUSPALV.,PANO " & taula(rivinro).Substring(27)
                 End If
             End If
-            rivi = taula(virhe)
+            rivi = taula(rivinro)
             Dim tulos() As String
             ' Splits on single spaces, so a double space yields an empty token and shifts every
             ' index below.
@@ -392,7 +388,7 @@ Partial Public Class frmVerkkotiliote
                 End If
                 kuvaus1 = kuvaus1.Trim
                 x = tulos(UBound(tulos))
-                If virhe + 2 <= UBound(taula) Then arvopv = ilmanEtunollia(taula(virhe + 2)) Else arvopv = ""
+                If rivinro + 2 <= UBound(taula) Then viite = ilmanEtunollia(taula(rivinro + 2)) Else viite = ""
                 If x.Contains("-") Then
                     vastatili = txtTili.Text
                     tilinro = "????"
@@ -404,7 +400,7 @@ Partial Public Class frmVerkkotiliote
                 x = fe_KorvaaMerkki(x, "-", "")
                 x = fe_KorvaaMerkki(x, "+", "")
                 x = Summana(x)
-                ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, paiva, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, kuvaus1, arvopv, tilinro, vastatili, x})
+                ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, paiva, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, kuvaus1, viite, tilinro, vastatili, x})
             ElseIf tulos(1).Length = 4 And vainNumerot(tulos(1)) = tulos(1) And (tulos(UBound(tulos)).Contains("+") Or tulos(UBound(tulos)).Contains("-")) Then
                 paiva = tulos(1).Substring(0, 2) & "." & tulos(1).Substring(2, 2) & "." & txtVuosi.Text
                 If paivays0 = "0000" Then paivays0 = tulos(1)
@@ -417,11 +413,11 @@ Partial Public Class frmVerkkotiliote
                 ' Rebuilt "JE" lines take their reference from the next line, and all others from
                 ' the line two below, or none when the text ends before it.
                 If tulos(0) = "JE" Then
-                    arvopv = Trim(taula(virhe + 1))
-                ElseIf virhe + 2 <= UBound(taula) Then
-                    arvopv = ilmanEtunollia(taula(virhe + 2))
+                    viite = Trim(taula(rivinro + 1))
+                ElseIf rivinro + 2 <= UBound(taula) Then
+                    viite = ilmanEtunollia(taula(rivinro + 2))
                 Else
-                    arvopv = ""
+                    viite = ""
                 End If
                 If x.Contains("-") Then
                     vastatili = txtTili.Text
@@ -434,9 +430,9 @@ Partial Public Class frmVerkkotiliote
                 x = fe_KorvaaMerkki(x, "-", "")
                 x = fe_KorvaaMerkki(x, "+", "")
                 x = Summana(x)
-                ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, paiva, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, kuvaus1, arvopv, tilinro, vastatili, x})
+                ResultGrid.Rows.Add(New String() {Me.txtTosno.Text, paiva, Me.EntryTypeBox.Text, Me.txtKustP.Text, Me.txtLsno.Text, kuvaus1, viite, tilinro, vastatili, x})
             End If
-            virhe = virhe + 1
+            rivinro = rivinro + 1
         Loop
 
     End Sub
