@@ -17,7 +17,7 @@ Partial Public Class frmVerkkotiliote
 
         Dim paiva, kirjauspaiva, debet, kredit, nimi As String
 
-        Dim rivit() As String
+        Dim sarakkeita() As String
 
         Dim lasku As Integer = 0
 
@@ -37,7 +37,7 @@ Partial Public Class frmVerkkotiliote
 
         Dim alkuSaldoStr As String
 
-        rivit = l.Split(vbLf)
+        sarakkeita = l.Split(vbLf)
 
         Dim i As Integer
         i = 0
@@ -49,14 +49,14 @@ Partial Public Class frmVerkkotiliote
 
         i = 1      ' Ei tunnisteriviä
 
-        For j As Integer = i To rivit.Length - 2
-            If rivit(j).Trim = "SIIRTO" Then
-                If j + 14 <= UBound(rivit) AndAlso rivit(j + 14).Trim.StartsWith("Aktia Pankki Oyj") Then
-                    For k As Integer = j To rivit.Length - 16
-                        rivit(k) = rivit(k + 15)
+        For j As Integer = i To sarakkeita.Length - 2
+            If sarakkeita(j).Trim = "SIIRTO" Then
+                If j + 14 <= UBound(sarakkeita) AndAlso sarakkeita(j + 14).Trim.StartsWith("Aktia Pankki Oyj") Then
+                    For k As Integer = j To sarakkeita.Length - 16
+                        sarakkeita(k) = sarakkeita(k + 15)
                     Next
-                    For k As Integer = rivit.Length - 15 To rivit.Length - 1
-                        rivit(k) = ""
+                    For k As Integer = sarakkeita.Length - 15 To sarakkeita.Length - 1
+                        sarakkeita(k) = ""
                     Next
                 End If
             End If
@@ -67,15 +67,15 @@ Partial Public Class frmVerkkotiliote
         ' line, or at the top when none is found.
         i = 0
         alkuSaldoStr = ""
-        Do While i < rivit.Length - 2
+        Do While i < sarakkeita.Length - 2
 
             If chkPoimiAlkusaldo.Checked Then
                 If alkuSaldoStr = "" Then
-                    If rivit(i).StartsWith("SALDO ") Then
-                        If IsDate(fe_etsiSana(rivit(i), 2, " ")) Then
-                            alkuSaldoStr = fe_etsiSana(rivit(i), 3, " ")
+                    If sarakkeita(i).StartsWith("SALDO ") Then
+                        If IsDate(fe_etsiSana(sarakkeita(i), 2, " ")) Then
+                            alkuSaldoStr = fe_etsiSana(sarakkeita(i), 3, " ")
                             nykyinen_saldo = EuroYht.fe_YleisVal(alkuSaldoStr)
-                            If rivit(i).EndsWith("-") Then nykyinen_saldo = -nykyinen_saldo
+                            If sarakkeita(i).EndsWith("-") Then nykyinen_saldo = -nykyinen_saldo
                             txtAlkuSaldo.Text = fe_mk(nykyinen_saldo)
                             Exit Do
                         End If
@@ -87,15 +87,15 @@ Partial Public Class frmVerkkotiliote
         Loop
         If alkuSaldoStr = "" Then i = 0
 
-        Do While i < rivit.Length - 2
+        Do While i < sarakkeita.Length - 2
 
             If chkPoimiAlkusaldo.Checked Then
                 If alkuSaldoStr = "" Then
-                    If rivit(i).StartsWith("SALDO ") Then
-                        If IsDate(fe_etsiSana(rivit(i), 2, " ")) Then
-                            alkuSaldoStr = fe_etsiSana(rivit(i), 3, " ")
+                    If sarakkeita(i).StartsWith("SALDO ") Then
+                        If IsDate(fe_etsiSana(sarakkeita(i), 2, " ")) Then
+                            alkuSaldoStr = fe_etsiSana(sarakkeita(i), 3, " ")
                             nykyinen_saldo = EuroYht.fe_YleisVal(alkuSaldoStr)
-                            If rivit(i).EndsWith("-") Then nykyinen_saldo = -nykyinen_saldo
+                            If sarakkeita(i).EndsWith("-") Then nykyinen_saldo = -nykyinen_saldo
                             txtAlkuSaldo.Text = fe_mk(nykyinen_saldo)
                         End If
                     End If
@@ -104,37 +104,37 @@ Partial Public Class frmVerkkotiliote
 
             ' Ten trailing spaces keep the fixed-offset Substring calls below inside the string on
             ' short lines.
-            Dim rivi As String = rivit(i) & Space(10)
+            Dim rivi As String = sarakkeita(i) & Space(10)
 
             ' Skips to the next dated line. A "KIRJAUSPÄIVÄ" line passed on the way holds the
             ' posting date in the 8 characters after the 12-letter label and one separator.
-            While (i < rivit.Length - 1 And tapahtumanPaivays(rivi) = "")
+            While (i < sarakkeita.Length - 1 And tapahtumanPaivays(rivi) = "")
 
                 i = i + 1
 
-                If rivit(i).StartsWith("KIRJAUSPÄIVÄ") Then
-                    kirjauspaiva = rivit(i).Substring(13, 8)
+                If sarakkeita(i).StartsWith("KIRJAUSPÄIVÄ") Then
+                    kirjauspaiva = sarakkeita(i).Substring(13, 8)
                 End If
 
-                rivi = rivit(i) & Space(10)
+                rivi = sarakkeita(i) & Space(10)
 
             End While
 
             Dim seuraavaRivi As String
 
             ' When no line remains after the dated one, the whole parse ends here.
-            If Not i < rivit.Length - 1 Then Return
+            If Not i < sarakkeita.Length - 1 Then Return
             ' Finds the next dated line. rivinkorkeus is the number of lines in this transaction,
-            ' e.g. dated lines at 10 and 14 give 4. With no later dated line, seuraava stops at the last
+            ' e.g. dated lines at 10 and 14 give 4. With no later dated line, C2 stops at the last
             ' index.
-            Dim seuraava As Integer = i + 1
-            seuraavaRivi = rivit(seuraava) & Space(10)
-            While (seuraava < rivit.Length - 1 And tapahtumanPaivays(seuraavaRivi) = "")
-                seuraava = seuraava + 1
-                seuraavaRivi = rivit(seuraava) & Space(10)
+            Dim C2 As Integer = i + 1
+            seuraavaRivi = sarakkeita(C2) & Space(10)
+            While (C2 < sarakkeita.Length - 1 And tapahtumanPaivays(seuraavaRivi) = "")
+                C2 = C2 + 1
+                seuraavaRivi = sarakkeita(C2) & Space(10)
             End While
 
-            Dim rivinkorkeus As Long = seuraava - i
+            Dim rivinkorkeus As Long = C2 - i
             cid0 = i
 
             paiva = tapahtumanPaivays(rivi)
@@ -152,20 +152,20 @@ Partial Public Class frmVerkkotiliote
             debet = "????"
             kredit = "????"
 
-            Dim pistePaikka As Integer = -1
+            Dim LOta As Integer = -1
 
             If rivi.Contains(".") Then
-                pistePaikka = fe_cposr(rivi, ".")
-                pistePaikka = pistePaikka - 1
+                LOta = fe_cposr(rivi, ".")
+                LOta = LOta - 1
                 Dim pisteLoytyi As Boolean
                 pisteLoytyi = False
             End If
 
-            ' A "+" four characters after pistePaikka makes the row a debit ("d") with txtTili in the
+            ' A "+" four characters after LOta makes the row a debit ("d") with txtTili in the
             ' debet slot; otherwise it is a credit with txtTili in kredit.
-            If pistePaikka > 0 Then
+            If LOta > 0 Then
 
-                If rivi.Substring(pistePaikka + 4, 1) = "+" Then
+                If rivi.Substring(LOta + 4, 1) = "+" Then
                     dk = "d"
                     debet = txtTili.Text
                     kredit = "????"
@@ -177,7 +177,7 @@ Partial Public Class frmVerkkotiliote
 
             End If
 
-            Dim apu As String = rivi.Substring(0, pistePaikka + 3).Trim
+            Dim apu As String = rivi.Substring(0, LOta + 3).Trim
 
             Debug.Print(rivi)
 
@@ -187,9 +187,9 @@ Partial Public Class frmVerkkotiliote
             ' Scans right to left, keeping digits, "-" and spaces, turning "." into "," and
             ' dropping "+". It stops at the first other character, e.g. "MAKSU 1250.00" gives "
             ' 1250,00".
-            For paikka As Integer = apu.Length - 1 To 0 Step -1
+            For LOta1 As Integer = apu.Length - 1 To 0 Step -1
 
-                merkki = apu.Substring(paikka, 1)
+                merkki = apu.Substring(LOta1, 1)
 
                 If Val(merkki) <> 0 Or merkki = "0" Or merkki = "-" Or merkki = " " Then
                     summa = merkki & summa
@@ -277,31 +277,31 @@ Partial Public Class frmVerkkotiliote
             ' Chooses the description line from the transaction's height: the next line when the
             ' dated line has " JE ", none for one or two lines, and the second line below for four
             ' lines.
-            If rivit(i).Contains(" JE ") Then
-                nimi = rivit(i + 1).Trim
+            If sarakkeita(i).Contains(" JE ") Then
+                nimi = sarakkeita(i + 1).Trim
             ElseIf rivinkorkeus = 1 Then
                 nimi = ""
             ElseIf rivinkorkeus = 2 Then
                 nimi = ""
             ElseIf rivinkorkeus = 4 Then
-                nimi = rivit(i + 2).Trim
+                nimi = sarakkeita(i + 2).Trim
             Else
-                nimi = rivit(i + 2).Trim
+                nimi = sarakkeita(i + 2).Trim
                 Dim uusiRivinkorkeus As Integer
                 uusiRivinkorkeus = 2
 
                 If (vainNumerot(nimi) <> nimi And Not nimi.StartsWith("PROVISIO")) Then
-                    nimi = rivit(i + 3).Trim
+                    nimi = sarakkeita(i + 3).Trim
                     uusiRivinkorkeus = 3
 
                     ' A "NOTPROVIDED" placeholder means the wanted text is on the following line.
                     If nimi = "NOTPROVIDED" Then
-                        nimi = rivit(i + 4).Trim
+                        nimi = sarakkeita(i + 4).Trim
                         If fe_onkoviite(nimi) Then nimi = fe_etunollatpois(nimi)
                         uusiRivinkorkeus = 4
                     Else
-                        If Not fe_onkoviite(nimi) AndAlso i + 4 <= UBound(rivit) AndAlso fe_onkoviite(fe_KorvaaMerkki(rivit(i + 4), vbCr, "")) Then
-                            nimi = rivit(i + 4).Trim
+                        If Not fe_onkoviite(nimi) AndAlso i + 4 <= UBound(sarakkeita) AndAlso fe_onkoviite(fe_KorvaaMerkki(sarakkeita(i + 4), vbCr, "")) Then
+                            nimi = sarakkeita(i + 4).Trim
                             If fe_onkoviite(nimi) Then nimi = fe_etunollatpois(nimi)
                             uusiRivinkorkeus = 4
 
@@ -313,44 +313,44 @@ Partial Public Class frmVerkkotiliote
                 ' These markers move the description to line i+4. uusiRivinkorkeus records the
                 ' offset, so "maksajan viite" reads the line after the chosen one.
                 If nimi.ToLower.Contains("fihh") Or nimi.ToLower.Contains("fi22") Or nimi.ToLower.Contains("luottokunta") Or nimi.ToLower.Contains("nets") Then
-                    nimi = rivit(i + 4).Trim
+                    nimi = sarakkeita(i + 4).Trim
                     uusiRivinkorkeus = 4
                 End If
 
-                If nimi.ToLower.Contains("alv-%") Then nimi = rivit(i + 2).Trim
-                If nimi.ToLower.Contains("maksajan viite") Then nimi = rivit(i + uusiRivinkorkeus + 1).Trim
+                If nimi.ToLower.Contains("alv-%") Then nimi = sarakkeita(i + 2).Trim
+                If nimi.ToLower.Contains("maksajan viite") Then nimi = sarakkeita(i + uusiRivinkorkeus + 1).Trim
 
             End If
 
-            Dim koodi As Integer
+            Dim C3 As Integer
 
-            ' koodi is the numeric value of the first three characters of nimi2. For 700–799, the
+            ' C3 is the numeric value of the first three characters of nimi2. For 700–799, the
             ' first four characters (code and separator) are cut off.
             If nimi2.Length < 3 Then
-                koodi = Val(nimi2)
-            Else : koodi = Val(nimi2.Substring(0, 3))
+                C3 = Val(nimi2)
+            Else : C3 = Val(nimi2.Substring(0, 3))
             End If
 
-            If koodi = 720 Then
-                nimi = rivit(i + 2)
+            If C3 = 720 Then
+                nimi = sarakkeita(i + 2)
             End If
 
-            If koodi = 710 Then
+            If C3 = 710 Then
                 nimi = ""
             End If
 
-            If koodi >= 700 And koodi <= 799 Then
+            If C3 >= 700 And C3 <= 799 Then
                 nimi2 = nimi2.Substring(4)
             End If
 
-            If koodi = 702 Then
-                If rivit(i + 1).Trim.StartsWith("LÄHTEVÄT") Then
-                    nimi2 = rivit(i + 1)
-                    nimi = rivit(i + 2)
+            If C3 = 702 Then
+                If sarakkeita(i + 1).Trim.StartsWith("LÄHTEVÄT") Then
+                    nimi2 = sarakkeita(i + 1)
+                    nimi = sarakkeita(i + 2)
                 End If
             End If
 
-            If rivit(i + 1).Contains("760 ") Then
+            If sarakkeita(i + 1).Contains("760 ") Then
                 nimi = "PANKKITAKAUSPROVISIO"
             End If
 
@@ -362,20 +362,20 @@ Partial Public Class frmVerkkotiliote
             ' decides which lines supply nimi2 and nimi.
             If Len(nimi2) < 2 Then
 
-                If rivit(i + 1).StartsWith("209 Korttiosto") Then
-                    nimi2 = rivit(i + 2).Trim
-                    nimi = rivit(i + 1).Trim
-                ElseIf rivit(i + 1).StartsWith("205 Autom") Then
-                    nimi2 = rivit(i + 2).Trim
-                    nimi = rivit(i + 1).Trim
-                ElseIf rivit(i + 1).StartsWith("236 Palvelumaksu") Then
-                    If rivit(i + 2).Trim = "HELSFIHHXXX" Then
+                If sarakkeita(i + 1).StartsWith("209 Korttiosto") Then
+                    nimi2 = sarakkeita(i + 2).Trim
+                    nimi = sarakkeita(i + 1).Trim
+                ElseIf sarakkeita(i + 1).StartsWith("205 Autom") Then
+                    nimi2 = sarakkeita(i + 2).Trim
+                    nimi = sarakkeita(i + 1).Trim
+                ElseIf sarakkeita(i + 1).StartsWith("236 Palvelumaksu") Then
+                    If sarakkeita(i + 2).Trim = "HELSFIHHXXX" Then
                         nimi2 = "Aktia"
                     End If
-                ElseIf rivit(i + 1).StartsWith("226 Lähtevät maksut") Then
+                ElseIf sarakkeita(i + 1).StartsWith("226 Lähtevät maksut") Then
 
-                    If InStr(rivit(i + 2), " KPL", CompareMethod.Binary) > 0 Then
-                        nimi2 = rivit(i + 2)
+                    If InStr(sarakkeita(i + 2), " KPL", CompareMethod.Binary) > 0 Then
+                        nimi2 = sarakkeita(i + 2)
                     Else
                         nimi2 = "Lähtevät maksut"
                     End If
@@ -425,9 +425,9 @@ Partial Public Class frmVerkkotiliote
 
         Dim paiva, kirjauspaiva, debet, kredit, nimi As String
 
-        Dim rivit() As String
+        Dim sarakkeita() As String
 
-        rivit = l.Split(vbLf)
+        sarakkeita = l.Split(vbLf)
 
         Dim i, j As System.Int32
         i = 0
@@ -437,15 +437,15 @@ Partial Public Class frmVerkkotiliote
 
         ' Marks everything from a "TILIOTE N:o" line through the bank footer line, including both,
         ' with a marker line. If the footer never appears, every later line is marked.
-        While i < rivit.Length - 1
+        While i < sarakkeita.Length - 1
 
-            debet = rivit(i).Trim
-            If rivit(i).Contains("TILIOTE N:o") Then
+            debet = sarakkeita(i).Trim
+            If sarakkeita(i).Contains("TILIOTE N:o") Then
                 ps = True
             End If
 
             If ps = True Then
-                rivit(i) = "*********************"
+                sarakkeita(i) = "*********************"
             End If
 
             i = i + 1
@@ -460,12 +460,12 @@ Partial Public Class frmVerkkotiliote
         j = 0
         ' Copies the unmarked lines into a new array, so page headers no longer split
         ' transactions.
-        While i < rivit.Length - 1
+        While i < sarakkeita.Length - 1
 
-            If rivit(i) <> "*********************" Then
+            If sarakkeita(i) <> "*********************" Then
 
                 ReDim Preserve siivotut(j)
-                siivotut(j) = rivit(i)
+                siivotut(j) = sarakkeita(i)
                 j = j + 1
 
             End If
@@ -473,7 +473,7 @@ Partial Public Class frmVerkkotiliote
             i = i + 1
 
         End While
-        rivit = siivotut
+        sarakkeita = siivotut
 
         i = 0
         Dim cid As Integer = 1
@@ -482,39 +482,39 @@ Partial Public Class frmVerkkotiliote
 
         Dim rivinkorkeus As Long
 
-        While i < rivit.Length - 2
+        While i < sarakkeita.Length - 2
 
-            Dim rivi As String = rivit(i) & Space(10)
+            Dim rivi As String = sarakkeita(i) & Space(10)
 
-            While (i < rivit.Length - 1 And tapahtumanPaivays(rivi) = "")
+            While (i < sarakkeita.Length - 1 And tapahtumanPaivays(rivi) = "")
 
                 i = i + 1
 
                 ' "REGISTR.DAG" has 11 characters, so the date starts at 12; only characters 0–1
                 ' and 3–4 are used below.
-                If rivit(i).StartsWith("REGISTR.DAG") Then
-                    kirjauspaiva = rivit(i).Substring(12, 10)
+                If sarakkeita(i).StartsWith("REGISTR.DAG") Then
+                    kirjauspaiva = sarakkeita(i).Substring(12, 10)
                 End If
 
-                If rivit(i).StartsWith("KIRJAUSPÄIVÄ") Then
-                    kirjauspaiva = rivit(i).Substring(13, 10)
+                If sarakkeita(i).StartsWith("KIRJAUSPÄIVÄ") Then
+                    kirjauspaiva = sarakkeita(i).Substring(13, 10)
                 End If
 
-                rivi = rivit(i) & Space(10)
+                rivi = sarakkeita(i) & Space(10)
 
             End While
 
             Dim seuraavaRivi As String
 
-            If Not i < rivit.Length - 1 Then Return
-            Dim seuraava As System.Int32 = i + 1
-            seuraavaRivi = rivit(seuraava) & Space(10)
-            While (seuraava < rivit.Length - 1 And tapahtumanPaivays(seuraavaRivi) = "")
-                seuraava = seuraava + 1
-                seuraavaRivi = rivit(seuraava) & Space(10)
+            If Not i < sarakkeita.Length - 1 Then Return
+            Dim C2 As System.Int32 = i + 1
+            seuraavaRivi = sarakkeita(C2) & Space(10)
+            While (C2 < sarakkeita.Length - 1 And tapahtumanPaivays(seuraavaRivi) = "")
+                C2 = C2 + 1
+                seuraavaRivi = sarakkeita(C2) & Space(10)
             End While
 
-            rivinkorkeus = seuraava - i
+            rivinkorkeus = C2 - i
             cid0 = i
 
             paiva = tapahtumanPaivays(rivi)
@@ -529,18 +529,18 @@ Partial Public Class frmVerkkotiliote
             debet = "????"
             kredit = "????"
 
-            Dim pistePaikka As Integer = -1
+            Dim LOta As Integer = -1
 
             If rivi.Contains(".") Then
-                pistePaikka = fe_cposr(rivi, ".")
-                pistePaikka = pistePaikka - 1
+                LOta = fe_cposr(rivi, ".")
+                LOta = LOta - 1
                 Dim pisteLoytyi As Boolean
                 pisteLoytyi = False
             End If
 
-            If pistePaikka > 0 Then
+            If LOta > 0 Then
 
-                If rivi.Substring(pistePaikka + 4, 1) = "+" Then
+                If rivi.Substring(LOta + 4, 1) = "+" Then
                     debet = txtTili.Text
                     kredit = "????"
 
@@ -552,12 +552,12 @@ Partial Public Class frmVerkkotiliote
             End If
 
             Dim apu As String
-            apu = rivi.Substring(0, pistePaikka + 3).Trim
+            apu = rivi.Substring(0, LOta + 3).Trim
             Dim merkki As String
             Dim summa As String = ""
-            For paikka As Integer = apu.Length - 1 To 0 Step -1
+            For LOta1 As Integer = apu.Length - 1 To 0 Step -1
 
-                merkki = apu.Substring(paikka, 1)
+                merkki = apu.Substring(LOta1, 1)
 
                 If Val(merkki) <> 0 Or merkki = "0" Or merkki = "-" Or merkki = " " Then
                     summa = merkki & summa
@@ -642,78 +642,78 @@ Partial Public Class frmVerkkotiliote
 
             End If
 
-            If rivit(i).Contains(" JE ") Then
-                nimi = rivit(i + 1).Trim
+            If sarakkeita(i).Contains(" JE ") Then
+                nimi = sarakkeita(i + 1).Trim
             ElseIf rivinkorkeus = 1 Then
                 nimi = ""
             ElseIf rivinkorkeus = 2 Then
                 nimi = ""
             ElseIf rivinkorkeus = 4 Then
 
-                nimi = rivit(i + 2).Trim
+                nimi = sarakkeita(i + 2).Trim
             Else
 
-                nimi = rivit(i + 2).Trim
+                nimi = sarakkeita(i + 2).Trim
 
                 Dim uusiRivinkorkeus As System.Int32
                 uusiRivinkorkeus = 2
 
                 If nimi.ToLower.Contains("fihh") Or nimi.ToLower.Contains("fi22") Or nimi.ToLower.Contains("luottokunta") Or nimi.ToLower.Contains("nets") Then
-                    nimi = rivit(i + 4).Trim
+                    nimi = sarakkeita(i + 4).Trim
                     uusiRivinkorkeus = 4
                 End If
 
                 ' "moms-%" and "alv-%" lines fall back to the second line below.
-                If nimi.ToLower.Contains("moms-%") Then nimi = rivit(i + 2).Trim
+                If nimi.ToLower.Contains("moms-%") Then nimi = sarakkeita(i + 2).Trim
 
-                If nimi.ToLower.Contains("alv-%") Then nimi = rivit(i + 2).Trim
-                If nimi.ToLower.Contains("transaktionens identifikation") Then nimi = rivit(i + uusiRivinkorkeus + 1).Trim
+                If nimi.ToLower.Contains("alv-%") Then nimi = sarakkeita(i + 2).Trim
+                If nimi.ToLower.Contains("transaktionens identifikation") Then nimi = sarakkeita(i + uusiRivinkorkeus + 1).Trim
                 If nimi.ToLower.Contains("maksajan viite") Then
-                    nimi = rivit(i + uusiRivinkorkeus + 1).Trim
+                    nimi = sarakkeita(i + uusiRivinkorkeus + 1).Trim
 
                 End If
             End If
 
             ' With no text after the date, the whole next line becomes nimi2.
             If nimi2.Length < 2 Then
-                nimi2 = rivit(i + 1)
+                nimi2 = sarakkeita(i + 1)
             End If
 
-            Dim koodi As System.Int32
+            Dim C3 As System.Int32
             If nimi2.Length < 3 Then
-                koodi = Val(nimi2)
-            Else : koodi = Val(nimi2.Substring(0, 3))
+                C3 = Val(nimi2)
+            Else : C3 = Val(nimi2.Substring(0, 3))
             End If
 
 
-            If koodi = 720 Then
-                nimi = rivit(i + 2)
+            If C3 = 720 Then
+                nimi = sarakkeita(i + 2)
             End If
 
-            If koodi = 710 Then
+            If C3 = 710 Then
                 nimi = ""
             End If
 
-            If koodi >= 700 And koodi <= 799 Then
+            If C3 >= 700 And C3 <= 799 Then
                 nimi2 = nimi2.Substring(4)
             End If
 
-            If koodi = 702 Then
-                If rivit(i + 1).Trim.StartsWith("LÄHTEVÄT") Then
-                    nimi2 = rivit(i + 1)
-                    nimi = rivit(i + 2)
+            If C3 = 702 Then
+                If sarakkeita(i + 1).Trim.StartsWith("LÄHTEVÄT") Then
+                    nimi2 = sarakkeita(i + 1)
+                    nimi = sarakkeita(i + 2)
                 End If
             End If
 
 
-            If rivit(i + 1).Contains("760 ") Then
+            If sarakkeita(i + 1).Contains("760 ") Then
 
                 nimi = "PANKKITAKAUSPROVISIO"
 
             End If
 
             If nimi.StartsWith("NOTPROVIDED") Then
-                nimi = ilmanEtunollia(rivit(i + 4))
+                nimi = ilmanEtunollia(sarakkeita(i + 4))
             End If
 
             ' For code 209 the code text goes to nimi and the description goes to nimi2.

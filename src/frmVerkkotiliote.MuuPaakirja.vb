@@ -76,12 +76,12 @@ Partial Public Class frmVerkkotiliote
     ''' and the tabs of a copy from Excel become ";", so both split alike.
     ''' </summary>
     Private Function pk_Rivit() As String()
-        Dim lahde As String = txtLahdeAineisto.Text
-        lahde = lahde.Replace(vbCr, vbLf)
-        lahde = lahde.Replace(vbLf & vbLf, vbLf)
-        lahde = lahde.Replace(vbTab, ";")
-        lahde = lahde.Replace("""", "")
-        Return lahde.Split(vbLf)
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        tasamrk = tasamrk.Replace("""", "")
+        Return tasamrk.Split(vbLf)
     End Function
 
     ''' <summary>

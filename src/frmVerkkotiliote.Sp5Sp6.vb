@@ -18,7 +18,7 @@ Partial Public Class frmVerkkotiliote
         ' Tabs become semicolons so tab-separated cells stay on one line as a single string.
         aineisto = aineisto.Replace(vbTab, ";")
 
-        Dim rivit() As String = aineisto.Split(vbLf)
+        Dim asetus() As String = aineisto.Split(vbLf)
 
         Dim rivi As String
         Dim kredit As String
@@ -32,19 +32,19 @@ Partial Public Class frmVerkkotiliote
         Dim selite As String
         Dim summa As String
 
-        Dim nro As Integer = 1
+        Dim tosnopv As Integer = 1
         Dim num As Integer
         Dim aposk As Integer
         Dim jposk As Integer
         Dim kposk As Integer
-        Dim j As Integer
+        Dim tapposkn As Integer
 
         Dim laskuri As Integer
 
         tr = False
 
-        For laskuri = 0 To UBound(rivit)
-            rivi = rivit(laskuri)
+        For laskuri = 0 To UBound(asetus)
+            rivi = asetus(laskuri)
             ' The booking date carries over to every later transaction until the next KIRJAUSPÄIVÄ
             ' line. 13 is the length of "KIRJAUSPÄIVÄ ".
             If rivi.StartsWith("KIRJAUSPÄIVÄ ") Then pvm = rivi.Substring(13).Trim()
@@ -53,17 +53,17 @@ Partial Public Class frmVerkkotiliote
             saaja = ""
             ' AndAlso binds tighter than Or. The test means (line is only the number AndAlso the
             ' line above, if any, does not end in " J") Or (line starts with the number and a space).
-            If rivi = Str(nro).Trim AndAlso (laskuri = 0 OrElse Not rivit(laskuri - 1).EndsWith(" J")) Or rivi.StartsWith(Str(nro).Trim & " ") Then
+            If rivi = Str(tosnopv).Trim AndAlso (laskuri = 0 OrElse Not asetus(laskuri - 1).EndsWith(" J")) Or rivi.StartsWith(Str(tosnopv).Trim & " ") Then
                 tr = True
             Else
                 ' Single-line form: the number stands between spaces on a line that also carries
                 ' an A, J or K marker. Text before the number is the payee and text after it is
                 ' the amount.
-                If InStr(rivi, " " & Str(nro).Trim & " ") > 0 Then
+                If InStr(rivi, " " & Str(tosnopv).Trim & " ") > 0 Then
                     If InStr(rivi, " A ") > 0 Or InStr(rivi, " J ") > 0 Or InStr(rivi, " K ") > 0 Then
-                        num = InStr(rivi, " " & Str(nro).Trim & " ")
+                        num = InStr(rivi, " " & Str(tosnopv).Trim & " ")
                         saaja = rivi.Substring(0, num - 1).Trim()
-                        summa = rivi.Substring(num + Len(Str(nro).Trim)).Trim
+                        summa = rivi.Substring(num + Len(Str(tosnopv).Trim)).Trim
                         ' Only a signed amount makes the line a transaction.
                         If summa.StartsWith("-") Or summa.StartsWith("+") Then
                             tr = True
@@ -106,107 +106,107 @@ Partial Public Class frmVerkkotiliote
                 If summa <> "" Then
                 Else
                     ' haetaan summa
-                    If rivi = Str(nro).Trim Then
+                    If rivi = Str(tosnopv).Trim Then
                         ' A bare number line has its amount two lines below.
-                        summa = rivit(laskuri + 2)
+                        summa = asetus(laskuri + 2)
                     Else
-                        summa = rivi.Substring(Len(Str(nro).Trim)).Trim
+                        summa = rivi.Substring(Len(Str(tosnopv).Trim)).Trim
                     End If
 
                     ' haetaan saaja
                     saaja = ""
                     ' Walks back up to 16 lines, not past the first line. The first line with a J,
                     ' A, K or JE marker gives the payee and ends the search.
-                    For j = laskuri - 1 To Math.Max(laskuri - 16, 0) Step -1
-                        If InStr(rivit(j), " J ") > 0 Then
-                            num = InStr(rivit(j), " J ")
-                            If Len(rivit(j)) > num + 8 Then
-                                saaja = rivit(j).Substring(num + 8).Trim
+                    For tapposkn = laskuri - 1 To Math.Max(laskuri - 16, 0) Step -1
+                        If InStr(asetus(tapposkn), " J ") > 0 Then
+                            num = InStr(asetus(tapposkn), " J ")
+                            If Len(asetus(tapposkn)) > num + 8 Then
+                                saaja = asetus(tapposkn).Substring(num + 8).Trim
                             End If
                             Exit For
                         Else
-                            If InStr(rivit(j), " A ") > 0 Then
-                                num = InStr(rivit(j), " A ")
-                                saaja = rivit(j).Substring(num + 8).Trim
+                            If InStr(asetus(tapposkn), " A ") > 0 Then
+                                num = InStr(asetus(tapposkn), " A ")
+                                saaja = asetus(tapposkn).Substring(num + 8).Trim
                                 Exit For
                             Else
-                                If InStr(rivit(j), " K ") > 0 Then
-                                    num = InStr(rivit(j), " K ")
-                                    saaja = rivit(j).Substring(num + 8).Trim
+                                If InStr(asetus(tapposkn), " K ") > 0 Then
+                                    num = InStr(asetus(tapposkn), " K ")
+                                    saaja = asetus(tapposkn).Substring(num + 8).Trim
                                     Exit For
                                 Else
-                                    If InStr(rivit(j), " JE ") > 0 Then
-                                        num = InStr(rivit(j), " JE ")
-                                        saaja = rivit(j).Substring(num + 9).Trim
+                                    If InStr(asetus(tapposkn), " JE ") > 0 Then
+                                        num = InStr(asetus(tapposkn), " JE ")
+                                        saaja = asetus(tapposkn).Substring(num + 9).Trim
                                         Exit For
                                     Else
                                         ' Reference and NOTPROVIDED lines are passed over so the
                                         ' search continues upward.
-                                        If rivit(j) = "MAKSAJAN VIITE" Then
-                                        ElseIf rivit(j) = "NOTPROVIDED" Then
-                                        ElseIf rivit(j) = "706 MAKSUPALVELU" Then
+                                        If asetus(tapposkn) = "MAKSAJAN VIITE" Then
+                                        ElseIf asetus(tapposkn) = "NOTPROVIDED" Then
+                                        ElseIf asetus(tapposkn) = "706 MAKSUPALVELU" Then
                                             ' Service-code lines set the description from the line
                                             ' below, but the search keeps going for a payee.
-                                            selite = rivit(j + 1)
-                                        ElseIf rivit(j) = "760 LAINANHOITO" Then
-                                            selite = rivit(j)
-                                            saaja = rivit(j - 1)
+                                            selite = asetus(tapposkn + 1)
+                                        ElseIf asetus(tapposkn) = "760 LAINANHOITO" Then
+                                            selite = asetus(tapposkn)
+                                            saaja = asetus(tapposkn - 1)
                                             ' For 760 the payee is the line above, with a trailing
                                             ' " /J" removed.
                                             If saaja.EndsWith(" /J") Then saaja = saaja.Substring(0, Len(saaja) - 3).Trim
                                             Exit For
-                                        ElseIf rivit(j) = "710 SEPA PIKASIIRTO" Then
-                                            selite = rivit(j + 1)
-                                        ElseIf rivit(j) = "710 TILISIIRTO" Then
-                                            If rivit(j + 1) = "MAKSAJAN VIITE" Then
-                                                If rivit(j + 2) = "NOTPROVIDED" Then
-                                                    selite = rivit(j + 3)
+                                        ElseIf asetus(tapposkn) = "710 SEPA PIKASIIRTO" Then
+                                            selite = asetus(tapposkn + 1)
+                                        ElseIf asetus(tapposkn) = "710 TILISIIRTO" Then
+                                            If asetus(tapposkn + 1) = "MAKSAJAN VIITE" Then
+                                                If asetus(tapposkn + 2) = "NOTPROVIDED" Then
+                                                    selite = asetus(tapposkn + 3)
                                                 Else
-                                                    selite = rivit(j + 2)
+                                                    selite = asetus(tapposkn + 2)
                                                 End If
                                             Else
-                                                selite = rivit(j + 1)
+                                                selite = asetus(tapposkn + 1)
                                             End If
                                             ' Here the line above is taken only if it starts with
                                             ' a "dd.mm " prefix, and only the text after that
                                             ' prefix is used.
-                                            If Len(rivit(j - 1)) > 7 Then
-                                                If rivit(j - 1).Substring(5, 1) = " " Then
-                                                    If rivit(j - 1).Substring(2, 1) = "." Then
-                                                        saaja = rivit(j - 1).Substring(6).Trim
+                                            If Len(asetus(tapposkn - 1)) > 7 Then
+                                                If asetus(tapposkn - 1).Substring(5, 1) = " " Then
+                                                    If asetus(tapposkn - 1).Substring(2, 1) = "." Then
+                                                        saaja = asetus(tapposkn - 1).Substring(6).Trim
                                                         Exit For
                                                     End If
                                                 End If
                                             End If
-                                        ElseIf rivit(j) = "710 VIITESIIRTO" Then
-                                            If rivit(j + 1) = "MAKSAJAN VIITE" Then
-                                                selite = rivit(j + 2)
+                                        ElseIf asetus(tapposkn) = "710 VIITESIIRTO" Then
+                                            If asetus(tapposkn + 1) = "MAKSAJAN VIITE" Then
+                                                selite = asetus(tapposkn + 2)
                                             Else
-                                                selite = rivit(j + 1)
+                                                selite = asetus(tapposkn + 1)
                                             End If
                                             ' For 710 VIITESIIRTO the line above is taken whole,
                                             ' but only if it does not look like a "dd.mm " line.
-                                            If Len(rivit(j - 1)) > 7 Then
-                                                If rivit(j - 1).Substring(5, 1) <> " " Then
-                                                    If rivit(j - 1).Substring(2, 1) <> "." Then
-                                                        saaja = rivit(j - 1)
+                                            If Len(asetus(tapposkn - 1)) > 7 Then
+                                                If asetus(tapposkn - 1).Substring(5, 1) <> " " Then
+                                                    If asetus(tapposkn - 1).Substring(2, 1) <> "." Then
+                                                        saaja = asetus(tapposkn - 1)
                                                         Exit For
                                                     End If
                                                 End If
                                             End If
                                         Else
                                             ' Lines under six characters are ignored.
-                                            If Len(rivit(j)) < 6 Then
+                                            If Len(asetus(tapposkn)) < 6 Then
                                             Else
                                                 ' A line containing " OY" ends the search. Any other
                                                 ' line is only provisional and is replaced by lines
                                                 ' further up.
-                                                If InStr(rivit(j), " OY") <> 0 Then
-                                                    saaja = rivit(j)
+                                                If InStr(asetus(tapposkn), " OY") <> 0 Then
+                                                    saaja = asetus(tapposkn)
                                                     Exit For
                                                 Else
-                                                    saaja = rivit(j)
-                                                    If selite = "720 TILISIIRTO" Then selite = rivit(j + 1)
+                                                    saaja = asetus(tapposkn)
+                                                    If selite = "720 TILISIIRTO" Then selite = asetus(tapposkn + 1)
                                                 End If
                                             End If
                                         End If
@@ -239,7 +239,7 @@ Partial Public Class frmVerkkotiliote
                 If Me.chkDebug.Checked Then
                     alkusaldo += EuroYht.fe_yleisVal(summa)
                     kustp = Trim(CStr(alkusaldo))
-                    laji = Str(nro).Trim()
+                    laji = Str(tosnopv).Trim()
                 End If
                 ' The first character, the sign, is dropped in both branches. The account goes to
                 ' the debit or credit side by sign, and the other side gets "????".
@@ -259,7 +259,7 @@ Partial Public Class frmVerkkotiliote
                 ResultGrid.Rows.Add(Me.txtTosno.Text, pvm, laji, kustp, tap, saaja, selite, debet, kredit, summa)
                 ' The number advances only when a row is added, so a gap in the numbering stops
                 ' all further matches.
-                nro += 1
+                tosnopv += 1
             End If
         Next
 
@@ -278,8 +278,8 @@ Partial Public Class frmVerkkotiliote
         aineisto = aineisto.Replace(vbLf & vbLf, vbLf)
         aineisto = aineisto.Replace(vbTab, ";")
 
-        Dim rivit() As String = aineisto.Split(vbLf)
-        Dim i As Integer
+        Dim asetus() As String = aineisto.Split(vbLf)
+        Dim asrivi As Integer
 
         Dim rivi As String
         Dim kredit As String
@@ -287,7 +287,7 @@ Partial Public Class frmVerkkotiliote
         Dim saaja As String
         Dim pvm As String = ""
 
-        Dim nro As Integer = 1
+        Dim tosnopv As Integer = 1
         Dim summa As String
 
         Dim tap As String
@@ -295,50 +295,50 @@ Partial Public Class frmVerkkotiliote
         Dim kustp As String
         Dim selite As String
 
-        Dim j As Integer
+        Dim tapposkn As Integer
         Dim alkusaldo As Double
 
 
-        For i = 0 To UBound(rivit)
-            rivi = rivit(i)
+        For asrivi = 0 To UBound(asetus)
+            rivi = asetus(asrivi)
             If rivi.StartsWith("KIRJAUSPÄIVÄ ") Then pvm = rivi.Substring(13).Trim()
             ' Nothing is read until a KIRJAUSPÄIVÄ line has set the booking date.
             If pvm <> "" Then
-                If rivi = Str(nro).Trim Then
+                If rivi = Str(tosnopv).Trim Then
                     tap = ""
                     laji = ""
                     kustp = ""
                     selite = ""
-                    summa = rivit(i + 1)
+                    summa = asetus(asrivi + 1)
                     saaja = ""
                     ' Walks back up to 10 lines, not past the first line. A five-character line equal
                     ' to the booking date's "dd.mm" marks the date line, and the payee is the line
                     ' after it.
-                    For j = i - 1 To Math.Max(i - 10, 0) Step -1
-                        If Len(rivit(j)) = 5 Then
-                            If rivit(j) = pvm.Substring(0, 5) Then
-                                saaja = rivit(j + 1)
+                    For tapposkn = asrivi - 1 To Math.Max(asrivi - 10, 0) Step -1
+                        If Len(asetus(tapposkn)) = 5 Then
+                            If asetus(tapposkn) = pvm.Substring(0, 5) Then
+                                saaja = asetus(tapposkn + 1)
                                 Exit For
                             End If
                         End If
                         ' Reference-type lines fill tap. Because the walk goes upward, a match
                         ' higher up overwrites a lower one.
-                        If rivit(j) = "NOTPROVIDED" Then
-                            tap = rivit(j + 1)
+                        If asetus(tapposkn) = "NOTPROVIDED" Then
+                            tap = asetus(tapposkn + 1)
                         End If
-                        If rivit(j) = "MAKSAJAN VIITE" And rivit(j + 1) <> "NOTPROVIDED" Then
-                            tap = yhteiset.fe_etunollatpois(rivit(j + 1))
+                        If asetus(tapposkn) = "MAKSAJAN VIITE" And asetus(tapposkn + 1) <> "NOTPROVIDED" Then
+                            tap = yhteiset.fe_etunollatpois(asetus(tapposkn + 1))
                         End If
-                        If rivit(j) = "721 KORTTIOSTO" Then
-                            tap = rivit(j + 1)
+                        If asetus(tapposkn) = "721 KORTTIOSTO" Then
+                            tap = asetus(tapposkn + 1)
                         End If
-                        If rivit(j) = "720 TILISIIRTO" Then
+                        If asetus(tapposkn) = "720 TILISIIRTO" Then
                             ' If the line below is not a reference, the line just above the
                             ' transaction number is used instead.
-                            If yhteiset.fe_onkoviite(rivit(j + 1)) Then
-                                tap = rivit(j + 1)
+                            If yhteiset.fe_onkoviite(asetus(tapposkn + 1)) Then
+                                tap = asetus(tapposkn + 1)
                             Else
-                                tap = rivit(i - 1)
+                                tap = asetus(asrivi - 1)
                             End If
                         End If
                     Next
@@ -347,11 +347,11 @@ Partial Public Class frmVerkkotiliote
                     ' appended only so the line can be checked as a date; a leap year lets 29.02 pass.
                     If saaja = "" Then
 
-                        For j = i - 1 To Math.Max(i - 10, 0) Step -1
-                            If Len(rivit(j)) = 5 Then
-                                If rivit(j).Substring(2, 1) = "." Then
-                                    If yhteiset.fe_isdate(rivit(j) & ".2024") Then
-                                        saaja = rivit(j + 1)
+                        For tapposkn = asrivi - 1 To Math.Max(asrivi - 10, 0) Step -1
+                            If Len(asetus(tapposkn)) = 5 Then
+                                If asetus(tapposkn).Substring(2, 1) = "." Then
+                                    If yhteiset.fe_isdate(asetus(tapposkn) & ".2024") Then
+                                        saaja = asetus(tapposkn + 1)
                                         Exit For
                                     End If
                                 End If
@@ -364,18 +364,18 @@ Partial Public Class frmVerkkotiliote
                     ' checked for the ".".
                     If saaja = "" Then
 
-                        For j = i - 1 To Math.Max(i - 18, 0) Step -1
-                            If Len(rivit(j)) > 2 AndAlso rivit(j).Substring(2, 1) = "." Then
-                                If yhteiset.fe_isdate(rivit(j) & ".2024") Then
-                                    saaja = rivit(j + 1)
+                        For tapposkn = asrivi - 1 To Math.Max(asrivi - 18, 0) Step -1
+                            If Len(asetus(tapposkn)) > 2 AndAlso asetus(tapposkn).Substring(2, 1) = "." Then
+                                If yhteiset.fe_isdate(asetus(tapposkn) & ".2024") Then
+                                    saaja = asetus(tapposkn + 1)
                                     Exit For
                                 End If
                             Else
-                                If rivit(j).StartsWith("PALVELUMAKSUT AJALTA") Then
+                                If asetus(tapposkn).StartsWith("PALVELUMAKSUT AJALTA") Then
                                     ' 14 skips "PALVELUMAKSUT ", so tap keeps the period text that
                                     ' starts with "AJALTA". The payee is then the fixed word
                                     ' PALVELUMAKSU.
-                                    tap = rivit(j).Substring(14).Trim
+                                    tap = asetus(tapposkn).Substring(14).Trim
                                     saaja = "PALVELUMAKSU"
                                     Exit For
 
@@ -393,7 +393,7 @@ Partial Public Class frmVerkkotiliote
                     If Me.chkDebug.Checked Then
                         alkusaldo += EuroYht.fe_yleisVal(summa)
                         kustp = Trim(CStr(alkusaldo))
-                        laji = Str(nro).Trim()
+                        laji = Str(tosnopv).Trim()
                     End If
                     If summa.StartsWith("-") Then
                         summa = summa.Substring(1)
@@ -410,7 +410,7 @@ Partial Public Class frmVerkkotiliote
                     If kustp = "" Then kustp = Me.txtKustP.Text
                     ' Unlike tulk_sp6, selite goes in the fifth column and tap in the seventh.
                     ResultGrid.Rows.Add(Me.txtTosno.Text, pvm, laji, kustp, selite, saaja, tap, debet, kredit, summa)
-                    nro += 1
+                    tosnopv += 1
                 End If
             End If
         Next

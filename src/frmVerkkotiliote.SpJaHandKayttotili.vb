@@ -7,15 +7,15 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Public Sub tulk_sp()
         Dim rivi As String, rit() As String, a As Long
-        Dim vuosi, apu As String
-        Dim laskuri As Long
-        Dim selite2 As String
-        Dim selite1, debet, kredit, summa As String
+        Dim Tosend, apu As String
+        Dim ikS As Long
+        Dim VSLN As String
+        Dim Tekstit, tstms, tstks, summa As String
 
-        laskuri = 1
-        vuosi = ""
-        selite1 = ""
-        selite2 = ""
+        ikS = 1
+        Tosend = ""
+        Tekstit = ""
+        VSLN = ""
 
         ' Split on CR only. Each later element begins with the LF of a CRLF pair, which the next
         ' loop strips. Element 0 has none, so that loop starts at 1.
@@ -32,17 +32,17 @@ Partial Public Class frmVerkkotiliote
             ' space before positive numbers, hence the Trim. If its second word is a signed amount
             ' with two decimals, the line is replaced by that amount alone so the amount loop
             ' later finds it. A numbered line with no second word only advances the counter.
-            If fe_etsiSana(rit(a), 1, " ") = Str(laskuri).Trim Then
+            If fe_etsiSana(rit(a), 1, " ") = Str(ikS).Trim Then
                 apu = fe_etsiSana(rit(a), 2, " ")
                 If apu = "" Then
-                    laskuri = laskuri + 1
+                    ikS = ikS + 1
                 Else
                     If Len(apu) > 3 Then
                         If apu.Substring(0, 1) = "+" Or apu.Substring(0, 1) = "-" Then
                             If apu.Substring(Len(apu) - 3, 1) = "," Then
                                 rit(a) = apu
 
-                                laskuri = laskuri + 1
+                                ikS = ikS + 1
 
                             End If
                         End If
@@ -60,82 +60,82 @@ Partial Public Class frmVerkkotiliote
 
             ' Dates are completed with the year found so far, so the Nro or Period line must come
             ' before the transactions.
-            If vuosi = "" Then
+            If Tosend = "" Then
                 If rit(a) = "Nro" Then
                     If InStr(rit(a + 1), "/") > 0 Then
-                        vuosi = fe_etsiSana(rit(a + 1), 2, "/")
+                        Tosend = fe_etsiSana(rit(a + 1), 2, "/")
                         ' The year is kept only if passing it through fe_yleisVal and Str gives
                         ' back the same text. Otherwise it is cleared and later lines are searched
                         ' again.
-                        If vuosi <> Str(EuroYht.fe_yleisVal(vuosi)).Trim Then
-                            vuosi = ""
+                        If Tosend <> Str(EuroYht.fe_yleisVal(Tosend)).Trim Then
+                            Tosend = ""
                         End If
                     End If
                 End If
                 If rit(a) = "Period" Then
-                    vuosi = fe_etsiSanaOik(rit(a + 1), 1, ".")
+                    Tosend = fe_etsiSanaOik(rit(a + 1), 1, ".")
                 End If
             End If
 
             If Len(rivi) = 5 Then
                 If rivi.Substring(2, 1) = "." Then
-                    Dim pvm As String = rivi + "." + vuosi
+                    Dim pvm As String = rivi + "." + Tosend
 
                     If fe_isdate(pvm) Then
 
                         ' A second date line directly below replaces the first and is consumed, so
                         ' the row gets the later date.
                         If Len(rit(a + 1)) = 5 Then
-                            If fe_isdate(rit(a + 1) + "." + vuosi) Then
+                            If fe_isdate(rit(a + 1) + "." + Tosend) Then
 
-                                pvm = rit(a + 1) + "." + vuosi
+                                pvm = rit(a + 1) + "." + Tosend
                                 a = a + 1
                             End If
                         End If
                         a = a + 1
 
-                        selite1 = rit(a)
+                        Tekstit = rit(a)
 
                         ' Each suffix is removed at most once, in the order /J, /A, /K. "X/A/J"
                         ' becomes "X", but "X/J/A" keeps "X/J".
-                        If selite1.EndsWith("/J") Then
-                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
+                        If Tekstit.EndsWith("/J") Then
+                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
                         End If
-                        If selite1.EndsWith("/A") Then
-                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
+                        If Tekstit.EndsWith("/A") Then
+                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
                         End If
-                        If selite1.EndsWith("/K") Then
-                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
+                        If Tekstit.EndsWith("/K") Then
+                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
                         End If
 
                         a = a + 1
-                        selite2 = rit(a)
+                        VSLN = rit(a)
 
                         ' After a 706 or 720 code line, the reference is the next line. A 710 line
                         ' gives way to the following line only if that line is longer than 3
                         ' characters. A 710 or 721 code on the next line makes the line after it
                         ' the reference.
-                        If selite2.StartsWith("706 ") Or selite2.StartsWith("720 ") Then
+                        If VSLN.StartsWith("706 ") Or VSLN.StartsWith("720 ") Then
                             a = a + 1
-                            selite2 = rit(a)
+                            VSLN = rit(a)
                         Else
 
                             If rit(a).StartsWith("710 ") Then
                                 If Len(rit(a + 1)) > 3 Then
-                                    selite2 = rit(a + 1)
+                                    VSLN = rit(a + 1)
                                     a = a + 1
                                 Else
-                                    selite2 = rit(a)
+                                    VSLN = rit(a)
                                 End If
                             Else
 
 
                                 If rit(a + 1).StartsWith("710 ") Then
-                                    selite2 = rit(a + 2)
+                                    VSLN = rit(a + 2)
                                     a = a + 2
                                 Else
                                     If rit(a + 1).StartsWith("721 ") Then
-                                        selite2 = rit(a + 2)
+                                        VSLN = rit(a + 2)
                                         a = a + 2
                                     End If
                                 End If
@@ -144,16 +144,16 @@ Partial Public Class frmVerkkotiliote
 
                         ' Takes the following line without advancing a, so the amount search still
                         ' starts from here.
-                        If selite2 = "GIRERING" Then
-                            selite2 = rit(a + 1)
+                        If VSLN = "GIRERING" Then
+                            VSLN = rit(a + 1)
                         End If
 
                         ' Both prefixes are exactly 10 characters long, hence Substring(10).
-                        If selite2.StartsWith("REFERENS= ") Then
-                            selite2 = selite2.Substring(10).Trim
+                        If VSLN.StartsWith("REFERENS= ") Then
+                            VSLN = VSLN.Substring(10).Trim
                         End If
-                        If selite2.StartsWith("ARK.KOD = ") Then
-                            selite2 = selite2.Substring(10).Trim
+                        If VSLN.StartsWith("ARK.KOD = ") Then
+                            VSLN = VSLN.Substring(10).Trim
                         End If
 
                         ' The amount line starts with + or -, has a digit next and a comma third
@@ -171,13 +171,13 @@ Partial Public Class frmVerkkotiliote
                                             summa = SisainenTrim(summa)
                                             If rit(a).StartsWith("-") Then
 
-                                                ' A minus amount puts txtTili in kredit and "????" in
-                                                ' debet. A plus amount swaps them.
-                                                debet = "????"
-                                                kredit = txtTili.Text
+                                                ' A minus amount puts txtTili in tstks and "????" in
+                                                ' tstms. A plus amount swaps them.
+                                                tstms = "????"
+                                                tstks = txtTili.Text
                                             Else
-                                                debet = txtTili.Text
-                                                kredit = "????"
+                                                tstms = txtTili.Text
+                                                tstks = "????"
                                             End If
 
                                             Exit Do
@@ -189,9 +189,9 @@ Partial Public Class frmVerkkotiliote
 
                         Loop
 
-                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, debet, kredit, summa)
+                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
 
-                        laskuri = laskuri + 1
+                        ikS = ikS + 1
 
                     End If
 
@@ -211,16 +211,16 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Sub tulk_sp2()
         Dim rivi As String, rit() As String, a As Long
-        Dim vuosi As String
-        Dim selite2 As String
+        Dim Tosend As String
+        Dim VSLN As String
         Dim pvm As String
-        Dim selite1, debet, kredit, summa As String
+        Dim Tekstit, tstms, tstks, summa As String
 
         Dim telkm As Long
 
-        vuosi = ""
-        selite1 = ""
-        selite2 = ""
+        Tosend = ""
+        Tekstit = ""
+        VSLN = ""
         rit = txtLahdeAineisto.Text.Split(Chr(13))
 
         For a = 1 To UBound(rit)
@@ -233,23 +233,23 @@ Partial Public Class frmVerkkotiliote
 
             rivi = rit(a)
 
-            If vuosi = "" Then
+            If Tosend = "" Then
                 If rit(a) = "Nro" Then
                     If InStr(rit(a + 1), "/") > 0 Then
-                        vuosi = fe_etsiSana(rit(a + 1), 2, "/")
-                        If vuosi <> Str(EuroYht.fe_yleisVal(vuosi)).Trim Then
-                            vuosi = ""
+                        Tosend = fe_etsiSana(rit(a + 1), 2, "/")
+                        If Tosend <> Str(EuroYht.fe_yleisVal(Tosend)).Trim Then
+                            Tosend = ""
                         End If
                     End If
                 End If
                 If rit(a) = "Period" Then
-                    vuosi = fe_etsiSanaOik(rit(a + 1), 1, ".")
+                    Tosend = fe_etsiSanaOik(rit(a + 1), 1, ".")
                 End If
                 ' Single-line form, as in the example: the text after "/" is cut at the first
                 ' space, giving "008". No numeric check is applied here.
                 If rivi.StartsWith("Nro ") Then          'Nro 003/008 0150Osuus
-                    vuosi = fe_etsiSana(rivi, 2, "/")
-                    vuosi = fe_etsiSana(vuosi, 1, " ")
+                    Tosend = fe_etsiSana(rivi, 2, "/")
+                    Tosend = fe_etsiSana(Tosend, 1, " ")
                 End If
             End If
 
@@ -257,7 +257,7 @@ Partial Public Class frmVerkkotiliote
             If Len(rivi) < 30 And Len(rivi) > 10 Then
                 If rivi.Substring(2, 1) = "." Then
                     If rivi.Substring(5, 1) = " " Then
-                        pvm = rivi.Substring(0, 5) + "." + vuosi
+                        pvm = rivi.Substring(0, 5) + "." + Tosend
                         If fe_isdate(pvm) Then
                             ' The 17-character filler plus " A " pushes the date to the third
                             ' space-separated word, which the Len(rivi) > 30 block expects. A line
@@ -273,7 +273,7 @@ Partial Public Class frmVerkkotiliote
             If Len(rivi) = 5 Then
                 If rivi.Substring(2, 1) = "." Then
 
-                    pvm = rivi.Substring(0, 5) + "." + vuosi
+                    pvm = rivi.Substring(0, 5) + "." + Tosend
                     If fe_isdate(pvm) Then
                         a = a + 2
                         ' The description comes from two lines below the date, and the line in
@@ -301,7 +301,7 @@ Partial Public Class frmVerkkotiliote
                 End If
 
 
-                If fe_isdate(pvm & "." & vuosi) Then
+                If fe_isdate(pvm & "." & Tosend) Then
 
                     ' This counts only rows with a valid date. The numbered amount lines below are
                     ' matched against it.
@@ -311,65 +311,65 @@ Partial Public Class frmVerkkotiliote
                     ' space after it. In "33333333333333333 A 15.03 MAKSU" the date is found at
                     ' 21, and Substring(26) gives "MAKSU".
                     Dim pssn As Integer = InStr(rivi, pvm)
-                    selite1 = Trim(rivi.Substring(pssn + 5))
+                    Tekstit = Trim(rivi.Substring(pssn + 5))
 
                     ' If the text is only this code, the line above is used as the description.
-                    If selite1 = "710 TILISIIRTO" Then
-                        selite1 = rit(a - 1)
+                    If Tekstit = "710 TILISIIRTO" Then
+                        Tekstit = rit(a - 1)
                     End If
-                    pvm = pvm & "." & vuosi
+                    pvm = pvm & "." & Tosend
 
                     If fe_isdate(pvm) Then
 
                         ' The order here is /A, /K, /J, unlike tulk_sp, so "X/J/A" becomes "X".
-                        If selite1.EndsWith("/A") Then
-                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
+                        If Tekstit.EndsWith("/A") Then
+                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
                         End If
-                        If selite1.EndsWith("/K") Then
-                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
+                        If Tekstit.EndsWith("/K") Then
+                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
                         End If
-                        If selite1.EndsWith("/J") Then
-                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
+                        If Tekstit.EndsWith("/J") Then
+                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
                         End If
                         a = a + 1
-                        selite2 = rit(a)
+                        VSLN = rit(a)
 
-                        If selite2.StartsWith("706 ") Or selite2.StartsWith("720 ") Then
+                        If VSLN.StartsWith("706 ") Or VSLN.StartsWith("720 ") Then
                             a = a + 1
-                            selite2 = rit(a)
+                            VSLN = rit(a)
                         Else
 
                             If rit(a).StartsWith("710 ") Then
                                 If Len(rit(a + 1)) > 3 Then
-                                    selite2 = rit(a + 1)
+                                    VSLN = rit(a + 1)
                                     a = a + 1
                                 Else
-                                    selite2 = rit(a)
+                                    VSLN = rit(a)
                                 End If
                             Else
 
 
                                 If rit(a + 1).StartsWith("710 ") Then
-                                    selite2 = rit(a + 2)
+                                    VSLN = rit(a + 2)
                                     a = a + 2
                                 Else
                                     If rit(a + 1).StartsWith("721 ") Then
-                                        selite2 = rit(a + 2)
+                                        VSLN = rit(a + 2)
                                         a = a + 2
                                     End If
                                 End If
                             End If
                         End If
 
-                        If selite2 = "GIRERING" Then
-                            selite2 = rit(a + 1)
+                        If VSLN = "GIRERING" Then
+                            VSLN = rit(a + 1)
                         End If
 
-                        If selite2.StartsWith("REFERENS= ") Then
-                            selite2 = selite2.Substring(10).Trim
+                        If VSLN.StartsWith("REFERENS= ") Then
+                            VSLN = VSLN.Substring(10).Trim
                         End If
-                        If selite2.StartsWith("ARK.KOD = ") Then
-                            selite2 = selite2.Substring(10).Trim
+                        If VSLN.StartsWith("ARK.KOD = ") Then
+                            VSLN = VSLN.Substring(10).Trim
                         End If
 
                         summa = ""
@@ -383,11 +383,11 @@ Partial Public Class frmVerkkotiliote
                                             summa = SisainenTrim(summa)
                                             If rit(a).StartsWith("-") Then
 
-                                                debet = "????"
-                                                kredit = txtTili.Text
+                                                tstms = "????"
+                                                tstks = txtTili.Text
                                             Else
-                                                debet = txtTili.Text
-                                                kredit = "????"
+                                                tstms = txtTili.Text
+                                                tstks = "????"
                                             End If
                                             Exit Do
                                         End If
@@ -402,11 +402,11 @@ Partial Public Class frmVerkkotiliote
                                     If summa.Substring(Len(summa) - 3, 1) = "," Then
                                         If summa.StartsWith("-") Then
 
-                                            debet = "????"
-                                            kredit = txtTili.Text
+                                            tstms = "????"
+                                            tstks = txtTili.Text
                                         Else
-                                            debet = txtTili.Text
-                                            kredit = "????"
+                                            tstms = txtTili.Text
+                                            tstks = "????"
                                         End If
                                         ' The sign is kept through the comma check so it can pick
                                         ' the side, and is dropped only here.
@@ -422,7 +422,7 @@ Partial Public Class frmVerkkotiliote
 
                         Loop
 
-                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, debet, kredit, summa)
+                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
 
                     End If
 
@@ -441,17 +441,17 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Sub tulk_Hand_Kayttotili1024()
         Dim rivi As String, rit() As String, a As Long
-        Dim vuosi As String
-        Dim selite2 As String
+        Dim Tosend As String
+        Dim VSLN As String
         Dim pvm As String
-        Dim selite1, debet, kredit, summa As String
+        Dim Tekstit, tstms, tstks, summa As String
 
         Dim telkm, alku As Long
         Dim alkusaldo As String = ""
 
-        vuosi = ""
-        selite1 = ""
-        selite2 = ""
+        Tosend = ""
+        Tekstit = ""
+        VSLN = ""
         rit = txtLahdeAineisto.Text.Split(Chr(13))
 
         For a = 1 To UBound(rit)
@@ -484,21 +484,21 @@ Partial Public Class frmVerkkotiliote
             End If
 
 
-            If vuosi = "" Then
+            If Tosend = "" Then
                 If rit(a) = "Nro" Then
                     If InStr(rit(a + 1), "/") > 0 Then
-                        vuosi = fe_etsiSana(rit(a + 1), 2, "/")
-                        If vuosi <> Str(EuroYht.fe_yleisVal(vuosi)).Trim Then
-                            vuosi = ""
+                        Tosend = fe_etsiSana(rit(a + 1), 2, "/")
+                        If Tosend <> Str(EuroYht.fe_yleisVal(Tosend)).Trim Then
+                            Tosend = ""
                         End If
                     End If
                 End If
                 If rit(a) = "Period" Then
-                    vuosi = fe_etsiSanaOik(rit(a + 1), 1, ".")
+                    Tosend = fe_etsiSanaOik(rit(a + 1), 1, ".")
                 End If
                 If rivi.StartsWith("Nro ") Then          'Nro 003/008 0150Osuus
-                    vuosi = fe_etsiSana(rivi, 2, "/")
-                    vuosi = fe_etsiSana(vuosi, 1, " ")
+                    Tosend = fe_etsiSana(rivi, 2, "/")
+                    Tosend = fe_etsiSana(Tosend, 1, " ")
                 End If
             End If
 
@@ -508,7 +508,7 @@ Partial Public Class frmVerkkotiliote
                     If rivi.Substring(5, 1) = " " Then
                         ' Here pvm only marks a candidate. The date is re-read from the first word
                         ' and checked below.
-                        pvm = rivi.Substring(0, 5) + "." + vuosi
+                        pvm = rivi.Substring(0, 5) + "." + Tosend
                     End If
 
                 End If
@@ -516,7 +516,7 @@ Partial Public Class frmVerkkotiliote
 
             If Len(rivi) = 5 Then
                 If rivi.Substring(2, 1) = "." Then
-                    pvm = rivi.Substring(0, 5) + "." + vuosi
+                    pvm = rivi.Substring(0, 5) + "." + Tosend
 
                     If fe_isdate(pvm) Then
                         ' A date-only line is joined with the next two lines, which are consumed.
@@ -543,7 +543,7 @@ Partial Public Class frmVerkkotiliote
                 End If
 
 
-                If fe_isdate(pvm & "." & vuosi) Then
+                If fe_isdate(pvm & "." & Tosend) Then
 
                     telkm += 1
 
@@ -551,63 +551,63 @@ Partial Public Class frmVerkkotiliote
                     ' pssn is 1 when the line starts with the date, so Substring(11) skips the
                     ' date, one space and the next five characters. For example, "15.03 16.03
                     ' MAKSU" gives "MAKSU".
-                    selite1 = Trim(rivi.Substring(pssn + 10))
+                    Tekstit = Trim(rivi.Substring(pssn + 10))
 
-                    If selite1 = "710 TILISIIRTO" Then
-                        selite1 = rit(a - 1)
+                    If Tekstit = "710 TILISIIRTO" Then
+                        Tekstit = rit(a - 1)
                     End If
-                    pvm = pvm & "." & vuosi
+                    pvm = pvm & "." & Tosend
 
                     If fe_isdate(pvm) Then
 
-                        If selite1.EndsWith("/A") Then
-                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
+                        If Tekstit.EndsWith("/A") Then
+                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
                         End If
-                        If selite1.EndsWith("/K") Then
-                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
+                        If Tekstit.EndsWith("/K") Then
+                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
                         End If
-                        If selite1.EndsWith("/J") Then
-                            selite1 = selite1.Substring(0, Len(selite1) - 2).Trim
+                        If Tekstit.EndsWith("/J") Then
+                            Tekstit = Tekstit.Substring(0, Len(Tekstit) - 2).Trim
                         End If
                         a = a + 1
-                        selite2 = rit(a)
+                        VSLN = rit(a)
 
-                        If selite2.StartsWith("706 ") Or selite2.StartsWith("720 ") Then
+                        If VSLN.StartsWith("706 ") Or VSLN.StartsWith("720 ") Then
                             a = a + 1
-                            selite2 = rit(a)
+                            VSLN = rit(a)
                         Else
 
                             If rit(a).StartsWith("710 ") Then
                                 If Len(rit(a + 1)) > 3 Then
-                                    selite2 = rit(a + 1)
+                                    VSLN = rit(a + 1)
                                     a = a + 1
                                 Else
-                                    selite2 = rit(a)
+                                    VSLN = rit(a)
                                 End If
                             Else
 
 
                                 If rit(a + 1).StartsWith("710 ") Then
-                                    selite2 = rit(a + 2)
+                                    VSLN = rit(a + 2)
                                     a = a + 2
                                 Else
                                     If rit(a + 1).StartsWith("721 ") Then
-                                        selite2 = rit(a + 2)
+                                        VSLN = rit(a + 2)
                                         a = a + 2
                                     End If
                                 End If
                             End If
                         End If
 
-                        If selite2 = "GIRERING" Then
-                            selite2 = rit(a + 1)
+                        If VSLN = "GIRERING" Then
+                            VSLN = rit(a + 1)
                         End If
 
-                        If selite2.StartsWith("REFERENS= ") Then
-                            selite2 = selite2.Substring(10).Trim
+                        If VSLN.StartsWith("REFERENS= ") Then
+                            VSLN = VSLN.Substring(10).Trim
                         End If
-                        If selite2.StartsWith("ARK.KOD = ") Then
-                            selite2 = selite2.Substring(10).Trim
+                        If VSLN.StartsWith("ARK.KOD = ") Then
+                            VSLN = VSLN.Substring(10).Trim
                         End If
 
                         summa = ""
@@ -621,11 +621,11 @@ Partial Public Class frmVerkkotiliote
                                             summa = SisainenTrim(summa)
                                             If rit(a).StartsWith("-") Then
 
-                                                debet = "????"
-                                                kredit = txtTili.Text
+                                                tstms = "????"
+                                                tstks = txtTili.Text
                                             Else
-                                                debet = txtTili.Text
-                                                kredit = "????"
+                                                tstms = txtTili.Text
+                                                tstks = "????"
                                             End If
                                             Exit Do
                                         End If
@@ -638,11 +638,11 @@ Partial Public Class frmVerkkotiliote
                                     If summa.Substring(Len(summa) - 3, 1) = "," Then
                                         If summa.StartsWith("-") Then
 
-                                            debet = "????"
-                                            kredit = txtTili.Text
+                                            tstms = "????"
+                                            tstks = txtTili.Text
                                         Else
-                                            debet = txtTili.Text
-                                            kredit = "????"
+                                            tstms = txtTili.Text
+                                            tstks = "????"
                                         End If
                                         summa = summa.Substring(1)
                                         Exit Do
@@ -656,16 +656,16 @@ Partial Public Class frmVerkkotiliote
 
                         Loop
                         ' Searches from the date line to ten lines below for a reference that
-                        ' overrides selite2. It takes the text after "VIITE = " (8 characters), or
+                        ' overrides VSLN. It takes the text after "VIITE = " (8 characters), or
                         ' the line after one with "FIHH" at characters 5 to 8. The search stops at
                         ' the first amount line, which is line a, signed or numbered.
                         For i As Long = alku To Math.Min(alku + 10, a)
                             If rit(i).StartsWith("VIITE =") Then
-                                selite2 = rit(i).Substring(8)
+                                VSLN = rit(i).Substring(8)
                                 Exit For
                             End If
                             If Mid(rit(i), 5, 4) = "FIHH" Then
-                                selite2 = rit(i + 1)
+                                VSLN = rit(i + 1)
                                 Exit For
                             End If
                             If rit(i).StartsWith("-") Or rit(i).StartsWith("+") Then
@@ -675,7 +675,7 @@ Partial Public Class frmVerkkotiliote
                             End If
                         Next
 
-                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, selite1, selite2, debet, kredit, summa)
+                        If summa <> "" Then ResultGrid.Rows.Add(txtTosno.Text, pvm, EntryTypeBox.Text, txtKustP.Text, txtLsno.Text, Tekstit, VSLN, tstms, tstks, summa)
 
                     End If
 

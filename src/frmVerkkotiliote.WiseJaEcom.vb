@@ -6,18 +6,18 @@ Partial Public Class frmVerkkotiliote
     ''' </summary>
     Public Sub tulk_wise()
         gTulkinnanTyyppi = ""
-        Dim lahde As String = txtLahdeAineisto.Text
-        lahde = lahde.Replace(vbCr, vbLf)
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
         ' A CR LF pair has become two LF characters and is collapsed here to one, so Windows and
         ' Unix line ends both give one entry per line. Only one pass is made, so a run of blank
         ' lines can still leave empty entries, which the row tests below pass over.
-        lahde = lahde.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
         ' Tab-separated cells pasted from a spreadsheet become ";"-separated fields for the Split
         ' calls below.
-        lahde = lahde.Replace(vbTab, ";")
-        Dim rivit() As String = lahde.Split(vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
         Dim rivi As String
-        Dim kuukausi As Object
+        Dim indeksi As Object
         Dim selite, selite2, debet, kredit, lsno As String
         Dim pvm As String = ""
         Dim vuosi As Object
@@ -36,30 +36,30 @@ Partial Public Class frmVerkkotiliote
             rivi = rivit(ind)
 
             pvm = ""
-            kuukausi = fe_etsiSana(rivi, 2, " ")
-            If (kuukausi = "Jan" Or kuukausi = "January") Then
+            indeksi = fe_etsiSana(rivi, 2, " ")
+            If (indeksi = "Jan" Or indeksi = "January") Then
                 pvm = ".1."
-            ElseIf (kuukausi = "Feb" Or kuukausi = "February") Then
+            ElseIf (indeksi = "Feb" Or indeksi = "February") Then
                 pvm = ".2."
-            ElseIf (kuukausi = "Mar" Or kuukausi = "March") Then
+            ElseIf (indeksi = "Mar" Or indeksi = "March") Then
                 pvm = ".3."
-            ElseIf (kuukausi = "Apr" Or kuukausi = "April") Then
+            ElseIf (indeksi = "Apr" Or indeksi = "April") Then
                 pvm = ".4."
-            ElseIf kuukausi = "May" Then
+            ElseIf indeksi = "May" Then
                 pvm = ".5."
-            ElseIf (kuukausi = "Jun" Or kuukausi = "June") Then
+            ElseIf (indeksi = "Jun" Or indeksi = "June") Then
                 pvm = ".6."
-            ElseIf (kuukausi = "Jul" Or kuukausi = "July") Then
+            ElseIf (indeksi = "Jul" Or indeksi = "July") Then
                 pvm = ".7."
-            ElseIf (kuukausi = "Aug" Or kuukausi = "August") Then
+            ElseIf (indeksi = "Aug" Or indeksi = "August") Then
                 pvm = ".8."
-            ElseIf (kuukausi = "Sep" Or kuukausi = "September") Then
+            ElseIf (indeksi = "Sep" Or indeksi = "September") Then
                 pvm = ".9."
-            ElseIf (kuukausi = "Oct" Or kuukausi = "October") Then
+            ElseIf (indeksi = "Oct" Or indeksi = "October") Then
                 pvm = ".10."
-            ElseIf (kuukausi = "Nov" Or kuukausi = "November") Then
+            ElseIf (indeksi = "Nov" Or indeksi = "November") Then
                 pvm = ".11."
-            ElseIf (kuukausi = "Dec" Or kuukausi = "December") Then
+            ElseIf (indeksi = "Dec" Or indeksi = "December") Then
                 pvm = ".12."
             End If
 
@@ -143,11 +143,11 @@ Partial Public Class frmVerkkotiliote
     ''' Muuttaa tiliotteen asteritiedoston muotoon 26.7.2023
     ''' </summary>
     Public Sub tulk_ecom_osto0726()
-        Dim lahde As String = txtLahdeAineisto.Text
-        lahde = lahde.Replace(vbCr, vbLf)
-        lahde = lahde.Replace(vbLf & vbLf, vbLf)
-        lahde = lahde.Replace(vbTab, ";")
-        Dim rivit() As String = lahde.Split(vbLf)
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
         gTulkinnanTyyppi = "osto"
         Dim rivi As String
         Dim erotettu() As String
@@ -206,11 +206,11 @@ Partial Public Class frmVerkkotiliote
     ''' Muuntaa laskutuspvk xlsx 12.25 tiliotteen taldania-tiedostomuotoon
     ''' </summary>
     Public Sub tulk_ecom_laskutuspvkxlsx1225()
-        Dim lahde As String = txtLahdeAineisto.Text
-        lahde = lahde.Replace(vbCr, vbLf)
-        lahde = lahde.Replace(vbLf & vbLf, vbLf)
-        lahde = lahde.Replace(vbTab, ";")
-        Dim rivit() As String = lahde.Split(vbLf)
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
         gTulkinnanTyyppi = "myynti"
         Dim rivi As String
         Dim erotettu() As String
@@ -273,11 +273,11 @@ Partial Public Class frmVerkkotiliote
         Dim rivi As String
         gTulkinnanTyyppi = "dk"
 
-        Dim lahde As String = txtLahdeAineisto.Text
-        lahde = lahde.Replace(vbCr, vbLf)
-        lahde = lahde.Replace(vbLf & vbLf, vbLf)
-        lahde = lahde.Replace(vbTab, ";")
-        Dim rivit() As String = lahde.Split(vbLf)
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
 
         Dim tosno As String
         Dim pvm As String
@@ -354,11 +354,11 @@ Partial Public Class frmVerkkotiliote
     End Sub
 
     Public Sub tulk_ecom_laskutuspaivakirjantilierittely()
-        Dim lahde As String = txtLahdeAineisto.Text
-        lahde = lahde.Replace(vbCr, vbLf)
-        lahde = lahde.Replace(vbLf & vbLf, vbLf)
-        lahde = lahde.Replace(vbTab, ";")
-        Dim rivit() As String = lahde.Split(vbLf)
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
 
         Dim rivi As String
         Dim kredit As String
@@ -432,11 +432,11 @@ Partial Public Class frmVerkkotiliote
     End Sub
 
     Public Sub tulk_ecom_ostopaivakirja()
-        Dim lahde As String = txtLahdeAineisto.Text
-        lahde = lahde.Replace(vbCr, vbLf)
-        lahde = lahde.Replace(vbLf & vbLf, vbLf)
-        lahde = lahde.Replace(vbTab, ";")
-        Dim rivit() As String = lahde.Split(vbLf)
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
 
         Dim rivi As String
         Dim laji As String
@@ -506,11 +506,11 @@ Partial Public Class frmVerkkotiliote
     End Sub
 
     Public Sub tulk_ecom_laskutuspvk()
-        Dim lahde As String = txtLahdeAineisto.Text
-        lahde = lahde.Replace(vbCr, vbLf)
-        lahde = lahde.Replace(vbLf & vbLf, vbLf)
-        lahde = lahde.Replace(vbTab, ";")
-        Dim rivit() As String = lahde.Split(vbLf)
+        Dim tasamrk As String = txtLahdeAineisto.Text
+        tasamrk = tasamrk.Replace(vbCr, vbLf)
+        tasamrk = tasamrk.Replace(vbLf & vbLf, vbLf)
+        tasamrk = tasamrk.Replace(vbTab, ";")
+        Dim rivit() As String = tasamrk.Split(vbLf)
 
         Dim rivi As String
 

@@ -1468,34 +1468,34 @@ Partial Public Class frmVerkkotiliote
                     ResultGrid.Item(8, i).Value = oletusKredit
                 End If
             Next
-            ' pv, kk and vu hold day, month and year. They are declared outside the loop. A
+            ' tunnus, pk and vu hold day, month and year. They are declared outside the loop. A
             ' row whose date fits none of the patterns therefore keeps the previous row's values,
             ' and a dotted date with no year part keeps the previous row's year. On the first row
             ' the fallback year is 0, which becomes 2000.
-            Dim pv As Integer
-            Dim kk As Integer
+            Dim tunnus As Integer
+            Dim pk As Integer
             Dim vu As Integer
 
-            Dim pvm As String = ""
+            Dim etsittavaPvm As String = ""
             For i = 0 To ResultGrid.Rows.Count - 1
-                pvm = ResultGrid.Item(1, i).Value
+                etsittavaPvm = ResultGrid.Item(1, i).Value
                 ' "5.3.24" gives 5, 3 and 24. A trailing dot with no year, as in "5.3.", gives
                 ' year 0, which becomes 2000.
-                If pvm.Contains(".") Then
-                    Dim pvmOsat() As String = pvm.Split(".")
-                    pv = Val(pvmOsat(0))
-                    kk = Val(pvmOsat(1))
+                If etsittavaPvm.Contains(".") Then
+                    Dim pvmOsat() As String = etsittavaPvm.Split(".")
+                    tunnus = Val(pvmOsat(0))
+                    pk = Val(pvmOsat(1))
                     If UBound(pvmOsat) > 1 Then
                         vu = Val(pvmOsat(2))
                     End If
-                ElseIf pvm.Length = 6 Then
-                    pv = Val(pvm.Substring(0, 2))
-                    kk = Val(pvm.Substring(2, 2))
-                    vu = Val(pvm.Substring(4, 2))
-                ElseIf pvm.Length = 8 Then
-                    pv = Val(pvm.Substring(0, 2))
-                    kk = Val(pvm.Substring(2, 2))
-                    vu = Val(pvm.Substring(4, 4))
+                ElseIf etsittavaPvm.Length = 6 Then
+                    tunnus = Val(etsittavaPvm.Substring(0, 2))
+                    pk = Val(etsittavaPvm.Substring(2, 2))
+                    vu = Val(etsittavaPvm.Substring(4, 2))
+                ElseIf etsittavaPvm.Length = 8 Then
+                    tunnus = Val(etsittavaPvm.Substring(0, 2))
+                    pk = Val(etsittavaPvm.Substring(2, 2))
+                    vu = Val(etsittavaPvm.Substring(4, 4))
                 End If
                 ' Two-digit years are placed in 2000–2099, so "99" becomes 2099.
                 If vu < 100 Then
@@ -1506,13 +1506,13 @@ Partial Public Class frmVerkkotiliote
                 ' "5.3.24" with PKVV and "05.03.24" with PPKKVV. When no option is checked, the
                 ' column stays as the parsing routine wrote it.
                 If optPPKKVVVV.Checked Then
-                    ResultGrid.Item(1, i).Value = Format(pv, "00") & "." & Format(kk, "00") & "." & Format(vu, "0000")
+                    ResultGrid.Item(1, i).Value = Format(tunnus, "00") & "." & Format(pk, "00") & "." & Format(vu, "0000")
                 ElseIf optPKVVVV.Checked Then
-                    ResultGrid.Item(1, i).Value = pv & "." & kk & "." & vu
+                    ResultGrid.Item(1, i).Value = tunnus & "." & pk & "." & vu
                 ElseIf optPKVV.Checked Then
-                    ResultGrid.Item(1, i).Value = pv & "." & kk & "." & Format(vu - 2000, "00")
+                    ResultGrid.Item(1, i).Value = tunnus & "." & pk & "." & Format(vu - 2000, "00")
                 ElseIf optPPKKVV.Checked Then
-                    ResultGrid.Item(1, i).Value = Format(pv, "00") & "." & Format(kk, "00") & "." & Format(vu - 2000, "00")
+                    ResultGrid.Item(1, i).Value = Format(tunnus, "00") & "." & Format(pk, "00") & "." & Format(vu - 2000, "00")
                 End If
             Next
 
@@ -1524,8 +1524,8 @@ Partial Public Class frmVerkkotiliote
 
             End If
 
-            Dim kentat(9) As String
-            Dim osa As String
+            Dim alku(9) As String
+            Dim debAlku As String
 
             ' Split rows. A debit or credit cell that contains "/" is expanded into extra rows.
             ' Parts are separated by "#", and each part has up to ten "/"-separated fields for
@@ -1544,60 +1544,60 @@ Partial Public Class frmVerkkotiliote
                     ' At most 30 debit parts are read. An empty result from fe_etsiSana for part j
                     ' ends the list earlier.
                     For j = 1 To 30 'Debetkentän vastatilit
-                        osa = fe_etsiSana(ResultGrid.Item(7, i).Value, j, "#")
-                        If osa = "" Then
+                        debAlku = fe_etsiSana(ResultGrid.Item(7, i).Value, j, "#")
+                        If debAlku = "" Then
                             Exit For
                         End If
                         For k = 0 To 9
-                            Select Case fe_etsiSana(osa, k + 1, "/")
+                            Select Case fe_etsiSana(debAlku, k + 1, "/")
                                 Case "." 'nykyistä arvoa
-                                    kentat(k) = CType(ResultGrid.Item(k, i).Value, String)
+                                    alku(k) = CType(ResultGrid.Item(k, i).Value, String)
                                 Case ""
-                                    kentat(k) = ""
+                                    alku(k) = ""
                                 Case "*"
                                     ' On the debit side, "*" in a field other than the amount
                                     ' stays a literal "*". The credit branch below turns the same
                                     ' code into an empty field.
                                     If k = 9 Then
-                                        kentat(k) = Format(jaannos, "0.00")
+                                        alku(k) = Format(jaannos, "0.00")
                                     Else
-                                        kentat(k) = "*"
+                                        alku(k) = "*"
                                     End If
                                 Case Else
-                                    kentat(k) = fe_etsiSana(osa, k + 1, "/")
+                                    alku(k) = fe_etsiSana(debAlku, k + 1, "/")
                             End Select
                         Next
                         'tässä korvataan kentän 9 summa %-arvosta
-                        If kentat(9).Contains("%") Then
-                            kentat(9) = fe_KorvaaMerkki(kentat(9), "%", "")
+                        If alku(9).Contains("%") Then
+                            alku(9) = fe_KorvaaMerkki(alku(9), "%", "")
                             ' The percentage is always taken of the original row's amount, not of
                             ' the remainder. 25% of 200,00 gives 50,00 even when earlier parts
                             ' have already used part of it.
-                            kentat(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(kentat(9)) / 100, "0.00")
+                            alku(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(alku(9)) / 100, "0.00")
                         End If
                         ' In a debit-side part, an empty debit or credit becomes "****", so the
                         ' part counts as one side of a multi-row voucher. The credit branch has no
                         ' such step.
-                        If kentat(7) = "" Then
-                            kentat(7) = "****"
+                        If alku(7) = "" Then
+                            alku(7) = "****"
                         End If
-                        If kentat(8) = "" Then
-                            kentat(8) = "****"
+                        If alku(8) = "" Then
+                            alku(8) = "****"
                         End If
                         ' A part with a real debit account reduces the remainder, and one with a
                         ' real credit account increases it. A part with both sides "****" leaves
                         ' the remainder unchanged.
-                        If kentat(7) <> "****" Then
-                            jaannos = jaannos - fe_yleisVal(kentat(9))
+                        If alku(7) <> "****" Then
+                            jaannos = jaannos - fe_yleisVal(alku(9))
                         End If
 
-                        If kentat(8) <> "****" Then
-                            jaannos = jaannos + fe_yleisVal(kentat(9))
+                        If alku(8) <> "****" Then
+                            jaannos = jaannos + fe_yleisVal(alku(9))
                         End If
-                        kentat(9) = Format(fe_yleisVal(kentat(9)), "0.00")
+                        alku(9) = Format(fe_yleisVal(alku(9)), "0.00")
                         ' Part j goes to position i+j, so the parts appear below the original row
                         ' in the order they are written in the specification.
-                        ResultGrid.Rows.Insert(i + j, New Object() {kentat(0), kentat(1), kentat(2), kentat(3), kentat(4), kentat(5), kentat(6), kentat(7), kentat(8), kentat(9)})
+                        ResultGrid.Rows.Insert(i + j, New Object() {alku(0), alku(1), alku(2), alku(3), alku(4), alku(5), alku(6), alku(7), alku(8), alku(9)})
                     Next
                     ' The original row keeps its full amount and gets "****" on the split side,
                     ' which makes it the counterpart row of its parts.
@@ -1611,43 +1611,43 @@ Partial Public Class frmVerkkotiliote
                     Dim jaannos As Double
                     jaannos = fe_yleisVal(ResultGrid.Item(9, i).Value)
                     For j = 1 To 10 'Kreditkentän vastatilit
-                        osa = fe_etsiSana(ResultGrid.Item(8, i).Value, j, "#")
-                        If osa = "" Then
+                        debAlku = fe_etsiSana(ResultGrid.Item(8, i).Value, j, "#")
+                        If debAlku = "" Then
                             Exit For
                         End If
                         For k = 0 To 9
-                            Select Case fe_etsiSana(osa, k + 1, "/")
+                            Select Case fe_etsiSana(debAlku, k + 1, "/")
                                 Case "." 'nykyistä arvoa
-                                    kentat(k) = CType(ResultGrid.Item(k, i).Value, String)
+                                    alku(k) = CType(ResultGrid.Item(k, i).Value, String)
                                 Case ""
-                                    kentat(k) = ""
+                                    alku(k) = ""
                                 Case "*"
                                     If k = 9 Then
-                                        kentat(k) = Format(jaannos, "0.00")
+                                        alku(k) = Format(jaannos, "0.00")
                                     Else
-                                        kentat(k) = ""
+                                        alku(k) = ""
                                     End If
                                 Case Else
-                                    kentat(k) = fe_etsiSana(osa, k + 1, "/")
+                                    alku(k) = fe_etsiSana(debAlku, k + 1, "/")
                             End Select
                         Next
                         'tässä korvataan kentän 9 summa %-arvosta
-                        If kentat(9).Contains("%") Then
-                            kentat(9) = fe_KorvaaMerkki(kentat(9), "%", "")
+                        If alku(9).Contains("%") Then
+                            alku(9) = fe_KorvaaMerkki(alku(9), "%", "")
 
-                            kentat(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(kentat(9)) / 100, "0.00")
+                            alku(9) = Format(fe_yleisVal(ResultGrid.Item(9, i).Value) * fe_yleisVal(alku(9)) / 100, "0.00")
                         End If
                         ' The signs mirror the debit branch. A part with a real credit account
                         ' reduces the remainder, and one with a real debit account increases it.
-                        If kentat(8) <> "****" Then
-                            jaannos = jaannos - fe_yleisVal(kentat(9))
+                        If alku(8) <> "****" Then
+                            jaannos = jaannos - fe_yleisVal(alku(9))
                         End If
 
-                        If kentat(7) <> "****" Then
-                            jaannos = jaannos + fe_yleisVal(kentat(9))
+                        If alku(7) <> "****" Then
+                            jaannos = jaannos + fe_yleisVal(alku(9))
                         End If
-                        kentat(9) = Format(fe_yleisVal(kentat(9)), "0.00")
-                        ResultGrid.Rows.Insert(i + j, New Object() {kentat(0), kentat(1), kentat(2), kentat(3), kentat(4), kentat(5), kentat(6), kentat(7), kentat(8), kentat(9)})
+                        alku(9) = Format(fe_yleisVal(alku(9)), "0.00")
+                        ResultGrid.Rows.Insert(i + j, New Object() {alku(0), alku(1), alku(2), alku(3), alku(4), alku(5), alku(6), alku(7), alku(8), alku(9)})
                     Next
                     ResultGrid.Item(8, i).Value = "****"
                 End If
